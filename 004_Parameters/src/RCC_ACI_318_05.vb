@@ -1,0 +1,83 @@
+''' <summary>
+''' Settings for this design code. StirrupType defaults to Spirally and FrameType to
+''' Ordinary_Intermediate.
+''' </summary>
+<Serializable>
+Public Class RCC_ACI_318_05
+
+    Inherits ReinforcedConcreteRegulation
+    Implements GeneralTools.IDeepEquals(Of RCC_ACI_318_05)
+
+    Public Enum Stirrup_Type
+        Spirally
+        Tied
+    End Enum
+
+    Public Enum Frame_Type
+        Ordinary_Intermediate
+        [Special]
+    End Enum
+
+    Private _StirrupType As Stirrup_Type = Stirrup_Type.Spirally
+    Private _FrameType As Frame_Type = Frame_Type.Ordinary_Intermediate
+
+    Public Property StirrupType As Stirrup_Type
+        Get
+            Return _StirrupType
+        End Get
+        Set(value As Stirrup_Type)
+            _StirrupType = value
+            ' The string must match the property name. If the property is renamed, change this
+            ' string too, or listeners that bind by name will miss the change.
+            OnPropertyChanged("StirrupType")
+        End Set
+    End Property
+
+    Public Property FrameType As Frame_Type
+        Get
+            Return _FrameType
+        End Get
+        Set(value As Frame_Type)
+            _FrameType = value
+            OnPropertyChanged("FrameType")
+        End Set
+    End Property
+
+    Sub New()
+        Regulation = ReinforcedConcreteCode.ACI_318_19
+        ' Each parameter set receives Me, so the ULS and SLS sets are created bound to this
+        ' instance.
+        AnalysisParams_ULS = New ANP_ACI_318_05("ULS", Me)
+        AnalysisParams_SLS = New ANP_ACI_318_05("SLS", Me)
+    End Sub
+
+    Public Overrides Function name() As String
+        Return "ACI 318 2019"
+    End Function
+
+    Public Overrides Function Clone() As ReinforcedConcreteRegulation
+        ' The initializer runs after New, so the ULS and SLS sets made there are replaced by
+        ' clones of these. A new property must be copied here and compared in DeepEquals.
+        Return New RCC_ACI_318_05 With {
+            .Regulation = Regulation,
+            .AnalysisParams_ULS = AnalysisParams_ULS.Clone(),
+            .AnalysisParams_SLS = AnalysisParams_SLS.Clone(),
+            .StirrupType = StirrupType,
+            .FrameType = FrameType,
+            .ReinforcementRatioLimitsType = ReinforcementRatioLimitsType,
+            .UserDefined_MaxReinfRatio = UserDefined_MaxReinfRatio,
+            .UserDefined_MinReinfRatio = UserDefined_MinReinfRatio
+        }
+    End Function
+
+    ''' <summary>
+    ''' Equal only when the base comparison holds and both the stirrup and frame types match.
+    ''' </summary>
+    Public Overloads Function DeepEquals(v As RCC_ACI_318_05) As Boolean Implements GeneralTools.IDeepEquals(Of RCC_ACI_318_05).DeepEquals
+        Dim comp = CType(v, RCC_ACI_318_05)
+        Return MyBase.DeepEquals(v) AndAlso
+            comp.StirrupType = StirrupType AndAlso
+            comp.FrameType = FrameType
+    End Function
+
+End Class

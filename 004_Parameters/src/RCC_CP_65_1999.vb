@@ -1,0 +1,40 @@
+<Serializable>
+Public Class RCC_CP_65_1999
+
+    Inherits ReinforcedConcreteRegulation
+    Implements GeneralTools.IDeepEquals(Of RCC_CP_65_1999)
+
+    ''' <summary>
+    ''' Each parameter set receives Me, so the ULS and SLS sets are created bound to this instance.
+    ''' </summary>
+    Sub New()
+        Regulation = ReinforcedConcreteCode.CP_65_1999
+        AnalysisParams_ULS = New ANP_CP_65_1999("ULS", Me)
+        AnalysisParams_SLS = New ANP_CP_65_1999("SLS", Me)
+    End Sub
+
+    Public Overrides Function name() As String
+        Return "CP 65 1999"
+    End Function
+
+    Public Overrides Function Clone() As ReinforcedConcreteRegulation
+        ' The initializer replaces the sets made in New with clones of these. A new property must
+        ' be copied here and compared in DeepEquals.
+        Return New RCC_CP_65_1999 With {
+            .Regulation = Regulation,
+            .AnalysisParams_ULS = AnalysisParams_ULS.Clone(),
+            .AnalysisParams_SLS = AnalysisParams_SLS.Clone(),
+            .ReinforcementRatioLimitsType = ReinforcementRatioLimitsType,
+            .UserDefined_MaxReinfRatio = UserDefined_MaxReinfRatio,
+            .UserDefined_MinReinfRatio = UserDefined_MinReinfRatio
+        }
+    End Function
+
+    ''' <summary>
+    ''' This class adds no fields, so equality is the base comparison alone.
+    ''' </summary>
+    Public Overloads Function DeepEquals(v As RCC_CP_65_1999) As Boolean Implements GeneralTools.IDeepEquals(Of RCC_CP_65_1999).DeepEquals
+        Return MyBase.DeepEquals(v)
+    End Function
+
+End Class

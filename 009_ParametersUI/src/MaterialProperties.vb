@@ -1,0 +1,35 @@
+Public Class LibraryMaterialSet
+
+    Public Property Name As String
+
+    Public Mats As New List(Of Parameters.OtherMaterial)
+
+
+End Class
+
+Public Class ParserClass
+    ' puts a global parameter for the number format
+    Dim ni As System.Globalization.NumberFormatInfo = Nothing
+    ' constructor
+    Public Sub New()
+        Dim ci As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InstalledUICulture
+        ' Clone gives a writable copy; the installed culture's format is read-only.
+        ni = ci.NumberFormat.Clone
+        ni.NumberDecimalSeparator = "."
+        ni.NumberGroupSeparator = ""
+        ni.NumberNegativePattern = 1
+
+    End Sub
+    ' supportive functions
+    Function toDbl(ByVal myNumber As String) As Double
+        Dim Ris As Double = 0
+        ' Nothing, empty or malformed text is swallowed and returns 0, indistinguishable from a
+        ' real zero.
+        Try
+            Ris = Double.Parse(myNumber, ni)
+
+        Catch
+        End Try
+        toDbl = Ris
+    End Function
+End Class

@@ -1,0 +1,147 @@
+using System;
+using System.Collections.Generic;
+
+namespace Geometry
+{    
+    /// <summary>
+    /// Plain mutable 2D point. Reference identity matters: Equals is not overridden, so list
+    /// lookups elsewhere match only the same instance.
+    /// </summary>
+    [Serializable]
+    public class Point
+    {
+        public double x;
+        public double y;
+
+        public Point()
+        {
+
+        }
+
+        public Point(double _x, double _y)
+        {
+            x = _x;
+            y = _y;
+        }
+
+        public Point CloneNumbers()
+        {
+            Point p = new Point(x, y);
+            return p;
+        }
+
+        /// <summary>
+        /// Returns this minus p, so for this = (5,3) and p = (2,1) the result is the vector (3,2).
+        /// </summary>
+        internal Point Vector_DistanceFromPoint(Point p)
+        {
+            return new Point(x - p.x, y - p.y);
+        }
+
+        public override string ToString()
+        {
+            // Coordinates are narrowed to float before formatting, so the text may show fewer
+            // digits than the stored doubles.
+            return "{" + ((float)x).ToString() + "," + ((float)y).ToString() + "}";
+        }
+    }
+
+    /// <summary>
+    /// Treats points as equal when their y values differ by less than ZeroDist. The hash uses the
+    /// exact y, so near-equal points can hash apart.
+    /// </summary>
+    public class PointCordYComparer : IEqualityComparer<Point>
+    {
+        bool IEqualityComparer<Point>.Equals(Point p1, Point p2)
+        {
+            return Math.Abs(p1.y - p2.y) < GeometricParameters.ZeroDist;
+        }
+
+        public static int ComparePointsByYCordinate(Point p1, Point p2)
+        {
+            // Point does not override Equals, so this returns 0 only for the same instance. Two
+            // distinct points with equal y compare as -1.
+            if (p1.Equals(p2))
+            {
+                return 0;
+            }
+            else if (p1.y > p2.y)
+            {
+                return 1;
+            }
+            else
+            {
+                return -1;
+            }
+        }
+
+        int IEqualityComparer<Point>.GetHashCode(Point p)
+        {
+            return p.y.GetHashCode();
+        }
+    }
+
+    /// <summary>
+    /// Same as PointCordYComparer but with exact y equality instead of a tolerance.
+    /// </summary>
+    public class _PointCordYComparer : IEqualityComparer<Point>
+    {
+        bool IEqualityComparer<Point>.Equals(Point p1, Point p2)
+        {
+            return p1.y == p2.y;
+        }
+
+        public static int ComparePointsByYCordinate(Point p1, Point p2)
+        {
+            if (p1.Equals(p2))
+            {
+                return 0;
+            }
+            else if (p1.y > p2.y)
+            {
+                return 1;
+            }
+            else
+            {
+                return -1;
+            }
+        }
+
+        int IEqualityComparer<Point>.GetHashCode(Point p)
+        {
+            return p.y.GetHashCode();
+        }
+    }
+
+    /// <summary>
+    /// X counterpart of PointCordYComparer, with the same tolerance-versus-hash mismatch.
+    /// </summary>
+    public class PointCordXComparer : IEqualityComparer<Point>
+    {
+        bool IEqualityComparer<Point>.Equals(Point p1, Point p2)
+        {
+            return Math.Abs(p1.x - p2.x) < GeometricParameters.ZeroDist;
+        }
+
+        public static int ComparePointsByXCordinate(Point p1, Point p2)
+        {
+            if (p1.Equals(p2))
+            {
+                return 0;
+            }
+            else if (p1.x > p2.x)
+            {
+                return 1;
+            }
+            else
+            {
+                return -1;
+            }
+        }
+
+        int IEqualityComparer<Point>.GetHashCode(Point p)
+        {
+            return p.x.GetHashCode();
+        }
+    }
+}

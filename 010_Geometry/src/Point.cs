@@ -1,0 +1,81 @@
+using System;
+using System.ComponentModel;
+
+namespace Geometry
+{
+    [Serializable]
+    public class Point : INotifyPropertyChanged
+    {
+        private double _x = 0;
+        public double x
+        {
+            get { return _x; }
+            set { _x = value; NotifyPropertyChanged("x"); }
+        }
+        private double _y = 0;
+        public double y
+        {
+            get { return _y; }
+            set { _y = value; NotifyPropertyChanged("y"); }
+        }
+
+        /// <summary>
+        /// Listeners are kept out of serialization, so a deserialized point starts with none.
+        /// </summary>
+        [field: NonSerialized]
+        public event PropertyChangedEventHandler PropertyChanged;
+        private void NotifyPropertyChanged(String info)
+        {
+            if (PropertyChanged != null)
+            {
+                PropertyChanged(this, new PropertyChangedEventArgs(info));
+            }
+        }
+
+        public Point() { }
+        public Point(double _x, double _y)
+        {
+            x = _x;
+            y = _y;            
+        }
+
+        /// <summary>
+        /// Coordinates as seen from axes turned by angleInRad, so the point turns the opposite way:
+        /// (1, 0) at π/2 gives about (0, -1).
+        /// </summary>
+        public Point RotateSystem(double angleInRad) {
+            double sinAng = Math.Sin(angleInRad);
+            double cosAng = Math.Cos(angleInRad);
+            double _x = x * cosAng + y * sinAng;
+            double _y = -x * sinAng + y * cosAng;
+            return new Point {
+                x = _x,
+                y = _y
+            };
+        }
+
+        /// <summary>
+        /// The new origin is subtracted: (5, 3) with origin (2, 1) gives (3, 2).
+        /// </summary>
+        public Point TranslateOrigin(double _x, double _y) {
+            return new Point(x - _x, y - _y);
+        }
+
+
+        public override bool Equals(object obj) {
+            if (obj == null) return false;
+            // Only an exact Point matches, never a derived type, and each coordinate must differ
+            // by less than ZeroDist.
+            if (obj.GetType() == typeof(Point)) {
+                Point p = (Point)obj;
+                return (Math.Abs(p.x - x) < GeometricParameters.ZeroDist) && (Math.Abs(p.y - y) < GeometricParameters.ZeroDist);
+            }
+            return false;
+        }
+
+        public Point Clone() {
+            return new Point(x, y);
+        }
+        
+    }
+}
