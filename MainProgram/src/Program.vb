@@ -1,0 +1,13 @@
+''' <summary>
+''' The program's start: opens the main window.
+''' </summary>
+Module Program
+
+    <STAThread()>
+    Sub Main()
+        Application.EnableVisualStyles()
+        Application.SetCompatibleTextRenderingDefault(False)
+        Application.Run(New MainForm())
+    End Sub
+
+End Module
