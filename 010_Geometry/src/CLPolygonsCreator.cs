@@ -367,8 +367,8 @@ namespace Geometry
 
                 if (ifCircle == true)
                 {
-                    // The smallest and largest arc radii give the inner and outer circle. With a
-                    // single circle both are the same radius.
+                    // The smallest and largest arc radii give the inner and outer circle. A single
+                    // circle is a full disc, so its inner radius is zero.
                     double circleArcRadius1 = double.MaxValue;
                     double circleArcRadius = double.MinValue;
                     Point circleArcCenter = null;
@@ -382,6 +382,7 @@ namespace Geometry
                             circleArcCenter = seg.ArcCenter;
                         }
                     }
+                    if (circleArcRadius1 == circleArcRadius) circleArcRadius1 = 0;
 
                     CurviLinearPolygon cL = new CurviLinearPolygon();
                     cL.MaterialIndex = rotated.MaterialIndexProperty;

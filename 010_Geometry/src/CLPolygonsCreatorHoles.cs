@@ -845,6 +845,8 @@ namespace Geometry
         public Point ArcCenter;
 
         public Segment() { }
+        public Segment(Point _P1, Point _P2) : this(_P1, _P2, SegmentType.Straight, null) { }
+        public Segment(Point _P1, Point _P2, SegmentType _Type) : this(_P1, _P2, _Type, null) { }
         public Segment(Point _P1, Point _P2, SegmentType _Type, Point _ArcCenter)
         {
             P1 = _P1.Clone();

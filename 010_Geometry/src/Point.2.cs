@@ -4,26 +4,11 @@ using System.Collections.Generic;
 namespace Geometry
 {    
     /// <summary>
-    /// Plain mutable 2D point. Reference identity matters: Equals is not overridden, so list
-    /// lookups elsewhere match only the same instance.
+    /// Plain mutable 2D point. Equals (in Point.cs) matches points within ZeroDist, so list
+    /// lookups elsewhere match equal coordinates.
     /// </summary>
-    [Serializable]
-    public class Point
+    public partial class Point
     {
-        public double x;
-        public double y;
-
-        public Point()
-        {
-
-        }
-
-        public Point(double _x, double _y)
-        {
-            x = _x;
-            y = _y;
-        }
-
         public Point CloneNumbers()
         {
             Point p = new Point(x, y);
@@ -59,8 +44,8 @@ namespace Geometry
 
         public static int ComparePointsByYCordinate(Point p1, Point p2)
         {
-            // Point does not override Equals, so this returns 0 only for the same instance. Two
-            // distinct points with equal y compare as -1.
+            // Returns 0 only for points equal within ZeroDist. Two different points with equal y
+            // compare as -1.
             if (p1.Equals(p2))
             {
                 return 0;

@@ -4,7 +4,7 @@ using System.ComponentModel;
 namespace Geometry
 {
     [Serializable]
-    public class Point : INotifyPropertyChanged
+    public partial class Point : INotifyPropertyChanged
     {
         private double _x = 0;
         public double x

@@ -48,8 +48,8 @@ namespace Geometry
         }
 
         /// <summary>
-        /// Distinct endpoints in first-seen order. Distinct means by reference, so equal
-        /// coordinates held in different Point objects both appear.
+        /// Distinct endpoints in first-seen order. Distinct means by Point.Equals, so coordinates
+        /// within ZeroDist of a listed point are not added again.
         /// </summary>
         public List<Point> GetPoints
         {
@@ -415,8 +415,8 @@ namespace Geometry
                 {
                     Point middle = XX.GetPointRelativeToLength(0.5);
 
-                    // Contains compares by reference because Point does not override Equals, so a
-                    // fresh midpoint is always added.
+                    // Contains compares coordinates within ZeroDist, so a midpoint equal to a
+                    // vertex is not added twice.
                     if (!Coordinates.Contains(middle))
                     {
                         Coordinates.Add(middle);

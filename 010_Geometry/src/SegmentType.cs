@@ -4,13 +4,4 @@ namespace Geometry
     {
         Straight, CircleArc
     }
-    /// <summary>
-    /// Polygon kinds used by the drawing service figures.
-    /// </summary>
-    public enum PolygonType
-    {
-        Normal,
-        InvertedArc,
-        DoubleArc
-    }
 }
