@@ -8,7 +8,7 @@ Imports DrawControl
 ''' </summary>
 Public Class InertiaDataResultsForm
     Public Section As Section.Section
-    Public Parameters As New Parameters
+    Public Parameters As New DrawControl.Parameters
 
     ''' <summary>
     ''' Read only in Load, so changing it after the form has loaded has no effect.
@@ -135,7 +135,7 @@ Public Class InertiaDataResultsForm
         End If
     End Sub
 
-    Private Sub LoadParametersToControls(ByVal p As Parameters)
+    Private Sub LoadParametersToControls(ByVal p As DrawControl.Parameters)
         With p
             ToolStripButton13.Checked = .DrawAxes
             ToolStripButton8.Checked = .DrawGrid

@@ -66,21 +66,21 @@ Public Class InteractionResultsForm
             DrawInteractionGraph()
 
             ' With no variation only the first entry is read.
-            If loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.None Then
+            If loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.NoVariation Then
                 indexToDraw_values = 0
             Else
                 indexToDraw_values = ComboBox2.SelectedIndex
             End If
 
-            ComboBox2.Enabled = Not (loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.None)
-            If loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.Axial Then
+            ComboBox2.Enabled = Not (loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.NoVariation)
+            If loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.AxialForce Then
                 Me.Label2.Text = "Axial force [" & Section.Units.Force_string & "]"
-            ElseIf loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.ReinfArea Then
+            ElseIf loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.ReinforcementRatio Then
                 Me.Label2.Text = "Reinforcement ratio"
             End If
-            Me.Panel3.Visible = Not (loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.None)
+            Me.Panel3.Visible = Not (loadCases(ComboBox1.SelectedIndex).Variation = ValueToVary.NoVariation)
 
-            If CurrentResults.Type = InteractionType.MMphi Then
+            If CurrentResults.Type = InteractionType.MyMz Then
                 ComboBox2.DataSource = CurrentResults.valuesMM
                 Me.Label7.BackColor = CurrentResults.valuesMM(Me.indexToDraw_values).color
             Else
@@ -89,14 +89,14 @@ Public Class InteractionResultsForm
             End If
             ComboBox2.DisplayMember = "value"
             Me.Label3.Text = Section.Units.Moment_string
-            If CurrentResults.Type = InteractionType.MMphi Then
+            If CurrentResults.Type = InteractionType.MyMz Then
                 Me.Label4.Text = Section.Units.Moment_string
                 Me.Label5.Text = "M" & Section.UserViewOptions.AxesConvention.getVerAxisName
                 Me.Label8.Text = "M" & Section.UserViewOptions.AxesConvention.getHorAxisName
             Else
                 Me.Label4.Text = Section.Units.Force_string
                 Me.Label5.Text = "N"
-                If (CurrentResults.Type = InteractionType.PMMy) Then
+                If (CurrentResults.Type = InteractionType.NMy) Then
                     Me.Label8.Text = "M" & Section.UserViewOptions.AxesConvention.getHorAxisName
                 Else
                     Me.Label8.Text = "M" & Section.UserViewOptions.AxesConvention.getVerAxisName
@@ -133,7 +133,7 @@ Public Class InteractionResultsForm
     Private Sub SetupColors()
 
         Dim i As Integer = 1
-        If CurrentResults.Type = InteractionType.MMphi Then
+        If CurrentResults.Type = InteractionType.MyMz Then
             For Each res As Results.SingleInteractionCurveMM In CurrentResults.valuesMM
                 If res.colorHasBeenSet = False Then
                     res.color = AddColor(i, 0, CurrentResults.valuesMM.Count)
@@ -174,15 +174,15 @@ Public Class InteractionResultsForm
 
         resOut = CurrentResults()
         Select Case resOut.Type
-            Case InteractionType.MMphi
+            Case InteractionType.MyMz
                 values_x = resOut.valuesMM(indexToDraw_values).InteractionList.My_values
                 values_y = resOut.valuesMM(indexToDraw_values).InteractionList.Mz_values
                 yPhi_values = resOut.valuesMM(indexToDraw_values).InteractionList.phiFactors
-            Case InteractionType.PMMy
+            Case InteractionType.NMy
                 values_x = resOut.valuesPMM(indexToDraw_values).InteractionSurface.My_values
                 values_y = resOut.valuesPMM(indexToDraw_values).InteractionSurface.N_values
                 yPhi_values = resOut.valuesPMM(indexToDraw_values).InteractionSurface.phiFactors
-            Case InteractionType.PMMz
+            Case InteractionType.NMz
                 values_x = resOut.valuesPMM(indexToDraw_values).InteractionSurface.Mz_values
                 values_y = resOut.valuesPMM(indexToDraw_values).InteractionSurface.N_values
                 yPhi_values = resOut.valuesPMM(indexToDraw_values).InteractionSurface.phiFactors
@@ -268,18 +268,16 @@ Public Class InteractionResultsForm
             Dim phiStr As String = ""
             ' φ is appended only for code-based results under these regulations; other codes show
             ' no factor.
-            If codeBased And (Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2008 Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2018Draft Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2018 _
-                Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.Eurocode2 Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.EHE08) Then
+            If codeBased And (Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.EUROCODE_2_2004) Then
                 phiStr = ", " & ChrW(&H3C6) & "=" & ConvertToString(phiOut)
             End If
 
             Dim textForX As String = ""
             Dim textForY As String = ""
             If codeBased Then
-                If CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.PMMy Then
+                If CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.NMy Then
 
-                    If (Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2008 Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2018Draft Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2018 _
-                        Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.Eurocode2 Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.EHE08) Then
+                    If (Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.EUROCODE_2_2004) Then
                         textForX = ChrW(&H3C6) & "Mn," & Section.UserViewOptions.AxesConvention.getHorAxisName & "="
                         textForY = ChrW(&H3C6) & "Pn="
                     Else
@@ -287,9 +285,8 @@ Public Class InteractionResultsForm
                         textForY = "Nrd="
                     End If
 
-                ElseIf CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.PMMz Then
-                    If (Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2008 Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2018Draft Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2018 _
-                        Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.Eurocode2 Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.EHE08) Then
+                ElseIf CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.NMz Then
+                    If (Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.EUROCODE_2_2004) Then
                         textForX = ChrW(&H3C6) & "Mn," & Section.UserViewOptions.AxesConvention.getVerAxisName & "="
                         textForY = ChrW(&H3C6) & "Pn="
                     Else
@@ -297,8 +294,7 @@ Public Class InteractionResultsForm
                         textForY = "Nrd="
                     End If
                 Else
-                    If (Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2008 Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2018Draft Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.NTC2018 _
-                        Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.Eurocode2 Or Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.EHE08) Then
+                    If (Section.ParametersData.RCRegulation.Regulation = ReinforcedConcreteCode.EUROCODE_2_2004) Then
                         textForX = ChrW(&H3C6) & "Mn," & Section.UserViewOptions.AxesConvention.getHorAxisName & "="
                         textForY = ChrW(&H3C6) & "Mn," & Section.UserViewOptions.AxesConvention.getVerAxisName & "="
                     Else
@@ -308,10 +304,10 @@ Public Class InteractionResultsForm
 
                 End If
             Else
-                If CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.PMMy Then
+                If CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.NMy Then
                     textForX = "Mrd," & Section.UserViewOptions.AxesConvention.getHorAxisName & "="
                     textForY = "Nrd="
-                ElseIf CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.PMMz Then
+                ElseIf CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.NMz Then
                     textForX = "Mrd," & Section.UserViewOptions.AxesConvention.getVerAxisName & "="
                     textForY = "Nrd="
                 Else
@@ -321,7 +317,7 @@ Public Class InteractionResultsForm
             End If
 
             ' MMphi has moments on both axes; the PMM types have force on the vertical axis.
-            If CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.MMphi Then
+            If CurrentLoadCase.Type = Parameters.LoadCaseInteraction.InteractionType.MyMz Then
                 CursorValueEvent = textForX & ConvertToString(xPosition) & " " & Section.Units.Moment_string & ", " & textForY & ConvertToString(yValue) & " " & Section.Units.Moment_string & phiStr
 
             Else
@@ -454,7 +450,7 @@ Public Class InteractionResultsForm
 
     Private Sub ComboBox2_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox2.SelectedIndexChanged
         indexToDraw_values = ComboBox2.SelectedIndex
-        If CurrentResults.Type = InteractionType.MMphi Then
+        If CurrentResults.Type = InteractionType.MyMz Then
             Me.Label7.BackColor = CurrentResults.valuesMM(ComboBox2.SelectedIndex).color
         Else
             Me.Label7.BackColor = CurrentResults.valuesPMM(ComboBox2.SelectedIndex).color
@@ -479,7 +475,7 @@ Public Class InteractionResultsForm
                 colorSelChanged = True
             End If
             Me.Label7.BackColor = Me.ColorDialog1.Color
-            If CurrentResults.Type = InteractionType.MMphi Then
+            If CurrentResults.Type = InteractionType.MyMz Then
                 CurrentResults.valuesMM(ComboBox2.SelectedIndex).color = Me.ColorDialog1.Color
                 If colorSelChanged Then
                     CurrentResults.valuesMM(ComboBox2.SelectedIndex).colorHasBeenSet = True
@@ -514,7 +510,7 @@ Public Class InteractionResultsForm
             Try
                 Dim fileName As String = SaveFileDialog1.FileName
                 Dim sw As New System.IO.StreamWriter(fileName)
-                If CurrentResults.Type = InteractionType.MMphi Then
+                If CurrentResults.Type = InteractionType.MyMz Then
                     ' One line per point, My then Mz, each padded to 15 characters.
                     For i As Integer = 1 To CurrentResults.valuesMM(indexToDraw_values).InteractionList.My_values.Count
                         Dim My As Double = CurrentResults.valuesMM(indexToDraw_values).InteractionList.My_values(i - 1)
@@ -523,7 +519,7 @@ Public Class InteractionResultsForm
                     Next
                 Else
                     Dim count As Integer
-                    If CurrentLoadCase.Type = InteractionType.PMMy Then
+                    If CurrentLoadCase.Type = InteractionType.NMy Then
                         count = CurrentResults.valuesPMM(indexToDraw_values).InteractionSurface.My_values.Count
                     Else
                         count = CurrentResults.valuesPMM(indexToDraw_values).InteractionSurface.Mz_values.Count
@@ -533,7 +529,7 @@ Public Class InteractionResultsForm
                     For i As Integer = 1 To count
                         Dim N As Double = CurrentResults.valuesPMM(indexToDraw_values).InteractionSurface.N_values(i - 1)
                         Dim M As Double
-                        If CurrentLoadCase.Type = InteractionType.PMMy Then
+                        If CurrentLoadCase.Type = InteractionType.NMy Then
                             M = CurrentResults.valuesPMM(indexToDraw_values).InteractionSurface.My_values(i - 1)
                         Else
                             M = CurrentResults.valuesPMM(indexToDraw_values).InteractionSurface.Mz_values(i - 1)

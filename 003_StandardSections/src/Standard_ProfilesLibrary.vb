@@ -376,9 +376,9 @@ End Class
                 Case 3 ' milimeters
                     unitConversion = 1000
                 Case 4 ' cm
-                    unitConversion = 1
-                Case 5 ' dm
                     unitConversion = 100
+                Case 5 ' dm
+                    unitConversion = 10
                 Case Else 'unknown
                     Throw New Exception("Unsupported units for Euro.pro file")
             End Select

@@ -21,7 +21,7 @@ Public Class ANP_ACI_318_05
             Else
 
                 Select Case value.StirrupType
-                    Case ENUM_ACI_318_05_STIRRUP_TYPE.Spiral
+                    Case RCC_ACI_318_05.Stirrup_Type.Spirally
                         phi_CompressionControlled = 0.75
                     Case Else
                         phi_CompressionControlled = 0.65

@@ -253,6 +253,7 @@ Public Class TrilinearMaterial
             For Each sg As Material_Segment In Segments
                 .Segments.Add(sg.Clone)
             Next
+            .isSymmetric = isSymmetric
             .canTakeCompression = canTakeCompression
             .canTakeTension = canTakeTension
             .E1_neg = E1_neg
@@ -267,7 +268,6 @@ Public Class TrilinearMaterial
             .ey1_pos = ey1_pos
             .ey2_neg = ey2_neg
             .ey2_pos = ey2_pos
-            .isSymmetric = isSymmetric
             .IsDefault = IsDefault
         End With
         Return c
@@ -477,13 +477,13 @@ Public Class ParabolicMaterial
             For Each sg As Material_Segment In Segments
                 .Segments.Add(sg.Clone)
             Next
+            .isSymmetric = isSymmetric
             .canTakeCompression = canTakeCompression
             .canTakeTension = canTakeTension
             .Einit_neg = Einit_neg
             .Einit_pos = Einit_pos
             .emax = emax
             .emin = emin
-            .isSymmetric = isSymmetric
             .IsDefault = IsDefault
             .StressAt_emin = StressAt_emin
             .StressAt_emax = StressAt_emax

@@ -771,13 +771,13 @@ End Class
             For Each seg In Segments
                 newlinearMaterial.Segments.Add(seg.Clone)
             Next
+            .isSymmetric = isSymmetric
             .canTakeCompression = canTakeCompression
             .canTakeTension = canTakeTension
             .E_neg = E_neg
             .E_pos = E_pos
             .emax = emax
             .emin = emin
-            .isSymmetric = isSymmetric
             .IsDefault = IsDefault
         End With
 

@@ -51,8 +51,8 @@ Public Class ModelData
     ''' </summary>
     ''' <returns></returns>
     Public Function Clone() As ModelData
-        ' RCRegulation and AnalysisParamsForInertiaCalculations have no initializer and must
-        ' be set before Clone, because their Clone call is made on whatever they hold.
+        ' RCRegulation has no initializer and must be set before Clone, because its Clone call
+        ' is made on whatever it holds. AnalysisParamsForInertiaCalculations may be Nothing.
         Dim newObject As New ModelData
 
         With newObject
@@ -67,7 +67,7 @@ Public Class ModelData
                 .AnalysisParams.Add(item.Clone)
             Next
 
-            .AnalysisParamsForInertiaCalculations = Me.AnalysisParamsForInertiaCalculations.Clone
+            .AnalysisParamsForInertiaCalculations = Me.AnalysisParamsForInertiaCalculations?.Clone
 
             .LoadCases = Me.LoadCases.Clone
 
@@ -110,7 +110,7 @@ Public Class ModelData
 
             ' The enum has no member for the inertia analysis parameters, so a change here is
             ' reported as CalculationParams.
-            If Not .AnalysisParamsForInertiaCalculations.DeepEquals(Me.AnalysisParamsForInertiaCalculations) Then
+            If If(.AnalysisParamsForInertiaCalculations Is Nothing, Me.AnalysisParamsForInertiaCalculations IsNot Nothing, Me.AnalysisParamsForInertiaCalculations Is Nothing OrElse Not .AnalysisParamsForInertiaCalculations.DeepEquals(Me.AnalysisParamsForInertiaCalculations)) Then
                 occuredChangeParametersData = occuredChange.CalculationParams
                 Return False
             End If

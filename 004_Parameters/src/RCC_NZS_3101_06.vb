@@ -20,7 +20,7 @@ Public Class RCC_NZS_3101_06
         End Get
         Set(value As Ductility_Class)
             _DuctilityClass = value
-            OnPropertyChanged("DesignSituation")
+            OnPropertyChanged("DuctilityClass")
         End Set
     End Property
 

@@ -9,8 +9,6 @@ Partial Public Class Control
     Inherits System.Windows.Forms.UserControl
 
 #Region "Fields"
-    'vo reference
-    <Browsable(False), EditorBrowsable(EditorBrowsableState.Never), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> Public VO As ViewOptions
 
 #End Region
 
@@ -32,9 +30,9 @@ Partial Public Class Control
                 ArcCenters.Add(CType(chs, IFigure).EdgeSegments(0).ArcCenter)
             ElseIf TypeOf fig Is ArcPolygon Then
                 Dim arc = CType(fig, ArcPolygon)
-                ' An ArcPolygon contributes a centre only when it is of circle type or its two end
-                ' points coincide.
-                If arc.Type = ArcPolygon.ArcPolygonType.Circle Or arc.Point1.Equals(arc.Point2) Then
+                ' An ArcPolygon contributes a centre only when its two end points coincide (a full
+                ' circle).
+                If arc.Point1.Equals(arc.Point2) Then
                     ArcCenters.Add(arc.PointCenter)
                 End If
             ElseIf TypeOf fig Is DoubleArcPolygon Then
@@ -44,7 +42,7 @@ Partial Public Class Control
                 Dim arc = CType(fig, InvertedArcPolygon)
                 ArcCenters.Add(arc.InvertedArcCenter)
             ElseIf TypeOf fig Is PointPolygon Then
-                If CType(fig, PointPolygon).Type = PointPolygon.PointPolygonType.Sandglass Or CType(fig, PointPolygon).Type = PointPolygon.PointPolygonType.Circle Then
+                If CType(fig, PointPolygon).Type = PointPolygon.PointPolygonType.Inscribed Then
                     ArcCenters.Add(CType(fig, PointPolygon).CenterPoint)
                 End If
             End If
@@ -69,9 +67,9 @@ Partial Public Class Control
             HelpCrossPen.DashStyle = Drawing2D.DashStyle.Dot
             For Each fig In Section.GeometricData.Figures
                 Dim SnapPoints As New List(Of Point)
-                ' Only figures with a material index other than -1 and a Concrete2D material get
+                ' Only figures with a material index other than -1 and a Concrete material get
                 ' help lines. AndAlso keeps -1 from being used as a list index.
-                If fig.MaterialIndexProperty <> -1 AndAlso Me.Section.ParametersData.Materials.GetAllMaterials.Item(fig.MaterialIndexProperty).Type = MaterialBaseClass.MaterialType.Concrete2D Then
+                If fig.MaterialIndexProperty <> -1 AndAlso Me.Section.ParametersData.Materials.GetAllMaterials.Item(fig.MaterialIndexProperty).Type = MaterialBaseClass.MaterialType.Concrete Then
                     If TypeOf fig Is PointPolygon Then
                         Dim a As PointPolygon = CType(fig, PointPolygon)
                         Dim EdgetoDraw As Geometry.Segment
@@ -157,7 +155,7 @@ Partial Public Class Control
                             Poly.Add(element.P1.Clone)
                         Next
                         Poly.Add(CType(a, IFigure).EdgeSegments(CType(a, IFigure).EdgeSegments.Count - 1).P2.Clone)
-                        Dim tempP As PointPolygon = New PointPolygon(Poly, PointPolygon.PointPolygonType.RoundedPolygon)
+                        Dim tempP As PointPolygon = New PointPolygon(Poly, PointPolygon.PointPolygonType.Polygon)
                         Dim Move As Double = -point_cover
                         If CType(tempP, IFigure).Polygons(0).GetPoints.Item(0).Equals(CType(tempP, IFigure).Polygons(0).GetPointsCounterClockwise.Item(0)) Then
                             Move = Move * (-1)
@@ -401,8 +399,8 @@ Partial Public Class Control
                 If Geometry.Tools.GeneralSegmentIntersection(SegmToCheck, SegmSeeWhichIntersect, p1, p2, boolresult1, boolresult2) Then
                     If boolresult1 = False And boolresult2 = False Then
                         If p1 IsNot Nothing Then
-                            If (SegmSeeWhichIntersect.Type = SegmentType.Arc AndAlso SegmSeeWhichIntersect.TotalAngle = 360) Or Not (p1.Equals(SegmSeeWhichIntersect.P1) Or p1.Equals(SegmSeeWhichIntersect.P2)) Then
-                                If SegmSeeWhichIntersect.Type = SegmentType.Arc Or Not (SegmToCheck.PointOnSegment(SegmSeeWhichIntersect.P1) And SegmSeeWhichIntersect.P1.Equals(p1) Or
+                            If (SegmSeeWhichIntersect.Type = SegmentType.CircleArc AndAlso SegmSeeWhichIntersect.TotalAngle = 360) Or Not (p1.Equals(SegmSeeWhichIntersect.P1) Or p1.Equals(SegmSeeWhichIntersect.P2)) Then
+                                If SegmSeeWhichIntersect.Type = SegmentType.CircleArc Or Not (SegmToCheck.PointOnSegment(SegmSeeWhichIntersect.P1) And SegmSeeWhichIntersect.P1.Equals(p1) Or
                                         SegmToCheck.PointOnSegment(SegmSeeWhichIntersect.P2) And SegmSeeWhichIntersect.P2.Equals(p1) Or
                                         SegmSeeWhichIntersect.PointOnSegment(SegmToCheck.P1) And SegmToCheck.P1.Equals(p1) Or
                                         SegmSeeWhichIntersect.PointOnSegment(SegmToCheck.P2) And SegmToCheck.P2.Equals(p1)) Then
@@ -413,8 +411,8 @@ Partial Public Class Control
                             End If
                         End If
                         If p2 IsNot Nothing Then
-                            If SegmSeeWhichIntersect.Type = SegmentType.Arc Or Not (p2.Equals(SegmSeeWhichIntersect.P1) Or p2.Equals(SegmSeeWhichIntersect.P2)) Then
-                                If (SegmSeeWhichIntersect.Type = SegmentType.Arc AndAlso SegmSeeWhichIntersect.TotalAngle = 360) Or Not (SegmToCheck.PointOnSegment(SegmSeeWhichIntersect.P1) And SegmSeeWhichIntersect.P1.Equals(p2) Or
+                            If SegmSeeWhichIntersect.Type = SegmentType.CircleArc Or Not (p2.Equals(SegmSeeWhichIntersect.P1) Or p2.Equals(SegmSeeWhichIntersect.P2)) Then
+                                If (SegmSeeWhichIntersect.Type = SegmentType.CircleArc AndAlso SegmSeeWhichIntersect.TotalAngle = 360) Or Not (SegmToCheck.PointOnSegment(SegmSeeWhichIntersect.P1) And SegmSeeWhichIntersect.P1.Equals(p2) Or
                                         SegmToCheck.PointOnSegment(SegmSeeWhichIntersect.P2) And SegmSeeWhichIntersect.P2.Equals(p2) Or
                                         SegmSeeWhichIntersect.PointOnSegment(SegmToCheck.P1) And SegmToCheck.P1.Equals(p2) Or
                                         SegmSeeWhichIntersect.PointOnSegment(SegmToCheck.P2) And SegmToCheck.P2.Equals(p2)) Then

@@ -34,7 +34,7 @@ Partial Public Class Control
                     ' Bindings may already have changed the live figure. Put a clone of the
                     ' snapshot back at the same index so the model holds the original again, while
                     ' e.Cancel keeps the dialog open for correction.
-                    FigureBeingModified = CType(FigureBeingModified_Initial, ReinforcementLine).Clone()
+                    FigureBeingModified = CType(CType(FigureBeingModified_Initial, ReinforcementLine).Clone(), IFigure)
                     ' The material index is copied separately so the restored figure keeps the
                     ' original material.
                     FigureBeingModified.MaterialIndexProperty = FigureBeingModified_Initial.MaterialIndexProperty
@@ -46,7 +46,7 @@ Partial Public Class Control
                 If InputFormReinforcementLineData.s1Distance + InputFormReinforcementLineData.s2Distance >= dist Then
                     MessageBox.Show("Rebar line geometry is invalid!", "Action needed", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     e.Cancel = True
-                    FigureBeingModified = CType(FigureBeingModified_Initial, ReinforcementLine).Clone()
+                    FigureBeingModified = CType(CType(FigureBeingModified_Initial, ReinforcementLine).Clone(), IFigure)
                     FigureBeingModified.MaterialIndexProperty = FigureBeingModified_Initial.MaterialIndexProperty
                     Section.GeometricData.Figures(PolygonIndexProperties) = FigureBeingModified
                     Exit Sub
@@ -58,7 +58,7 @@ Partial Public Class Control
                 If InputFormReinforcementLineData.RebarDistance < rebarDiameter Then
                     MessageBox.Show("Rebar distance cannot be less than rebar diameter!", "Action needed", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     e.Cancel = True
-                    FigureBeingModified = CType(FigureBeingModified_Initial, ReinforcementLine).Clone()
+                    FigureBeingModified = CType(CType(FigureBeingModified_Initial, ReinforcementLine).Clone(), IFigure)
                     FigureBeingModified.MaterialIndexProperty = FigureBeingModified_Initial.MaterialIndexProperty
                     Section.GeometricData.Figures(PolygonIndexProperties) = FigureBeingModified
                     Exit Sub
@@ -69,7 +69,7 @@ Partial Public Class Control
                     If CType(InputFormReinforcementLineData, ReinforcementLineFormData).GrowFactor <= 0.0 Then
                         MessageBox.Show("Grow factor should be positive!", "Action needed", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         e.Cancel = True
-                        FigureBeingModified = CType(FigureBeingModified_Initial, ReinforcementLine).Clone()
+                        FigureBeingModified = CType(CType(FigureBeingModified_Initial, ReinforcementLine).Clone(), IFigure)
                         FigureBeingModified.MaterialIndexProperty = FigureBeingModified_Initial.MaterialIndexProperty
                         Section.GeometricData.Figures(PolygonIndexProperties) = FigureBeingModified
                         Exit Sub
@@ -136,7 +136,7 @@ Partial Public Class Control
             ElseIf InputFormReinforcementLineForm.DialogResult = DialogResult.Cancel Then
                 ' On Cancel in modify mode, put the snapshot back in the same slot, discarding
                 ' edits made through bindings.
-                FigureBeingModified = CType(FigureBeingModified_Initial, ReinforcementLine).Clone()
+                FigureBeingModified = CType(CType(FigureBeingModified_Initial, ReinforcementLine).Clone(), IFigure)
                 FigureBeingModified.MaterialIndexProperty = FigureBeingModified_Initial.MaterialIndexProperty
                 Section.GeometricData.Figures(PolygonIndexProperties) = FigureBeingModified
 
@@ -212,7 +212,7 @@ Partial Public Class Control
                     Else
                         ' A clone is added, so the figure in the model is separate from
                         ' PolygonBeingInserted, which is cleared below.
-                        Section.GeometricData.Figures.Add(CType(PolygonBeingInserted, ReinforcementLine).Clone())
+                        Section.GeometricData.Figures.Add(CType(CType(PolygonBeingInserted, ReinforcementLine).Clone(), IFigure))
                     End If
                     ' Intersections are checked after adding the new figures and before sorting.
                     ' InvalidPolygonInserted is raised only when the insert created an overlap.
@@ -336,8 +336,8 @@ Partial Public Class Control
                                 1.0,
                                 New Font("Arial", 9.0F),
                                 3, DimensionLine.DimensionLineType.Linear,
-                                DimensionLine.TextPlacement.Outside,
-                                DimensionLine.TextRotation.Horizontal,
+                                DimensionLine.TextPlacement.OverDimLine,
+                                DimensionLine.TextRotation.AlwaysHorizontal,
                                 False,
                                 PixelsToWorldVertical(10.0F), 0.0, 0)
                             d.Draw(g, 0.0)
@@ -357,8 +357,8 @@ Partial Public Class Control
                                 1.0,
                                 New Font("Arial", 9.0F),
                                 3, DimensionLine.DimensionLineType.Linear,
-                                DimensionLine.TextPlacement.Outside,
-                                DimensionLine.TextRotation.Horizontal,
+                                DimensionLine.TextPlacement.OverDimLine,
+                                DimensionLine.TextRotation.AlwaysHorizontal,
                                 False,
                                 PixelsToWorldVertical(10.0F), 0.0, 0)
                             d.Draw(g, 0.0)
@@ -375,8 +375,8 @@ Partial Public Class Control
                                     1.0,
                                     New Font("Arial", 9.0F),
                                     3, DimensionLine.DimensionLineType.Linear,
-                                    DimensionLine.TextPlacement.Outside,
-                                    DimensionLine.TextRotation.Horizontal,
+                                    DimensionLine.TextPlacement.OverDimLine,
+                                    DimensionLine.TextRotation.AlwaysHorizontal,
                                     False,
                                     PixelsToWorldVertical(10.0F), 0.0, 0)
                             d.Draw(g, 0.0)
@@ -404,8 +404,8 @@ Partial Public Class Control
                                 1.0,
                                 New Font("Arial", 9.0F),
                                 3, DimensionLine.DimensionLineType.Linear,
-                                DimensionLine.TextPlacement.Outside,
-                                DimensionLine.TextRotation.Horizontal,
+                                DimensionLine.TextPlacement.OverDimLine,
+                                DimensionLine.TextRotation.AlwaysHorizontal,
                                 False,
                                 PixelsToWorldVertical(10.0F), 0.0, 0)
                             d.Draw(g, 0.0)
@@ -422,8 +422,8 @@ Partial Public Class Control
                                 1.0,
                                 New Font("Arial", 9.0F),
                                 3, DimensionLine.DimensionLineType.Linear,
-                                DimensionLine.TextPlacement.Outside,
-                                DimensionLine.TextRotation.Horizontal,
+                                DimensionLine.TextPlacement.OverDimLine,
+                                DimensionLine.TextRotation.AlwaysHorizontal,
                                 False,
                                 PixelsToWorldVertical(10.0F), 0.0, 0)
                             d.Draw(g, 0.0)
@@ -439,8 +439,8 @@ Partial Public Class Control
                                     1.0,
                                     New Font("Arial", 9.0F),
                                     3, DimensionLine.DimensionLineType.Linear,
-                                    DimensionLine.TextPlacement.Outside,
-                                    DimensionLine.TextRotation.Horizontal,
+                                    DimensionLine.TextPlacement.OverDimLine,
+                                    DimensionLine.TextRotation.AlwaysHorizontal,
                                     False,
                                     PixelsToWorldVertical(10.0F), 0.0, 0)
                             d.Draw(g, 0.0)
@@ -503,8 +503,8 @@ Partial Public Class Control
                             1.0,
                             New Font("Arial", 9.0F),
                             3, DimensionLine.DimensionLineType.Linear,
-                            DimensionLine.TextPlacement.Outside,
-                            DimensionLine.TextRotation.Horizontal,
+                            DimensionLine.TextPlacement.OverDimLine,
+                            DimensionLine.TextRotation.AlwaysHorizontal,
                             False,
                             PixelsToWorldVertical(10.0F), 0.0, 0)
                         d.Draw(g, 0.0)

@@ -338,7 +338,7 @@ Partial Public Class Control
                     ' The offset dimension is rotated the other way from PointOther, so the two
                     ' dimension lines do not overlap.
                     cDimLine.Rotate(.PointCenter, -angle / 2)
-                    Dim dimlineRadius As New GeometricEntities.DimensionLine(.PointCenter.x, .PointCenter.y, cFirst.Center.x, cFirst.Center.y, NumberFormatter.Number.ConvertToString(.ParallelSegment.Seg.Radius), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1, New Font("Arial", 9), 3, DimensionLineType.FromStartPointToEndPoint, TextPlacement.Centered, TextRotation.Aligned, False, PixelsToWorldVertical(10), 0, 0)
+                    Dim dimlineRadius As New GeometricEntities.DimensionLine(.PointCenter.x, .PointCenter.y, cFirst.Center.x, cFirst.Center.y, NumberFormatter.Number.ConvertToString(.ParallelSegment.Seg.Radius), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1, New Font("Arial", 9), 3, DimensionLineType.Linear, TextPlacement.OverDimLine, TextRotation.AlignWithDimLine, False, PixelsToWorldVertical(10), 0, 0)
                     dimlineRadius.Draw(g, 0)
                 End If
 
@@ -356,7 +356,7 @@ Partial Public Class Control
                 ' arrow or offset dimension is drawn.
                 If drawDimLines AndAlso .OffsetToRebarCenter <> 0 Then
                     ' draw an arrow to show the parallel line
-                    Dim arrow = New Geometry.Segment(.PointOther, .PointOther, Geometry.SegmentType.Line, .PointCenter)
+                    Dim arrow = New Geometry.Segment(.PointOther, .PointOther, Geometry.SegmentType.Straight, .PointCenter)
                     Dim sSegment = New SingleSegment(arrow)
                     sSegment.Draw(g, penParallelSegment)
 
@@ -370,7 +370,7 @@ Partial Public Class Control
                         dist = .ParallelSegment.Seg.Radius + .OffsetToRebarCenter
                     End If
 
-                    Dim dimlineOffset As New GeometricEntities.DimensionLine(.PointCenter.x, .PointCenter.y, cDimLine.Center.x, cDimLine.Center.y, NumberFormatter.Number.ConvertToString(dist), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1, New Font("Arial", 9), 3, DimensionLineType.FromStartPointToEndPoint, TextPlacement.Centered, TextRotation.Aligned, False, PixelsToWorldVertical(10), 0, 0)
+                    Dim dimlineOffset As New GeometricEntities.DimensionLine(.PointCenter.x, .PointCenter.y, cDimLine.Center.x, cDimLine.Center.y, NumberFormatter.Number.ConvertToString(dist), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1, New Font("Arial", 9), 3, DimensionLineType.Linear, TextPlacement.OverDimLine, TextRotation.AlignWithDimLine, False, PixelsToWorldVertical(10), 0, 0)
                     dimlineOffset.Draw(g, 0)
                 End If
 

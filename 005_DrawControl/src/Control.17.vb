@@ -327,18 +327,18 @@ Partial Public Class Control
         ' clicked coordinates shown in the dialog.
         Dim PointP2 As Point = CalculateP2Arc(Point1, Point2, centerPoint)
         If InputFormArcData.CounterClockWise Then
-            PolygonBeingInserted = New ArcPolygon(centerPoint, Point1, PointP2, ArcPolygon.ArcPolygonType.Arc,
+            PolygonBeingInserted = New ArcPolygon(centerPoint, Point1, PointP2, ArcPolygon.ArcPolygonType.Sector,
                                                   ArcPolygon.ArcDirection.CounterClockWise)
         Else
-            PolygonBeingInserted = New ArcPolygon(centerPoint, Point1, PointP2, ArcPolygon.ArcPolygonType.Arc,
+            PolygonBeingInserted = New ArcPolygon(centerPoint, Point1, PointP2, ArcPolygon.ArcPolygonType.Sector,
                                                   ArcPolygon.ArcDirection.ClockWise)
         End If
         ' The figure is constructed as an Arc and its Type is then overwritten from the dialog
         ' choice.
         If InputFormArcData.ArcTypeIsCircleSegment Then
-            DirectCast(PolygonBeingInserted, ArcPolygon).Type = ArcPolygon.ArcPolygonType.CircleSegment
+            DirectCast(PolygonBeingInserted, ArcPolygon).Type = ArcPolygon.ArcPolygonType.Segment
         Else
-            DirectCast(PolygonBeingInserted, ArcPolygon).Type = ArcPolygon.ArcPolygonType.Arc
+            DirectCast(PolygonBeingInserted, ArcPolygon).Type = ArcPolygon.ArcPolygonType.Sector
         End If
         DirectCast(PolygonBeingInserted, ArcPolygon).Point1Fixed = True
         DirectCast(PolygonBeingInserted, ArcPolygon).Point2Fixed = False

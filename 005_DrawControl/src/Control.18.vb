@@ -12,21 +12,13 @@ Partial Public Class Control
 
 #Region "Private/Public Variables used to store the temporary values of the user-input fields in the properties data of the UserControl"
 
-    Public Property Section As Global.Section.Section
-
-    Private Property centerPointSpecified As Boolean
-    Private Property Point1Specified As Boolean
-    Private Property Point2Specified As Boolean
-    Private Property Point3Specified As Boolean
 #End Region
 
 #Region "Private/Public Properties used to bind the UserControl to the form inputs (textboxes etc) on the designer windows"
 
-    Public Property IntersectionPoints As List(Of Point)
 #End Region
 
 #Region "Properties required for modification of the geometry of arc and DoubleArc"
-    Public Property ModifyingSpecificFigure As Boolean
 
 #End Region
 
@@ -63,9 +55,9 @@ Partial Public Class Control
                 ' The arc type comes from the form data, not from the figure, so it is rewritten
                 ' on every OK.
                 If InputFormArcData.ArcTypeIsCircleSegment Then
-                    CType(FigureBeingModified, ArcPolygon).Type = ArcPolygon.ArcPolygonType.CircleSegment
+                    CType(FigureBeingModified, ArcPolygon).Type = ArcPolygon.ArcPolygonType.Segment
                 Else
-                    CType(FigureBeingModified, ArcPolygon).Type = ArcPolygon.ArcPolygonType.CircleArc
+                    CType(FigureBeingModified, ArcPolygon).Type = ArcPolygon.ArcPolygonType.Sector
                 End If
 
                 CType(FigureBeingModified, ArcPolygon).PointCenter = centerPoint.Clone

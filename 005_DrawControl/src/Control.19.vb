@@ -264,7 +264,7 @@ Partial Public Class Control
         If (InputFormInvertedArcData.CounterClockWise) Then
             PolygonBeingInserted = New InvertedArcPolygon(centerPoint, Point1, InvertedArcPolygon.InvertedArcDirection.CounterClockWise)
         Else
-            PolygonBeingInserted = New InvertedArcPolygon(centerPoint, Point1, InvertedArcPolygon.InvertedArcDirection.NotCounterClockWise)
+            PolygonBeingInserted = New InvertedArcPolygon(centerPoint, Point1, InvertedArcPolygon.InvertedArcDirection.Clockwise)
         End If
 
         'Sets the material
@@ -372,7 +372,7 @@ Partial Public Class Control
                     If InputFormInvertedArcData.CounterClockWise Then
                         CType(FigureBeingModified, InvertedArcPolygon).Direction = InvertedArcPolygon.InvertedArcDirection.CounterClockWise
                     Else
-                        CType(FigureBeingModified, InvertedArcPolygon).Direction = InvertedArcPolygon.InvertedArcDirection.NotCounterClockWise
+                        CType(FigureBeingModified, InvertedArcPolygon).Direction = InvertedArcPolygon.InvertedArcDirection.Clockwise
                     End If
 
                     If InputFormInvertedArcForm.CheckBoxHole.Checked Then
@@ -518,7 +518,7 @@ Partial Public Class Control
 
         ElseIf InputFormSegmentFromPolylineData.Center Then
 
-            PolygonBeingInserted = New SegmentFromPolyline(Pts, SegmentFromPolyline.SegmentFromPolylineDirection.Centre)
+            PolygonBeingInserted = New SegmentFromPolyline(Pts, SegmentFromPolyline.SegmentFromPolylineDirection.Center)
 
         Else
 

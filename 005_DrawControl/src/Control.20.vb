@@ -697,7 +697,7 @@ Partial Public Class Control
 
         ' Radial distance lines are placed by their end point and other types by extendDistance.
         ' The matching previous value is saved before the line is moved to CurrentPoint.
-        If DimensionLineBeingModified.Type = GeometricEntities.DimensionLine.DimensionLineType.RadialDistance Then
+        If DimensionLineBeingModified.Type = GeometricEntities.DimensionLine.DimensionLineType.Radial Then
             'RadialDistance
             previousP2ForRadialDistanceX = DimensionLineBeingModified.Pend_dimLine.x
             previousP2ForRadialDistanceY = DimensionLineBeingModified.Pend_dimLine.y
@@ -707,7 +707,7 @@ Partial Public Class Control
 
         ' The placement is first applied to the current cursor position, so the line shows at the
         ' cursor at once.
-        If DimensionLineBeingModified.Type = GeometricEntities.DimensionLine.DimensionLineType.RadialDistance Then
+        If DimensionLineBeingModified.Type = GeometricEntities.DimensionLine.DimensionLineType.Radial Then
             Dim newP2 As Geometry.Point = DimensionLineBeingModified.GetNewEndingPointForSpecifiedOtherPoint(New Geometry.Point(CurrentPoint.X, CurrentPoint.Y))
             DimensionLineBeingModified.Pend_dimLine = New Geometry.Point(newP2.x, newP2.y)
         Else

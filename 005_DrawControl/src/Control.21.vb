@@ -33,7 +33,7 @@ Partial Public Class Control
             ' Only PolygonByPoint, Rectangle and InscribedPolygon open a form. For any other Type,
             ' no dialog is shown, but ModifyingSpecificFigure is already True and the clone is
             ' already stored.
-            If DrawPrisma.Type = PointPolygon.PointPolygonType.PolygonByPoint Then
+            If DrawPrisma.Type = PointPolygon.PointPolygonType.Polygon Then
                 PolygonBeingInserted = CType(DrawPrisma, PointPolygon)
                 InputFormPointPolygonForm = New PointPolygonForm
                 InputFormPointPolygonForm.Modifying = True
@@ -130,7 +130,7 @@ Partial Public Class Control
                     InputFormRectangle2Form.Show(Me)
                 End If
 
-            ElseIf DrawPrisma.Type = PointPolygon.PointPolygonType.InscribedPolygon Then
+            ElseIf DrawPrisma.Type = PointPolygon.PointPolygonType.Inscribed Then
                 InputFormInscribedPolygonForm = New InscribedPolygonForm
                 InputFormInscribedPolygonForm.Modifying = True
                 centerPoint = DrawPrisma.CenterPoint
@@ -260,7 +260,7 @@ Partial Public Class Control
             Point1 = DrawPrisma.Point1
             Point2 = DrawPrisma.Point2
             ' Every arc type other than CircleSegment is shown with the flag off.
-            If DrawPrisma.Type = ArcPolygon.ArcPolygonType.CircleSegment Then
+            If DrawPrisma.Type = ArcPolygon.ArcPolygonType.Segment Then
                 InputFormArcData.ArcTypeIsCircleSegment = True
             Else
                 InputFormArcData.ArcTypeIsCircleSegment = False

@@ -11,12 +11,6 @@ Partial Public Class Control
 #Region "Variables"
 
 #Region "Public Graphics Definitions"
-    ''' <summary>
-    ''' Kept out of the designer, IntelliSense and designer-generated code, so it is only set at run
-    ''' time.
-    ''' </summary>
-    <Browsable(False), EditorBrowsable(EditorBrowsableState.Never), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-    Public VO As ViewOptions
 
     'Labels & Dimension lines
 

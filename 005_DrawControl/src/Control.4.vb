@@ -596,10 +596,10 @@ Partial Public Class Control
                     If Pol.FigureInsideFigure(BoxedPolygon) Then Pol.Selected = True
                 Next
 
-                Dim SLeft As New Geometry.Segment(New Point(Xmin, Ymin), New Point(Xmax, Ymin), Geometry.SegmentType.Line, Nothing)
-                Dim [STop] As New Geometry.Segment(New Point(Xmax, Ymin), New Point(Xmax, Ymax), Geometry.SegmentType.Line, Nothing)
-                Dim SRight As New Geometry.Segment(New Point(Xmax, Ymax), New Point(Xmin, Ymax), Geometry.SegmentType.Line, Nothing)
-                Dim SBot As New Geometry.Segment(New Point(Xmin, Ymax), New Point(Xmin, Ymin), Geometry.SegmentType.Line, Nothing)
+                Dim SLeft As New Geometry.Segment(New Point(Xmin, Ymin), New Point(Xmax, Ymin), Geometry.SegmentType.Straight, Nothing)
+                Dim [STop] As New Geometry.Segment(New Point(Xmax, Ymin), New Point(Xmax, Ymax), Geometry.SegmentType.Straight, Nothing)
+                Dim SRight As New Geometry.Segment(New Point(Xmax, Ymax), New Point(Xmin, Ymax), Geometry.SegmentType.Straight, Nothing)
+                Dim SBot As New Geometry.Segment(New Point(Xmin, Ymax), New Point(Xmin, Ymin), Geometry.SegmentType.Straight, Nothing)
 
                 For Each Pol As IFigure In Section.GeometricData.Figures
 
@@ -746,7 +746,7 @@ Partial Public Class Control
                     ThirdPoint_dimLine = g
                     ThirdPointSpecified_dimLine = True
 
-                    Dim DimLine As New GeometricEntities.DimensionLine(FirstPoint_dimLine.x, FirstPoint_dimLine.y, SecondPoint_dimLine.x, SecondPoint_dimLine.y, Geometry.Tools.DistanceBetweenPoints(New Point(FirstPoint_dimLine.x, FirstPoint_dimLine.y), New Point(SecondPoint_dimLine.x, SecondPoint_dimLine.y)), DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, 1.0, DimensionLineTextFont, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.Centered, DimensionLine.TextRotation.Horizontal, True, 0.0, 1.0, 0)
+                    Dim DimLine As New GeometricEntities.DimensionLine(FirstPoint_dimLine.x, FirstPoint_dimLine.y, SecondPoint_dimLine.x, SecondPoint_dimLine.y, Geometry.Tools.DistanceBetweenPoints(New Point(FirstPoint_dimLine.x, FirstPoint_dimLine.y), New Point(SecondPoint_dimLine.x, SecondPoint_dimLine.y)), DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, 1.0, DimensionLineTextFont, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlwaysHorizontal, True, 0.0, 1.0, 0)
                     DimLine.extendDistance = DimLine.GetExtendDistanceForThirdPoint(New Point(ThirdPoint_dimLine.x, ThirdPoint_dimLine.y))
 
                     Me.Section.GeometricData.DimensionLines.Add(DimLine)
@@ -786,7 +786,7 @@ Partial Public Class Control
                     ThirdPoint_dimLine = g
                     ThirdPointSpecified_dimLine = True
 
-                    Dim DimLine As New GeometricEntities.DimensionLine(FirstPoint_dimLine.x, FirstPoint_dimLine.y, SecondPoint_dimLine.x, SecondPoint_dimLine.y, Geometry.Tools.DistanceBetweenPoints(New Point(FirstPoint_dimLine.x, FirstPoint_dimLine.y), New Point(SecondPoint_dimLine.x, SecondPoint_dimLine.y)), DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, 1.0, DimensionLineTextFont, 4, DimensionLine.DimensionLineType.Radial, DimensionLine.TextPlacement.Centered, DimensionLine.TextRotation.Horizontal, True, 0.0, 1.0, 0)
+                    Dim DimLine As New GeometricEntities.DimensionLine(FirstPoint_dimLine.x, FirstPoint_dimLine.y, SecondPoint_dimLine.x, SecondPoint_dimLine.y, Geometry.Tools.DistanceBetweenPoints(New Point(FirstPoint_dimLine.x, FirstPoint_dimLine.y), New Point(SecondPoint_dimLine.x, SecondPoint_dimLine.y)), DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, 1.0, DimensionLineTextFont, 4, DimensionLine.DimensionLineType.Radial, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlwaysHorizontal, True, 0.0, 1.0, 0)
 
                     ' The end of a radial dimension line is derived from the third click, and the
                     ' start is taken from the line's own start coordinates.

@@ -10,10 +10,6 @@ Imports GeneralTools.AutoCAD
 Partial Public Class Control
     Inherits System.Windows.Forms.UserControl
 
-    <EditorBrowsable(EditorBrowsableState.Never)>
-    <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-    <Browsable(False)>
-    Public VO As ViewOptions
 
     Private Sub UserControl1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
 
@@ -71,7 +67,7 @@ Partial Public Class Control
         ' stored figures stay untouched and successive mirrors never stack.
         If (Flags.MirrorSelectedPols And MirrorAxisP1Specified) Then
             Dim p2 As New Point(CurrentPoint.X, CurrentPoint.Y)
-            Dim MirrorAxis As New GeometricEntities.SingleSegment(New Geometry.Segment(MirrorAxisP1, p2, Geometry.SegmentType.Line, Nothing))
+            Dim MirrorAxis As New GeometricEntities.SingleSegment(New Geometry.Segment(MirrorAxisP1, p2, Geometry.SegmentType.Straight, Nothing))
             ' A zero-length axis defines no mirror line, so the previous preview is kept, though
             ' the control still refreshes.
             If Not MirrorAxisP1.Equals(p2) Then
@@ -130,7 +126,7 @@ Partial Public Class Control
             ' These corners are built in the neutral-axis frame and rotated by -theta back into
             ' section axes. They rely on the NA and strain-diagram fields from the last drawing
             ' pass.
-            If Parameters.DrawStrainDiagram Then
+            If Parameters.DrawStrainDiagram AndAlso Parameters.DeformedResultsToDraw IsNot Nothing Then
                 Dim theta As Double = Parameters.DeformedResultsToDraw.NeutralAxisInfo.theta
                 Dim end_first As New Point((max_xNA + VO.c1 + VO.c2 + VO.gap), min_yNA)
                 end_first = end_first.RotateSystem(-theta)
@@ -187,7 +183,7 @@ Partial Public Class Control
                 ymin = Math.Min(ymin, p2.y)
             End If
 
-            If Parameters.DrawNeutralAxis And Not NA_OutsideOfSection Then
+            If Parameters.DrawNeutralAxis And Not NA_OutsideOfSection AndAlso Parameters.DeformedResultsToDraw IsNot Nothing Then
 
                 Dim theta As Double = Parameters.DeformedResultsToDraw.NeutralAxisInfo.theta
 

@@ -310,7 +310,7 @@ Partial Public Class Control
                         ' is |theta| of 0.005 or more. It has a radius of 25 px and starts at
                         ' -theta, sweeping theta in screen direction. It spans from the principal
                         ' axis back to the horizontal.
-                        g.DrawArc(New Pen(PrincipalSystemAngleColor, 1.0E-20F), -25, -25, 50, 50, -theta, theta)
+                        g.DrawArc(New Pen(PrincipalSystemAngleColor, 1.0E-20F), -25, -25, 50, 50, CSng(-theta), CSng(theta))
 
                         Dim pt_Theta As PointF
                         ' The angle label is anchored 30 px out along the bisector, with y negated
@@ -452,7 +452,7 @@ Partial Public Class Control
                     ' The rotation angle is the sweep of an arc around the centre. The arc runs
                     ' from the first rotation point to the point CalculateP2Arc derives from the
                     ' pointer.
-                    Dim secLocal As New Geometry.Segment(RotationPoint1, CalculateP2Arc(RotationPoint1, currentPoint_local, RotationCenter), Geometry.SegmentType.Arc, RotationCenter)
+                    Dim secLocal As New Geometry.Segment(RotationPoint1, CalculateP2Arc(RotationPoint1, currentPoint_local, RotationCenter), Geometry.SegmentType.CircleArc, RotationCenter)
                     Dim theta As Double = secLocal.TotalAngle
 
                     ' Reset rotated polygons. Fill rotatedPolygons with the selected polygons.
@@ -603,7 +603,7 @@ Partial Public Class Control
                     New GeometricEntities.DimensionLine(FirstPoint_dimLine.x, FirstPoint_dimLine.y, CurrentPoint.X, CurrentPoint.Y, _
                     DistanceBetweenPoints(New Geometry.Point(FirstPoint_dimLine.x, FirstPoint_dimLine.y), New Geometry.Point(CurrentPoint.X, CurrentPoint.Y)), _
                     DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, 1, DimensionLineTextFont, 4, _
-                    GeometricEntities.DimensionLine.DimensionLineType.Linear, GeometricEntities.DimensionLine.TextPlacement.Above, GeometricEntities.DimensionLine.TextRotation.AlignedWithSegment, True, 0, 1, 0)
+                    GeometricEntities.DimensionLine.DimensionLineType.Linear, GeometricEntities.DimensionLine.TextPlacement.OverDimLine, GeometricEntities.DimensionLine.TextRotation.AlignWithDimLine, True, 0, 1, 0)
 
                     tempDimLine.Draw(g, 0)
 
@@ -617,8 +617,8 @@ Partial Public Class Control
                          DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, _
                          1, DimensionLineTextFont, 4, _
                          GeometricEntities.DimensionLine.DimensionLineType.Linear, _
-                           GeometricEntities.DimensionLine.TextPlacement.Above, _
-                         GeometricEntities.DimensionLine.TextRotation.AlignedWithSegment, True, 0, 1, 0)
+                           GeometricEntities.DimensionLine.TextPlacement.OverDimLine, _
+                         GeometricEntities.DimensionLine.TextRotation.AlignWithDimLine, True, 0, 1, 0)
 
                     ' The pointer decides how far the dimension line is pushed away from the
                     ' measured segment.
@@ -637,7 +637,7 @@ Partial Public Class Control
                     New GeometricEntities.DimensionLine(FirstPoint_dimLine.x, FirstPoint_dimLine.y, CurrentPoint.X, CurrentPoint.Y, _
                     (DistanceBetweenPoints(New Geometry.Point(FirstPoint_dimLine.x, FirstPoint_dimLine.y), New Geometry.Point(CurrentPoint.X, CurrentPoint.Y))), _
                     DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, 1, DimensionLineTextFont, 4, _
-                    GeometricEntities.DimensionLine.DimensionLineType.Radial, GeometricEntities.DimensionLine.TextPlacement.Above, GeometricEntities.DimensionLine.TextRotation.AlignedWithSegment, True, 0, 1, 0)
+                    GeometricEntities.DimensionLine.DimensionLineType.Radial, GeometricEntities.DimensionLine.TextPlacement.OverDimLine, GeometricEntities.DimensionLine.TextRotation.AlignWithDimLine, True, 0, 1, 0)
 
 
                     tempDimLine.Draw(g, 0)
@@ -651,15 +651,15 @@ Partial Public Class Control
                          DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, _
                          1, DimensionLineTextFont, 4, _
                          GeometricEntities.DimensionLine.DimensionLineType.Radial, _
-                            GeometricEntities.DimensionLine.TextPlacement.Above, _
-                            GeometricEntities.DimensionLine.TextRotation.AlignedWithSegment, True, 0, 1, 0)
+                            GeometricEntities.DimensionLine.TextPlacement.OverDimLine, _
+                            GeometricEntities.DimensionLine.TextRotation.AlignWithDimLine, True, 0, 1, 0)
 
                     With dl
                         .GetNewEndingPointForSpecifiedOtherPoint(New Geometry.Point(CurrentPoint.X, CurrentPoint.Y))
                         .Pend_dimLine = .GetNewEndingPointForSpecifiedOtherPoint(New Geometry.Point(CurrentPoint.X, CurrentPoint.Y))
                         ' This arc runs from the stored end point to the recomputed end point,
                         ' around the start point as centre.
-                        Dim TempSeg As New Geometry.Segment(New Geometry.Point(.xEnd, .yEnd), .Pend_dimLine, Geometry.SegmentType.Arc, _
+                        Dim TempSeg As New Geometry.Segment(New Geometry.Point(.xEnd, .yEnd), .Pend_dimLine, Geometry.SegmentType.CircleArc, _
                                                New Geometry.Point(.xStart, .yStart))
 
                         Dim PenLine3 As New Pen(.LineColor)
@@ -677,7 +677,7 @@ Partial Public Class Control
                                 tempFigure.Draw(g, PenLine3)
                             Else
                                 Dim TempSeg2 As New Geometry.Segment(TempSeg.P2, TempSeg.P1, _
-                                                                   Geometry.SegmentType.Arc, TempSeg.ArcCenter)
+                                                                   Geometry.SegmentType.CircleArc, TempSeg.ArcCenter)
 
                                 Dim tempFigure As New GeometricEntities.SingleSegment(TempSeg2)
                                 tempFigure.Draw(g, PenLine3)
@@ -926,7 +926,7 @@ Partial Public Class Control
                     If Point1Specified = False And Point2Specified = False Then
                         ' With only the centre set, the preview is the radius line from the centre
                         ' to the pointer.
-                        Dim sg As New Geometry.Segment(centerPoint, CurrentPointRe, Geometry.SegmentType.Line, Nothing)
+                        Dim sg As New Geometry.Segment(centerPoint, CurrentPointRe, Geometry.SegmentType.Straight, Nothing)
                         Dim figure As New GeometricEntities.SingleSegment(sg)
                         figure.Draw(g, PenPolygonEdge)
 
@@ -948,17 +948,17 @@ Partial Public Class Control
                             Dim P2Arc As Geometry.Point = CalculateP2Arc(Point1, CurrentPointRe, centerPoint)
                             Dim Arca As GeometricEntities.ArcPolygon
                             If InputFormArcData.CounterClockWise Then
-                                Arca = New GeometricEntities.ArcPolygon(centerPoint, Point1, P2Arc, GeometricEntities.ArcPolygon.ArcPolygonType.Arc, GeometricEntities.ArcPolygon.ArcDirection.counterclockwise)
+                                Arca = New GeometricEntities.ArcPolygon(centerPoint, Point1, P2Arc, GeometricEntities.ArcPolygon.ArcPolygonType.Sector, GeometricEntities.ArcPolygon.ArcDirection.counterclockwise)
                             Else
-                                Arca = New GeometricEntities.ArcPolygon(centerPoint, Point1, P2Arc, GeometricEntities.ArcPolygon.ArcPolygonType.Arc, GeometricEntities.ArcPolygon.ArcDirection.clockwise)
+                                Arca = New GeometricEntities.ArcPolygon(centerPoint, Point1, P2Arc, GeometricEntities.ArcPolygon.ArcPolygonType.Sector, GeometricEntities.ArcPolygon.ArcDirection.clockwise)
                             End If
 
                             ' The arc is built as a plain Arc, and then the type chosen in the
                             ' form overrides it.
                             If InputFormArcData.ArcTypeIsCircleSegment Then
-                                Arca.Type = GeometricEntities.ArcPolygon.ArcPolygonType.CircleSegment
+                                Arca.Type = GeometricEntities.ArcPolygon.ArcPolygonType.Segment
                             Else
-                                Arca.Type = GeometricEntities.ArcPolygon.ArcPolygonType.Arc
+                                Arca.Type = GeometricEntities.ArcPolygon.ArcPolygonType.Sector
                             End If
 
                             Arca.Draw(g, PenPolygonEdge, New SolidBrush(Color.Transparent))
@@ -1011,7 +1011,7 @@ Partial Public Class Control
 
                     'If arc polygon has P1Arc and P2Arc specified, draw arc segment
                     If Point1Specified = False And Point2Specified = False Then
-                        Dim sg As New Geometry.Segment(centerPoint, CurrentPointRe, Geometry.SegmentType.Line, Nothing)
+                        Dim sg As New Geometry.Segment(centerPoint, CurrentPointRe, Geometry.SegmentType.Straight, Nothing)
                         Dim figure As New GeometricEntities.SingleSegment(sg)
                         figure.Draw(g, PenPolygonEdge)
 
@@ -1029,9 +1029,9 @@ Partial Public Class Control
                             Dim P2Arc As Geometry.Point = CalculateP2Arc(Point1, CurrentPointRe, centerPoint)
                             Dim Arca As GeometricEntities.ArcPolygon
                             If InputFormDoubleArcData.CounterClockWise Then
-                                Arca = New GeometricEntities.ArcPolygon(centerPoint, Point1, P2Arc, GeometricEntities.ArcPolygon.ArcPolygonType.Arc, GeometricEntities.ArcPolygon.ArcDirection.counterclockwise)
+                                Arca = New GeometricEntities.ArcPolygon(centerPoint, Point1, P2Arc, GeometricEntities.ArcPolygon.ArcPolygonType.Sector, GeometricEntities.ArcPolygon.ArcDirection.counterclockwise)
                             Else
-                                Arca = New GeometricEntities.ArcPolygon(centerPoint, Point1, P2Arc, GeometricEntities.ArcPolygon.ArcPolygonType.Arc, GeometricEntities.ArcPolygon.ArcDirection.clockwise)
+                                Arca = New GeometricEntities.ArcPolygon(centerPoint, Point1, P2Arc, GeometricEntities.ArcPolygon.ArcPolygonType.Sector, GeometricEntities.ArcPolygon.ArcDirection.clockwise)
                             End If
                             Arca.Draw(g, PenPolygonEdge, New SolidBrush(Color.Transparent))
 
@@ -1240,7 +1240,7 @@ Partial Public Class Control
                         Dim pointPol As GeometricEntities.PointPolygon = CType(pol, GeometricEntities.PointPolygon)
                         ' A PointPolygon can be an inscribed polygon, a rectangle or a general
                         ' polygon, told apart by its Type.
-                        If pointPol.Type = GeometricEntities.PointPolygon.PointPolygonType.InscribedPolygon Then
+                        If pointPol.Type = GeometricEntities.PointPolygon.PointPolygonType.Inscribed Then
                             typeName = "inscribed polygon"
                         ElseIf pointPol.Type = GeometricEntities.PointPolygon.PointPolygonType.Rectangle Then
                             If pointPol.RectangleSpecifiedUsing2Point Then

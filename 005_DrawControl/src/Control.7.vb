@@ -14,13 +14,6 @@ Partial Public Class Control
   Inherits System.Windows.Forms.UserControl
 
 
-  ''' <summary>
-  ''' This is hidden from the designer and is not serialized into designer code.
-  ''' </summary>
-  <Browsable(False)>
-  <EditorBrowsable(EditorBrowsableState.Never)>
-  <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-  Public VO As ViewOptions
 
 
   '@#Disable near declaration
@@ -459,7 +452,7 @@ Partial Public Class Control
                         ByVal Point1 As Geometry.Point,
                         ByVal Point2 As Geometry.Point)
 
-    Dim tempSegment As New Geometry.Segment(Point1, Point2, SegmentType.line, Nothing)
+    Dim tempSegment As New Geometry.Segment(Point1, Point2, SegmentType.Straight, Nothing)
     Dim slope As Double
     Dim y_origin As Double
     Dim P1 As New PointF
@@ -589,12 +582,13 @@ Partial Public Class Control
   End Function
 
   ''' <summary>
-  ''' This returns False only when no polygon is given and none lies under (x, y). The ByRef
-  ''' strain and stress are then left as they were. Otherwise both are set, and they stay zero
-  ''' when there are no materials.
+  ''' This returns False when no deformed results are shown, or when no polygon is given and none
+  ''' lies under (x, y). The ByRef strain and stress are then left as they were. Otherwise both are
+  ''' set, and they stay zero when there are no materials.
   ''' </summary>
   Private Function CalculateStressStrainAtPoint(x As Double, y As Double, ByRef strain As Double, ByRef stress As Double, Optional specifiedPolygon As Geometry.Polygon = Nothing) As Boolean
 
+    If Parameters.DeformedResultsToDraw Is Nothing Then Return False
     'get material corresponding to polygon
     Dim materialIndex As Integer
     If specifiedPolygon Is Nothing Then

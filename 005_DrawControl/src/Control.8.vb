@@ -8,13 +8,6 @@ Partial Public Class Control
 
 #Region "Fields - Drawing"
 
-    ''' <summary>
-    ''' Provides a way to set the contents of the display on the control.
-    ''' </summary>
-    <System.ComponentModel.Browsable(False)>
-    <System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never)>
-    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
-    Public VO As ViewOptions
 
 #End Region
 
@@ -163,10 +156,10 @@ Partial Public Class Control
                 Dim p As New Geometry.Point(Segment.P2.x, Segment.P2.y)
 
                 Dim Center As Geometry.Point = Nothing
-                If Segment.Type = Geometry.SegmentType.CircularArc Then Center = New Geometry.Point(Segment.ArcCenter.x, Segment.ArcCenter.y)
+                If Segment.Type = Geometry.SegmentType.CircleArc Then Center = New Geometry.Point(Segment.ArcCenter.x, Segment.ArcCenter.y)
 
                 'Add arc center
-                If Segment.Type = Geometry.SegmentType.CircularArc Then
+                If Segment.Type = Geometry.SegmentType.CircleArc Then
                     ' The IndexOf check keeps arc centres and end points from being listed twice
                     ' when figures share them.
                     If AdditionalSnapPoints.IndexOf(Center) < 0 Then AdditionalSnapPoints.Add(Center)
@@ -175,10 +168,10 @@ Partial Public Class Control
 
                 'Add center for point polygons
                 If TypeOf Fig Is GeometricEntities.PointPolygon Then
-                    ' Centres of square and small hexagon point polygons are added without the
+                    ' Centres of inscribed point polygons are added without the
                     ' IndexOf check, once per edge segment of the figure.
                     Dim pop As GeometricEntities.PointPolygon = Fig
-                    If pop.Type = PointPolygon.PointPolygonType.Square Or pop.Type = PointPolygon.PointPolygonType.HexagonSmall Then AdditionalSnapPoints.Add(pop.CenterPoint)
+                    If pop.Type = PointPolygon.PointPolygonType.Inscribed Then AdditionalSnapPoints.Add(pop.CenterPoint)
                 End If
 
                 'Add center for reinforcement circles
@@ -210,6 +203,7 @@ Partial Public Class Control
     End Sub
 
     Public Sub FillColorsForDividedPols()
+        If Parameters.DeformedResultsToDraw Is Nothing Then Exit Sub
 
         ' colors has one entry per divided polygon. DrawModel rebuilds it only when it is Nothing
         ' or its length differs, so new results with the same polygon count need this called
@@ -241,7 +235,7 @@ Partial Public Class Control
                 COGx += Segment.P1.x
                 COGy += Segment.P1.y
                 Npoints += 1
-                If Segment.Type = Geometry.SegmentType.CircularArc Then
+                If Segment.Type = Geometry.SegmentType.CircleArc Then
                     COGx += Segment.GetPointRelativeToLength(0.5).x
                     COGy += Segment.GetPointRelativeToLength(0.5).y
                     Npoints += 1
@@ -296,7 +290,7 @@ Partial Public Class Control
 
 
             ' Draw stress strain contour
-            If Me.Parameters.ShowStressStrainContour Then
+            If Me.Parameters.ShowStressStrainContour AndAlso Me.Parameters.DeformedResultsToDraw IsNot Nothing Then
 
                 If Me.cmap Is Nothing Then CreateColorMap()
 
@@ -322,7 +316,7 @@ Partial Public Class Control
                         For Each Segment In Polygon.Segments
 
 
-                            If Segment.Type = Geometry.SegmentType.CircularArc Then
+                            If Segment.Type = Geometry.SegmentType.CircleArc Then
 
 
                                 '' 20131202 Replace Drawline for Arcs with DrawArc
@@ -336,7 +330,7 @@ Partial Public Class Control
 
                             Else
 
-                                g2.AddLine(Segment.P1.x, Segment.P1.y, Segment.P2.x, Segment.P2.y)
+                                g2.AddLine(CSng(Segment.P1.x), CSng(Segment.P1.y), CSng(Segment.P2.x), CSng(Segment.P2.y))
 
                             End If
 
@@ -538,7 +532,7 @@ Partial Public Class Control
                 ' follows the cursor only through repaints.
                 If Not DimensionLineBeingModified Is Nothing Then
 
-                    If DimensionLineBeingModified.Type = DimensionLine.DimensionLineType._2Points Then
+                    If DimensionLineBeingModified.Type = DimensionLine.DimensionLineType.Radial Then
                         Dim PEnd As Geometry.Point = DimensionLineBeingModified.GetNewEndingPointForSpecifiedOtherPoint(New Geometry.Point(Me.CurrentPoint.X, Me.CurrentPoint.Y))
                         DimensionLineBeingModified.Pend_dimLine = New Geometry.Point(PEnd.x, PEnd.y)
                     Else

@@ -20,12 +20,6 @@ Partial Public Class Control
 
     Inherits System.Windows.Forms.UserControl
 
-    ''' <summary>
-    ''' Graphic properties used by this object
-    ''' </summary>
-    ''' <remarks></remarks>
-    <System.ComponentModel.Browsable(False), System.ComponentModel.EditorBrowsable(System.ComponentModel.EditorBrowsableState.Never), System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)>
-    Public VO As ViewOptions
   
 
 
@@ -257,7 +251,7 @@ Partial Public Class Control
                 ' bottom limit up to it, the other from it to the top limit.
                 Dim DimensionStringyna As String = NumberFormatter.Number.ConvertToString(yna - min_yNA) & " " & Me.Section.Units.Length_string
                 Dim dim_lineyna1 As DimensionLine
-                dim_lineyna1 = New DimensionLine(x1, y1, x2, y2, DimensionStringyna, ResultsDims1LineColor, ResultsDims1TextColor, ResultsDims1LineColor, ResultsDims1TextColor, 1, newFontDimensionsLinesyna, 4, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz, False, Me.PixelsToWorldHorizontal(10), 0, 0)
+                dim_lineyna1 = New DimensionLine(x1, y1, x2, y2, DimensionStringyna, ResultsDims1LineColor, ResultsDims1TextColor, ResultsDims1LineColor, ResultsDims1TextColor, 1, newFontDimensionsLinesyna, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, False, Me.PixelsToWorldHorizontal(10), 0, 0)
                 dim_lineyna1.Draw(g, R.NeutralAxisInfo.theta / PI * 180.0#)
 
                 x1 = min_xNA - VO.c1 / 2
@@ -266,7 +260,7 @@ Partial Public Class Control
                 y2 = max_yNA
                 Dim dim_lineyna2 As DimensionLine
                 DimensionStringyna = NumberFormatter.Number.ConvertToString(max_yNA - yna) & " " & Me.Section.Units.Length_string
-                dim_lineyna2 = New DimensionLine(x1, y1, x2, y2, DimensionStringyna, ResultsDims1LineColor, ResultsDims1TextColor, ResultsDims1LineColor, ResultsDims1TextColor, 1, newFontDimensionsLinesyna, 4, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz, False, Me.PixelsToWorldHorizontal(10), 0, 0)
+                dim_lineyna2 = New DimensionLine(x1, y1, x2, y2, DimensionStringyna, ResultsDims1LineColor, ResultsDims1TextColor, ResultsDims1LineColor, ResultsDims1TextColor, 1, newFontDimensionsLinesyna, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, False, Me.PixelsToWorldHorizontal(10), 0, 0)
                 dim_lineyna2.Draw(g, R.NeutralAxisInfo.theta / PI * 180.0#)
 
             End If
@@ -377,10 +371,10 @@ Partial Public Class Control
             If p_snap.y >= min_yNA And p_snap.y <= max_yNA And _
             Me.Flags.PanView = False And Me.Flags.SingleSelection = False And Me.Flags.DrawBoxedSelection = False And Me.Flags.ZoomWindow = False And p_snap.x >= min_xNA - VO.c1 And p_snap.x <= x_end_StrainDiagram Then
 
-                Dim dim_line1e0k0 As New DimensionLine(p_snap.x, min_yNA, p_snap.x, p_snap.y, NumberFormatter.Number.ConvertToString(p_snap.y - min_yNA) & " " & Me.Section.Units.Length_string, Me.ResultsDims2LineColor, Me.ResultsDims2TextColor, Me.ResultsDims2LineColor, Me.ResultsDims2TextColor, 1, fontCurvature, 5, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz)
+                Dim dim_line1e0k0 As New DimensionLine(p_snap.x, min_yNA, p_snap.x, p_snap.y, NumberFormatter.Number.ConvertToString(p_snap.y - min_yNA) & " " & Me.Section.Units.Length_string, Me.ResultsDims2LineColor, Me.ResultsDims2TextColor, Me.ResultsDims2LineColor, Me.ResultsDims2TextColor, 1, fontCurvature, 5, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                 dim_line1e0k0.Draw(g, R.NeutralAxisInfo.theta / PI * 180.0#)
 
-                Dim dim_line2e0k0 As New DimensionLine(p_snap.x, p_snap.y, p_snap.x, max_yNA, NumberFormatter.Number.ConvertToString(max_yNA - p_snap.y) & " " & Me.Section.Units.Length_string, Me.ResultsDims2LineColor, Me.ResultsDims2TextColor, Me.ResultsDims2LineColor, Me.ResultsDims2TextColor, 1, fontCurvature, 5, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz)
+                Dim dim_line2e0k0 As New DimensionLine(p_snap.x, p_snap.y, p_snap.x, max_yNA, NumberFormatter.Number.ConvertToString(max_yNA - p_snap.y) & " " & Me.Section.Units.Length_string, Me.ResultsDims2LineColor, Me.ResultsDims2TextColor, Me.ResultsDims2LineColor, Me.ResultsDims2TextColor, 1, fontCurvature, 5, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                 dim_line2e0k0.Draw(g, R.NeutralAxisInfo.theta / PI * 180.0#)
                 
             End If
@@ -409,7 +403,7 @@ Partial Public Class Control
                 Dim newFontDimensionsCForces As New Font("Tahoma", 8)
 
                 Dim dim_line_T As New DimensionLine(xDimForces, yT, xDimForces + Me.LengthResultandsArrow, yT, _
-                        NumberFormatter.Number.ConvertToString(Abs(fT)) & " " & Me.Section.Units.Force_string, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, 1, newFontDimensionsCForces, 4, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.horizontalz, _
+                        NumberFormatter.Number.ConvertToString(Abs(fT)) & " " & Me.Section.Units.Force_string, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, 1, newFontDimensionsCForces, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, _
                         False, 0, 0, 4)
                 dim_line_T.showStartArrow = (fT < 0)
                 dim_line_T.showEndArrow = (fT > 0)
@@ -425,11 +419,11 @@ Partial Public Class Control
                            CType(xDimForces + VO.gap / 2, Single), CType(max_yNA, Single))
 
                     Dim newFontDimensionsCStress As New Font("Tahoma", 7.5)
-                    Dim dim_line_A As New DimensionLine(xDimForces, min_yNA, xDimForces, yT, NumberFormatter.Number.ConvertToString(Abs(yT - min_yNA)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStress, 4, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz)
+                    Dim dim_line_A As New DimensionLine(xDimForces, min_yNA, xDimForces, yT, NumberFormatter.Number.ConvertToString(Abs(yT - min_yNA)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStress, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
 
                     dim_line_A.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
 
-                    Dim dim_line_B As New DimensionLine(xDimForces, yT, xDimForces, max_yNA, NumberFormatter.Number.ConvertToString(Abs(yT - max_yNA)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStress, 4, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz)
+                    Dim dim_line_B As New DimensionLine(xDimForces, yT, xDimForces, max_yNA, NumberFormatter.Number.ConvertToString(Abs(yT - max_yNA)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStress, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                     dim_line_B.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
 
                 Else
@@ -439,8 +433,8 @@ Partial Public Class Control
                         Dim newFontDimensionsCStressyna As New Font("Tahoma", 7.5)
                         Dim dim_line_yna1 As New DimensionLine(xDimForces + Me.LengthResultandsArrow / 2, yna, xDimForces + Me.LengthResultandsArrow / 2, _
                                     yT, NumberFormatter.Number.ConvertToString(Abs(yT - yna)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, _
-                                    ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStressyna, 4, DimensionLine.DimensionLineType.SingleLine, _
-                                    DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz)
+                                    ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStressyna, 4, DimensionLine.DimensionLineType.Linear, _
+                                    DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
 
 
                         dim_line_yna1.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
@@ -451,7 +445,7 @@ Partial Public Class Control
 
             If fC <> 0 Then
                 Dim newFontDimensionsCForces As New Font("Tahoma", 8)
-                Dim dim_line_C As New DimensionLine(xDimForces, yC, xDimForces + Me.LengthResultandsArrow, yC, NumberFormatter.Number.ConvertToString(Abs(fC)) & " " & Me.Section.Units.Force_string, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, 1, newFontDimensionsCForces, 4, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.horizontalz, _
+                Dim dim_line_C As New DimensionLine(xDimForces, yC, xDimForces + Me.LengthResultandsArrow, yC, NumberFormatter.Number.ConvertToString(Abs(fC)) & " " & Me.Section.Units.Force_string, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, 1, newFontDimensionsCForces, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, _
                         False, 0, 0, 4)
                 dim_line_C.showStartArrow = (fC < 0)
                 dim_line_C.showEndArrow = (fC > 0)
@@ -465,17 +459,17 @@ Partial Public Class Control
                              CType(xDimForces + VO.gap / 2, Single), CType(max_yNA, Single))
 
                     Dim newFontDimensionsCStressC As New Font("Tahoma", 7.5)
-                    Dim dim_line_A As New DimensionLine(xDimForces, min_yNA, xDimForces, yC, NumberFormatter.Number.ConvertToString(Abs(yC - min_yNA)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz)
+                    Dim dim_line_A As New DimensionLine(xDimForces, min_yNA, xDimForces, yC, NumberFormatter.Number.ConvertToString(Abs(yC - min_yNA)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                     dim_line_A.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
-                    Dim dim_line_B As New DimensionLine(xDimForces, yC, xDimForces, max_yNA, NumberFormatter.Number.ConvertToString(Abs(yC - max_yNA)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.SingleLine, DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz)
+                    Dim dim_line_B As New DimensionLine(xDimForces, yC, xDimForces, max_yNA, NumberFormatter.Number.ConvertToString(Abs(yC - max_yNA)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                     dim_line_B.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
 
                 ElseIf Abs(yC - yna) > 0 And NA_OutsideOfSection = False Then
                     Dim newFontDimensionsCStressC As New Font("Tahoma", 7.5)
                     Dim dim_line_yna1 As New DimensionLine(xDimForces + Me.LengthResultandsArrow / 2, yC, xDimForces + Me.LengthResultandsArrow / 2, _
                                 yna, NumberFormatter.Number.ConvertToString(Abs(yC - yna)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, _
-                                Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.SingleLine, _
-                                DimensionLine.TextPlacement.MiddleCenter, DimensionLine.TextRotation.verticalz)
+                                Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.Linear, _
+                                DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                     dim_line_yna1.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
                 End If
             End If

@@ -311,7 +311,7 @@ Partial Public Class Control
             End If
 
             bFoundLineToSnapTo = False
-            If Me.Parameters.SnapToSpecifiedLines And Not Me.Flags.PanView And Not Me.Flags.InsertLabel Then
+            If Me.Parameters.SnapToSpecifiedLines And Not Me.Flags.PanView And Not Me.Flags.InsertLabel AndAlso Me.Parameters.DeformedResultsToDraw IsNot Nothing Then
                 ' The sum of the absolute view bounds serves as a length long enough to span the
                 ' whole view, both as the search distance and as the half-length of the
                 ' perpendicular line.

@@ -31,18 +31,6 @@ Partial Public Class Control
 
 
 #Region "Properties"
-    ''Parameters
-    <Browsable(False), EditorBrowsable(EditorBrowsableState.Never), _
-     DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-    Friend WithEvents Parameters As Parameters
-    ''' <summary>
-    ''' Friend WithEvents lets Handles clauses elsewhere in this partial class bind to events of
-    ''' this object. Assigning a new instance to the field moves those handlers to it, and while the
-    ''' field is Nothing no handler runs.
-    ''' </summary>
-    <Browsable(False), EditorBrowsable(EditorBrowsableState.Never), _
-       DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-    Friend WithEvents Flags As Flags
 #End Region
 
 #Region "Variables"
@@ -285,12 +273,7 @@ Partial Public Class Control
 #End Region
 #Region "Variables_backup"
     Private backupFigures As List(Of IFigure)
-    ''' <summary>
-    ''' This is an auto-implemented property, so the compiler creates a hidden backing field named
-    ''' _ModifyingSpecificFigure. Declaring a member with that name anywhere in the class will not
-    ''' compile.
-    ''' </summary>
-    Private Property ModifyingSpecificFigure As Boolean
+    Private _ModifyingSpecificFigure As Boolean
     Private FigureBeingModified As IFigure
     Private FigureBeingModified_Initial As IFigure
 #End Region 'Varaibles to make editing of figures work

@@ -45,11 +45,11 @@ Partial Public Class Control
                     ' The 10-pixel offset is converted to world units so the gap stays the
                     ' same on screen at any zoom. It has the opposite sign to the offset of
                     ' the height line.
-                    Dim dimlineX As New DimensionLine(.ParallelSegment(1).Seg.P1.x, .ParallelSegment(1).Seg.P1.y, .ParallelSegment(1).Seg.P2.x, .ParallelSegment(1).Seg.P2.y, Number.ConvertToString(width), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1.0, New Font("Arial", 9), 3, DimensionLine.DimensionLineType.TwoArrowHeads, DimensionLine.TextPlacement.MiddleAlignedAbove, DimensionLine.TextRotation.RotateToHorizontalPlaneIfNeeded, False, -PixelsToWorldVertical(10), 0.0, 0)
+                    Dim dimlineX As New DimensionLine(.ParallelSegment(1).Seg.P1.x, .ParallelSegment(1).Seg.P1.y, .ParallelSegment(1).Seg.P2.x, .ParallelSegment(1).Seg.P2.y, Number.ConvertToString(width), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1.0, New Font("Arial", 9), 3, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, False, -PixelsToWorldVertical(10), 0.0, 0)
                     dimlineX.Draw(g, 0.0)
 
                     Dim height As Double = Math.Sqrt((.ParallelSegment(2).Seg.P1.x - .ParallelSegment(2).Seg.P2.x) ^ 2 + (.ParallelSegment(2).Seg.P1.y - .ParallelSegment(2).Seg.P2.y) ^ 2)
-                    Dim dimlineY As New DimensionLine(.ParallelSegment(2).Seg.P1.x, .ParallelSegment(2).Seg.P1.y, .ParallelSegment(2).Seg.P2.x, .ParallelSegment(2).Seg.P2.y, Number.ConvertToString(height), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1.0, New Font("Arial", 9), 3, DimensionLine.DimensionLineType.TwoArrowHeads, DimensionLine.TextPlacement.MiddleAlignedRight, DimensionLine.TextRotation.RotateToHorizontalPlaneIfNeeded, False, PixelsToWorldVertical(10), 0.0, 0)
+                    Dim dimlineY As New DimensionLine(.ParallelSegment(2).Seg.P1.x, .ParallelSegment(2).Seg.P1.y, .ParallelSegment(2).Seg.P2.x, .ParallelSegment(2).Seg.P2.y, Number.ConvertToString(height), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1.0, New Font("Arial", 9), 3, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.BelowDimLine, DimensionLine.TextRotation.AlignWithDimLine, False, PixelsToWorldVertical(10), 0.0, 0)
                     dimlineY.Draw(g, 0.0)
                 End If
 
@@ -74,23 +74,23 @@ Partial Public Class Control
                 ' absolute value, so the sign of the offset does not change the text.
                 If drawDimLines AndAlso .OffsetToRebarCenter <> 0 Then
                     'Draw dimension lines for center line
-                    Dim seg1 As New SingleSegment(New Segment(New Point(Math.Min(.Point1.x, .Point2.x), Math.Max(.Point1.y, .Point2.y)), New Point(Math.Max(.Point1.x, .Point2.x), Math.Max(.Point1.y, .Point2.y)), Geometry.SegmentType.Line, Nothing))
+                    Dim seg1 As New SingleSegment(New Segment(New Point(Math.Min(.Point1.x, .Point2.x), Math.Max(.Point1.y, .Point2.y)), New Point(Math.Max(.Point1.x, .Point2.x), Math.Max(.Point1.y, .Point2.y)), Geometry.SegmentType.Straight, Nothing))
                     seg1.Draw(g, pen2)
-                    Dim seg2 As New SingleSegment(New Segment(New Point(Math.Min(.Point1.x, .Point2.x), Math.Min(.Point1.y, .Point2.y)), New Point(Math.Max(.Point1.x, .Point2.x), Math.Min(.Point1.y, .Point2.y)), Geometry.SegmentType.Line, Nothing))
+                    Dim seg2 As New SingleSegment(New Segment(New Point(Math.Min(.Point1.x, .Point2.x), Math.Min(.Point1.y, .Point2.y)), New Point(Math.Max(.Point1.x, .Point2.x), Math.Min(.Point1.y, .Point2.y)), Geometry.SegmentType.Straight, Nothing))
                     seg2.Draw(g, pen2)
-                    Dim seg3 As New SingleSegment(New Segment(New Point(Math.Min(.Point1.x, .Point2.x), Math.Min(.Point1.y, .Point2.y)), New Point(Math.Min(.Point1.x, .Point2.x), Math.Max(.Point1.y, .Point2.y)), Geometry.SegmentType.Line, Nothing))
+                    Dim seg3 As New SingleSegment(New Segment(New Point(Math.Min(.Point1.x, .Point2.x), Math.Min(.Point1.y, .Point2.y)), New Point(Math.Min(.Point1.x, .Point2.x), Math.Max(.Point1.y, .Point2.y)), Geometry.SegmentType.Straight, Nothing))
                     seg3.Draw(g, pen2)
-                    Dim seg4 As New SingleSegment(New Segment(New Point(Math.Max(.Point1.x, .Point2.x), Math.Min(.Point1.y, .Point2.y)), New Point(Math.Max(.Point1.x, .Point2.x), Math.Max(.Point1.y, .Point2.y)), Geometry.SegmentType.Line, Nothing))
+                    Dim seg4 As New SingleSegment(New Segment(New Point(Math.Max(.Point1.x, .Point2.x), Math.Min(.Point1.y, .Point2.y)), New Point(Math.Max(.Point1.x, .Point2.x), Math.Max(.Point1.y, .Point2.y)), Geometry.SegmentType.Straight, Nothing))
                     seg4.Draw(g, pen2)
 
                     ' This spans from the end of the first parallel segment to the larger x of
                     ' the outer rectangle, at the height of that segment.
-                    Dim offsetX As New DimensionLine(.ParallelSegment(1).Seg.P2.x, .ParallelSegment(1).Seg.P1.y, Math.Max(.Point1.x, .Point2.x), .ParallelSegment(1).Seg.P1.y, Number.ConvertToString(Math.Abs(.OffsetToRebarCenter)), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1.0, New Font("Arial", 9), 3, DimensionLine.DimensionLineType.TwoArrowHeads, DimensionLine.TextPlacement.MiddleAlignedAbove, DimensionLine.TextRotation.RotateToHorizontalPlaneIfNeeded, False, -PixelsToWorldVertical(10), 0.0, 0)
+                    Dim offsetX As New DimensionLine(.ParallelSegment(1).Seg.P2.x, .ParallelSegment(1).Seg.P1.y, Math.Max(.Point1.x, .Point2.x), .ParallelSegment(1).Seg.P1.y, Number.ConvertToString(Math.Abs(.OffsetToRebarCenter)), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1.0, New Font("Arial", 9), 3, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, False, -PixelsToWorldVertical(10), 0.0, 0)
                     offsetX.Draw(g, 0.0)
 
                     ' This spans vertically from the smaller y of the outer rectangle to the
                     ' start of the second parallel segment.
-                    Dim offsetY As New DimensionLine(.ParallelSegment(2).Seg.P1.x, Math.Min(.Point1.y, .Point2.y), .ParallelSegment(2).Seg.P1.x, .ParallelSegment(2).Seg.P1.y, Number.ConvertToString(Math.Abs(.OffsetToRebarCenter)), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1.0, New Font("Arial", 9), 3, DimensionLine.DimensionLineType.TwoArrowHeads, DimensionLine.TextPlacement.MiddleAlignedRight, DimensionLine.TextRotation.RotateToHorizontalPlaneIfNeeded, False, PixelsToWorldVertical(10), 0.0, 0)
+                    Dim offsetY As New DimensionLine(.ParallelSegment(2).Seg.P1.x, Math.Min(.Point1.y, .Point2.y), .ParallelSegment(2).Seg.P1.x, .ParallelSegment(2).Seg.P1.y, Number.ConvertToString(Math.Abs(.OffsetToRebarCenter)), Color.Orange, Color.OrangeRed, Color.Orange, Color.OrangeRed, 1.0, New Font("Arial", 9), 3, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.BelowDimLine, DimensionLine.TextRotation.AlignWithDimLine, False, PixelsToWorldVertical(10), 0.0, 0)
                     offsetY.Draw(g, 0.0)
                 End If
             End If

@@ -7,6 +7,7 @@ Partial Public Class Control
     Inherits System.Windows.Forms.UserControl
 
     Public Delegate Sub ActionEventHandler()
+    Public Delegate Sub ActionCancelledEventHandler()
     Public Delegate Sub ActionResultsInIntersectionEventHandler()
     Public Delegate Sub CurrentPointStressStrainEventHandler(stress As Double, strain As Double)
     Public Delegate Sub HighlightPointIndexClickedEventHandler(index As Integer)
@@ -371,15 +372,15 @@ Public Class ReinforcementLineFormData
         Set(value As Units)
             _units = value
             Select Case _units.Length
-                Case UnitsEnums.Length.m
-                    _RebarDistance = 10
                 Case UnitsEnums.Length.cm
+                    _RebarDistance = 10
+                Case UnitsEnums.Length.ft
                     _RebarDistance = 0.8
-                Case UnitsEnums.Length.mm
+                Case UnitsEnums.Length.inches
                     _RebarDistance = 8
-                Case UnitsEnums.Length.dm
+                Case UnitsEnums.Length.m
                     _RebarDistance = 0.1
-                Case UnitsEnums.Length.nm
+                Case UnitsEnums.Length.mm
                     _RebarDistance = 100
             End Select
         End Set
@@ -456,15 +457,15 @@ Public Class Circle2FormData
         Set(value As Units)
             _units = value
             Select Case _units.Length
-                Case UnitsEnums.Length.m
-                    _Diameter = 20
                 Case UnitsEnums.Length.cm
+                    _Diameter = 20
+                Case UnitsEnums.Length.ft
                     _Diameter = 0.8
-                Case UnitsEnums.Length.mm
+                Case UnitsEnums.Length.inches
                     _Diameter = 8
-                Case UnitsEnums.Length.dm
+                Case UnitsEnums.Length.m
                     _Diameter = 0.2
-                Case UnitsEnums.Length.nm
+                Case UnitsEnums.Length.mm
                     _Diameter = 200
             End Select
         End Set

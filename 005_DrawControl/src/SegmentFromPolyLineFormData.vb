@@ -18,7 +18,7 @@ Public Class SegmentFromPolylineFormData
     ''' </summary>
     Private _Thickness As Double = 0.05
 
-    Private _units As Parameters.Units
+    Private _units As Global.Parameters.Units
 
     Public Property Up As Boolean
         Get
@@ -70,24 +70,24 @@ Public Class SegmentFromPolylineFormData
             OnPropertyChanged("Thickness")
         End Set
     End Property
-    Public Property Units As Parameters.Units
+    Public Property Units As Global.Parameters.Units
         Get
             Return _units
         End Get
-        Set(value As Parameters.Units)
+        Set(value As Global.Parameters.Units)
             _units = value
             ' Each Units assignment replaces any current thickness with that unit's default; a
             ' unit without a case keeps the previous thickness.
             Select Case _units.Length
-                Case Parameters.UnitsEnums.Length.m
+                Case Global.Parameters.UnitsEnums.Length.cm
                     _Thickness = 5.0
-                Case Parameters.UnitsEnums.Length.cm
+                Case Global.Parameters.UnitsEnums.Length.ft
                     _Thickness = 0.2
-                Case Parameters.UnitsEnums.Length.mm
+                Case Global.Parameters.UnitsEnums.Length.inches
                     _Thickness = 2.0
-                Case Parameters.UnitsEnums.Length.mt
+                Case Global.Parameters.UnitsEnums.Length.m
                     _Thickness = 0.05
-                Case Parameters.UnitsEnums.Length.in
+                Case Global.Parameters.UnitsEnums.Length.mm
                     _Thickness = 50.0
             End Select
 
@@ -97,7 +97,7 @@ Public Class SegmentFromPolylineFormData
         RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(name))
     End Sub
 
-    Public Sub New(_units As Parameters.Units)
+    Public Sub New(_units As Global.Parameters.Units)
         ' Assigns through the property so the unit-based default thickness is applied.
         Me.Units = _units
     End Sub

@@ -32,12 +32,12 @@ Public Class SingleReinforcementBarFormData : Implements INotifyPropertyChanged
   ''' <summary>
   ''' Starts as a new instance, so Rebar is Nothing only if a caller assigns Nothing.
   ''' </summary>
-  Private _Rebar As New Parameters.ReinforcementRebar
-  Public Property Rebar() As Parameters.ReinforcementRebar
+  Private _Rebar As New Global.Parameters.ReinforcementRebar
+  Public Property Rebar() As Global.Parameters.ReinforcementRebar
     Get
       Return _Rebar
     End Get
-    Set(value As Parameters.ReinforcementRebar)
+    Set(value As Global.Parameters.ReinforcementRebar)
       _Rebar = value
       OnPropertyChanged("Rebar")
     End Set

@@ -9,9 +9,9 @@ Imports Geometry
 
     Public Property LoadCaseName As String
     ''' <summary>
-    ''' General is used unless a caller sets another type.
+    ''' NMy is used unless a caller sets another type.
     ''' </summary>
-    Public Property Type As LoadCaseInteraction.InteractionType = LoadCaseInteraction.InteractionType.General
+    Public Property Type As LoadCaseInteraction.InteractionType = LoadCaseInteraction.InteractionType.NMy
 
     Public valuesPMM As List(Of SingleInteractionCurvePMM)
 

@@ -79,8 +79,7 @@ Imports Geometry
     Dim _Diameter As Double
 
     ''' <summary>
-    ''' This setter and GrowFactor's do not rebuild, so their values reach the polygon only at the
-    ''' next rebuild.
+    ''' This setter and GrowFactor's rebuild, so their values reach the bar polygon at once.
     ''' </summary>
     Public Property KeepConstantDuringDesign As Boolean
         Get
@@ -88,6 +87,7 @@ Imports Geometry
         End Get
         Set(ByVal Value As Boolean)
             _KeepConstantDuringDesign = Value
+            CreateSegmentsAndPolygons()
         End Set
     End Property
     Dim _KeepConstantDuringDesign As Boolean = False
@@ -97,6 +97,7 @@ Imports Geometry
         End Get
         Set(ByVal Value As Double)
             _GrowFactor = Value
+            CreateSegmentsAndPolygons()
         End Set
     End Property
     Dim _GrowFactor As Double = 0.0
@@ -118,13 +119,13 @@ Imports Geometry
                 ' length units of Center.
                 Dim rDiameter = Parameters.UnitsConverter.ConvertLength(Rebar.Diameter, Units.RebarDiameter, Units.Length)
                 Dim V1 As New Geometry.Point(Center.x + rDiameter / 2, Center.y)
-                Dim s As New Segment(V1, V1, Geometry.SegmentType.ConstantInnerRadiusCircular, Center)
+                Dim s As New Segment(V1, V1, Geometry.SegmentType.CircleArc, Center)
                 Me.Segments.Add(s)
                 Me.EdgeSegments.Add(s)
             Else
 
                 Dim V1 As New Geometry.Point(Center.x + Diameter / 2, Center.y)
-                Dim s As New Segment(V1, V1, Geometry.SegmentType.ConstantInnerRadiusCircular, Center)
+                Dim s As New Segment(V1, V1, Geometry.SegmentType.CircleArc, Center)
                 Me.Segments.Add(s)
                 Me.EdgeSegments.Add(s)
             End If
@@ -132,7 +133,7 @@ Imports Geometry
             p.IsReinforcement = Me.IsReinforcement
             p.KeepConstantDuringDesign = Me.KeepConstantDuringDesign
             p.GrowFactor = Me.GrowFactor
-            p.Type = Geometry.PolygonType.Outer
+            p.Type = Geometry.PolygonType.DoubleArc
             ' The polygon holds the same list object as Me.Segments, not a copy.
             p.Segments = Me.Segments
             p.MaterialIndexProperty = _MaterialIndexProperty

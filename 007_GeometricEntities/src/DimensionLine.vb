@@ -179,10 +179,10 @@ Public Class DimensionLine
         End If
     End Function
     Public Function GetSegment_DimensionLine() As Segment
-        Return New Segment(Pstart_dimLine, Pend_dimLine, SegmentType.Line, Nothing)
+        Return New Segment(Pstart_dimLine, Pend_dimLine, SegmentType.Straight, Nothing)
     End Function
     Public Function GetSegment_MeasuringDistance() As Segment
-        Return New Segment(New Point(xStart, yStart), New Point(xEnd, yEnd), SegmentType.Line, Nothing)
+        Return New Segment(New Point(xStart, yStart), New Point(xEnd, yEnd), SegmentType.Straight, Nothing)
     End Function
     ''' <summary>
     ''' Length of the measured segment, not of the drawn line.
@@ -279,10 +279,10 @@ Public Class DimensionLine
                 ' or more the ends are swapped so the other, shorter way round is used. A
                 ' TotalAngle of 360 leaves ParrayF_Ellipse all zero, so the radius below is 0 and
                 ' no arc is drawn.
-                seg = New Segment(New Point(xEnd, yEnd), Pend_dimLine, SegmentType.Arc, New Point(xStart, yStart))
+                seg = New Segment(New Point(xEnd, yEnd), Pend_dimLine, SegmentType.CircleArc, New Point(xStart, yStart))
                 If seg.TotalAngle <> 360 Then
                     If seg.TotalAngle >= 180 Then
-                        seg = New Segment(seg.P2, seg.P1, SegmentType.Arc, seg.ArcCenter)
+                        seg = New Segment(seg.P2, seg.P1, SegmentType.CircleArc, seg.ArcCenter)
                     End If
                     ParrayF_Ellipse(0) = New PointF(seg.ArcCenter.x, seg.ArcCenter.y)
                     ' This is the world corner (cx − r, cy − r). After the transform it is used as

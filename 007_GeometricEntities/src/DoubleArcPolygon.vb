@@ -4,7 +4,7 @@ Imports Geometry
 
 ''' <summary>
 ''' The region between two concentric arcs around DoubleArcCenter: A to B on one arc, C to D on the
-''' other, joined by radial lines. Its polygon is always typed as a hole.
+''' other, joined by radial lines. Its polygon is always typed DoubleArc.
 ''' </summary>
 <System.Serializable()> Public Class DoubleArcPolygon
     Inherits IFigure
@@ -109,19 +109,19 @@ Imports Geometry
         ' when pp and pq coincide within ZeroDist.
         If Geometry.Tools.DistanceBetweenPoints(pd, DoubleArcCenter) < Geometry.GeometricParameters.ZeroDist Then
             If Geometry.Tools.DistanceBetweenPoints(pp, pq) < Geometry.GeometricParameters.ZeroDist Then
-                Dim s3 As New Segment(pp, pq, Geometry.SegmentType.ConstantInnerRadiusCircular, DoubleArcCenter)
+                Dim s3 As New Segment(pp, pq, Geometry.SegmentType.CircleArc, DoubleArcCenter)
                 Me.Segments.Add(s3)
                 Me.EdgeSegments.Add(s3)
             Else
                 ' Radius out from pq to the centre and back to pp; the arc pp→pq then closes the
                 ' loop.
-                Dim s1 As New Segment(pq, DoubleArcCenter, Geometry.SegmentType.Line)
-                Dim s2 As New Segment(DoubleArcCenter, pp, Geometry.SegmentType.Line)
+                Dim s1 As New Segment(pq, DoubleArcCenter, Geometry.SegmentType.Straight)
+                Dim s2 As New Segment(DoubleArcCenter, pp, Geometry.SegmentType.Straight)
                 Me.Segments.Add(s1)
                 Me.EdgeSegments.Add(s1)
                 Me.Segments.Add(s2)
                 Me.EdgeSegments.Add(s2)
-                Dim s3 As New Segment(pp, pq, Geometry.SegmentType.ConstantInnerRadiusCircular, DoubleArcCenter)
+                Dim s3 As New Segment(pp, pq, Geometry.SegmentType.CircleArc, DoubleArcCenter)
                 Me.Segments.Add(s3)
                 Me.EdgeSegments.Add(s3)
             End If
@@ -130,24 +130,24 @@ Imports Geometry
             ' Exact equality here, unlike the ZeroDist test above. Equal points mean a full ring
             ' with no radial lines, only two whole circles.
             If Not pp.Equals(pq) Then
-                Dim s1 As New Segment(pd, pp, Geometry.SegmentType.Line)
+                Dim s1 As New Segment(pd, pp, Geometry.SegmentType.Straight)
                 Me.Segments.Add(s1)
                 Me.EdgeSegments.Add(s1)
             End If
-            Dim s3 As New Segment(pp, pq, Geometry.SegmentType.ConstantInnerRadiusCircular, DoubleArcCenter)
+            Dim s3 As New Segment(pp, pq, Geometry.SegmentType.CircleArc, DoubleArcCenter)
             Me.Segments.Add(s3)
             Me.EdgeSegments.Add(s3)
             If Not pp.Equals(pq) Then
-                Dim s2 As New Segment(pq, pc, Geometry.SegmentType.Line)
+                Dim s2 As New Segment(pq, pc, Geometry.SegmentType.Straight)
                 Me.Segments.Add(s2)
                 Me.EdgeSegments.Add(s2)
             End If
-            Dim s4 As New Segment(pd, pc, Geometry.SegmentType.ConstantInnerRadiusCircular, DoubleArcCenter)
+            Dim s4 As New Segment(pd, pc, Geometry.SegmentType.CircleArc, DoubleArcCenter)
             Me.Segments.Add(s4)
             Me.EdgeSegments.Add(s4)
         End If
         Dim p As New Polygon
-        p.Type = Geometry.PolygonType.Hole
+        p.Type = Geometry.PolygonType.DoubleArc
         ' Shares the Segments list object with the figure.
         p.Segments = Me.Segments
         p.MaterialIndexProperty = _MaterialIndexProperty
@@ -247,8 +247,8 @@ Imports Geometry
                 If r1 = r2 Then Exit Sub
                 Dim radius1 As Double = Math.Sqrt((r(0).X - r(1).X) ^ 2 + (r(0).Y - r(1).Y) ^ 2)
                 Dim radius2 As Double = Math.Sqrt((r(0).X - r(3).X) ^ 2 + (r(0).Y - r(3).Y) ^ 2)
-                Dim s1 As New Segment(pp, pq, Geometry.SegmentType.ConstantInnerRadiusCircular, DoubleArcCenter)
-                Dim s2 As New Segment(pd, pc, Geometry.SegmentType.ConstantInnerRadiusCircular, DoubleArcCenter)
+                Dim s1 As New Segment(pp, pq, Geometry.SegmentType.CircleArc, DoubleArcCenter)
+                Dim s2 As New Segment(pd, pc, Geometry.SegmentType.CircleArc, DoubleArcCenter)
                 If Geometry.Tools.DistanceBetweenPoints(pp, pq) > Geometry.GeometricParameters.ZeroDist Then
                     If radius2 = 0.0 Then
                         ' Segment angles are negated for the y-axis flip into device space. With

@@ -109,12 +109,12 @@ Public Class ArcPolygon
                     Segments.Add(SegmentP1Center)
                     EdgeSegments.Add(SegmentP1Center)
                 End If
-                Dim ArcSegmentP1P2 As New Segment(PointA, PointB, SegmentType.Arc, PointCenter)
+                Dim ArcSegmentP1P2 As New Segment(PointA, PointB, SegmentType.CircleArc, PointCenter)
                 Segments.Add(ArcSegmentP1P2)
                 EdgeSegments.Add(ArcSegmentP1P2)
 
             Case ArcPolygonType.Segment
-                Dim ArcSegmentP2P1 As New Segment(PointA, PointB, SegmentType.Arc, PointCenter)
+                Dim ArcSegmentP2P1 As New Segment(PointA, PointB, SegmentType.CircleArc, PointCenter)
                 Segments.Add(ArcSegmentP2P1)
                 EdgeSegments.Add(ArcSegmentP2P1)
                 ' The chord runs PointB back to PointA so it follows the arc end to start.
@@ -128,7 +128,7 @@ Public Class ArcPolygon
         End Select
 
         Dim tmpPolygon As New Polygon
-        tmpPolygon.Type = PolygonType.Standard
+        tmpPolygon.Type = PolygonType.Normal
         ' The polygon shares this Segments list rather than holding a copy.
         tmpPolygon.Segments = Segments
         tmpPolygon.MaterialIndexProperty = _MaterialIndexProperty
@@ -138,7 +138,7 @@ Public Class ArcPolygon
 
     Private Function GetArcSegment() As Segment
         For Each seg In Segments
-            If seg.Type = SegmentType.Arc Then Return seg
+            If seg.Type = SegmentType.CircleArc Then Return seg
         Next
         Return Nothing
     End Function
@@ -152,7 +152,7 @@ Public Class ArcPolygon
         If Arcseg.TotalAngle > 180 And Arcseg.TotalAngle < 360 Then
             'we invert the point1-point2 so the Arcseg is < 180 representing the
             'same arc
-            Dim tmparcseg As New Segment(Arcseg.P2, Arcseg.P1, SegmentType.Arc, Arcseg.ArcCenter)
+            Dim tmparcseg As New Segment(Arcseg.P2, Arcseg.P1, SegmentType.CircleArc, Arcseg.ArcCenter)
             If Me.Type = ArcPolygonType.Sector Then
                 ' The distance check is strict, so points exactly on the circle count as
                 ' outside.
@@ -390,17 +390,17 @@ Public Class CHSPolygon
 
         ' An arc whose start and end coincide is a full circle: the outer wall through
         ' Points(0) around the centre Points(2).
-        Dim s0 As New Segment(Points(0), Points(0), SegmentType.Arc, Points(2))
+        Dim s0 As New Segment(Points(0), Points(0), SegmentType.CircleArc, Points(2))
         EdgeSegments.Add(s0)
 
-        ' Inner wall through Points(1); both circles together form one Hole-type polygon.
-        Dim s1 As New Segment(Points(1), Points(1), SegmentType.Arc, Points(2))
+        ' Inner wall through Points(1); both circles together form one DoubleArc polygon.
+        Dim s1 As New Segment(Points(1), Points(1), SegmentType.CircleArc, Points(2))
         EdgeSegments.Add(s1)
         Lsegments.Add(s0)
         Lsegments.Add(s1)
         Lpolygon.Segments = Lsegments
         Lpolygon.MaterialIndexProperty = _MaterialIndexProperty
-        Lpolygon.Type = PolygonType.Hole
+        Lpolygon.Type = PolygonType.DoubleArc
         Polygons.Add(Lpolygon)
 
         'add them in the OverAllSegments

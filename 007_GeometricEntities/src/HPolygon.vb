@@ -197,26 +197,26 @@ Imports Drawing2D = System.Drawing.Drawing2D
         Dim LineList As New List(Of Segment)
 
         'segmentos que tocan el borde exterior del poligono
-        Dim s1 As New Segment(Points(0), Points(1), SegmentType.Line)
+        Dim s1 As New Segment(Points(0), Points(1), SegmentType.Straight)
         ' EdgeSegments keeps only the outer faces here: flange tops, bottoms and tips (s1, s5, s6,
         ' s7, s11, s12). The inner flange faces and web faces come later as s25 to s30, trimmed at
         ' the fillet tangent points, along with the arcs.
         EdgeSegments.Add(s1)
-        Dim s2 As New Segment(Points(1), Points(2), SegmentType.Line)
-        Dim s3 As New Segment(Points(2), Points(3), SegmentType.Line)
-        Dim s4 As New Segment(Points(3), Points(4), SegmentType.Line)
-        Dim s5 As New Segment(Points(4), Points(5), SegmentType.Line)
+        Dim s2 As New Segment(Points(1), Points(2), SegmentType.Straight)
+        Dim s3 As New Segment(Points(2), Points(3), SegmentType.Straight)
+        Dim s4 As New Segment(Points(3), Points(4), SegmentType.Straight)
+        Dim s5 As New Segment(Points(4), Points(5), SegmentType.Straight)
         EdgeSegments.Add(s5)
-        Dim s6 As New Segment(Points(5), Points(6), SegmentType.Line)
+        Dim s6 As New Segment(Points(5), Points(6), SegmentType.Straight)
         EdgeSegments.Add(s6)
-        Dim s7 As New Segment(Points(6), Points(7), SegmentType.Line)
+        Dim s7 As New Segment(Points(6), Points(7), SegmentType.Straight)
         EdgeSegments.Add(s7)
-        Dim s8 As New Segment(Points(7), Points(8), SegmentType.Line)
-        Dim s9 As New Segment(Points(8), Points(9), SegmentType.Line)
-        Dim s10 As New Segment(Points(9), Points(10), SegmentType.Line)
-        Dim s11 As New Segment(Points(10), Points(11), SegmentType.Line)
+        Dim s8 As New Segment(Points(7), Points(8), SegmentType.Straight)
+        Dim s9 As New Segment(Points(8), Points(9), SegmentType.Straight)
+        Dim s10 As New Segment(Points(9), Points(10), SegmentType.Straight)
+        Dim s11 As New Segment(Points(10), Points(11), SegmentType.Straight)
         EdgeSegments.Add(s11)
-        Dim s12 As New Segment(Points(11), Points(0), SegmentType.Line)
+        Dim s12 As New Segment(Points(11), Points(0), SegmentType.Straight)
         EdgeSegments.Add(s12)
 
         LineList.Add(s1)
@@ -238,7 +238,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
         ' areas are separate polygons that only share edges with it.
         poly1.Segments = LineList
         poly1.MaterialIndexProperty = Me._MaterialIndexProperty
-        poly1.Type = PolygonType.Element
+        poly1.Type = PolygonType.Normal
         Polygons.Add(poly1)
 
         'Segmentos y poligonos
@@ -252,13 +252,13 @@ Imports Drawing2D = System.Drawing.Drawing2D
             ' A mirror reverses the outline's winding, so the arc endpoints are swapped and each
             ' fillet loop changes direction with it. Point 14 is the arc centre.
             If IsMirror() Then
-                s13 = New Segment(Points(13), Points(12), Geometry.SegmentType.Arc, Points(14))
-                s14 = New Segment(Points(12), Points(2), SegmentType.Line)
-                s15 = New Segment(Points(2), Points(13), SegmentType.Line)
+                s13 = New Segment(Points(13), Points(12), Geometry.SegmentType.CircleArc, Points(14))
+                s14 = New Segment(Points(12), Points(2), SegmentType.Straight)
+                s15 = New Segment(Points(2), Points(13), SegmentType.Straight)
             Else
-                s13 = New Segment(Points(12), Points(13), Geometry.SegmentType.Arc, Points(14))
-                s14 = New Segment(Points(13), Points(2), SegmentType.Line)
-                s15 = New Segment(Points(2), Points(12), SegmentType.Line)
+                s13 = New Segment(Points(12), Points(13), Geometry.SegmentType.CircleArc, Points(14))
+                s14 = New Segment(Points(13), Points(2), SegmentType.Straight)
+                s15 = New Segment(Points(2), Points(12), SegmentType.Straight)
             End If
             LineList2.Add(s13)
             EdgeSegments.Add(s13)
@@ -266,7 +266,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
             LineList2.Add(s15)
 
             poly2.Segments = LineList2
-            poly2.Type = PolygonType.Fillet
+            poly2.Type = PolygonType.InvertedArc
             poly2.MaterialIndexProperty = Me._MaterialIndexProperty
             Polygons.Add(poly2)
 
@@ -275,13 +275,13 @@ Imports Drawing2D = System.Drawing.Drawing2D
             Dim poly3 As New Polygon
             Dim s16, s17, s18 As Segment
             If IsMirror() Then
-                s16 = New Segment(Points(16), Points(15), Geometry.SegmentType.Arc, Points(25))
-                s17 = New Segment(Points(15), Points(9), SegmentType.Line)
-                s18 = New Segment(Points(9), Points(16), SegmentType.Line)
+                s16 = New Segment(Points(16), Points(15), Geometry.SegmentType.CircleArc, Points(25))
+                s17 = New Segment(Points(15), Points(9), SegmentType.Straight)
+                s18 = New Segment(Points(9), Points(16), SegmentType.Straight)
             Else
-                s16 = New Segment(Points(15), Points(16), Geometry.SegmentType.Arc, Points(25))
-                s17 = New Segment(Points(16), Points(9), SegmentType.Line)
-                s18 = New Segment(Points(9), Points(15), SegmentType.Line)
+                s16 = New Segment(Points(15), Points(16), Geometry.SegmentType.CircleArc, Points(25))
+                s17 = New Segment(Points(16), Points(9), SegmentType.Straight)
+                s18 = New Segment(Points(9), Points(15), SegmentType.Straight)
             End If
 
             LineList3.Add(s16)
@@ -290,7 +290,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
             LineList3.Add(s18)
 
             poly3.Segments = LineList3
-            poly3.Type = PolygonType.Fillet
+            poly3.Type = PolygonType.InvertedArc
             poly3.MaterialIndexProperty = Me._MaterialIndexProperty
             Polygons.Add(poly3)
 
@@ -299,13 +299,13 @@ Imports Drawing2D = System.Drawing.Drawing2D
             Dim poly4 As New Polygon
             Dim s19, s20, s21 As Segment
             If IsMirror() Then
-                s19 = New Segment(Points(18), Points(17), Geometry.SegmentType.Arc, Points(26))
-                s20 = New Segment(Points(17), Points(3), SegmentType.Line)
-                s21 = New Segment(Points(3), Points(18), SegmentType.Line)
+                s19 = New Segment(Points(18), Points(17), Geometry.SegmentType.CircleArc, Points(26))
+                s20 = New Segment(Points(17), Points(3), SegmentType.Straight)
+                s21 = New Segment(Points(3), Points(18), SegmentType.Straight)
             Else
-                s19 = New Segment(Points(17), Points(18), Geometry.SegmentType.Arc, Points(26))
-                s20 = New Segment(Points(18), Points(3), SegmentType.Line)
-                s21 = New Segment(Points(3), Points(17), SegmentType.Line)
+                s19 = New Segment(Points(17), Points(18), Geometry.SegmentType.CircleArc, Points(26))
+                s20 = New Segment(Points(18), Points(3), SegmentType.Straight)
+                s21 = New Segment(Points(3), Points(17), SegmentType.Straight)
             End If
             LineList4.Add(s19)
             EdgeSegments.Add(s19)
@@ -313,7 +313,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
             LineList4.Add(s21)
 
             poly4.Segments = LineList4
-            poly4.Type = PolygonType.Fillet
+            poly4.Type = PolygonType.InvertedArc
             poly4.MaterialIndexProperty = Me._MaterialIndexProperty
             Polygons.Add(poly4)
 
@@ -323,13 +323,13 @@ Imports Drawing2D = System.Drawing.Drawing2D
             Dim s22, s23, s24 As Segment
 
             If IsMirror() Then
-                s22 = New Segment(Points(20), Points(19), Geometry.SegmentType.Arc, Points(27))
-                s23 = New Segment(Points(19), Points(8), SegmentType.Line)
-                s24 = New Segment(Points(8), Points(20), SegmentType.Line)
+                s22 = New Segment(Points(20), Points(19), Geometry.SegmentType.CircleArc, Points(27))
+                s23 = New Segment(Points(19), Points(8), SegmentType.Straight)
+                s24 = New Segment(Points(8), Points(20), SegmentType.Straight)
             Else
-                s22 = New Segment(Points(19), Points(20), Geometry.SegmentType.Arc, Points(27))
-                s23 = New Segment(Points(20), Points(8), SegmentType.Line)
-                s24 = New Segment(Points(8), Points(19), SegmentType.Line)
+                s22 = New Segment(Points(19), Points(20), Geometry.SegmentType.CircleArc, Points(27))
+                s23 = New Segment(Points(20), Points(8), SegmentType.Straight)
+                s24 = New Segment(Points(8), Points(19), SegmentType.Straight)
             End If
 
 
@@ -339,7 +339,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
             LineList5.Add(s24)
 
             poly5.Segments = LineList5
-            poly5.Type = PolygonType.Fillet
+            poly5.Type = PolygonType.InvertedArc
             poly5.MaterialIndexProperty = Me._MaterialIndexProperty
             Polygons.Add(poly5)
 
@@ -351,12 +351,12 @@ Imports Drawing2D = System.Drawing.Drawing2D
         End If
 
         'Segmentos que no estan en los poligonos pero son necesarios para dibujar
-        Dim s25 As New Segment(Points(1), Points(13), Geometry.SegmentType.Line)
-        Dim s26 As New Segment(Points(21), Points(22), SegmentType.Line)
-        Dim s27 As New Segment(Points(17), Points(4), SegmentType.Line)
-        Dim s28 As New Segment(Points(7), Points(20), SegmentType.Line)
-        Dim s29 As New Segment(Points(23), Points(24), SegmentType.Line)
-        Dim s30 As New Segment(Points(15), Points(10), SegmentType.Line)
+        Dim s25 As New Segment(Points(1), Points(13), Geometry.SegmentType.Straight)
+        Dim s26 As New Segment(Points(21), Points(22), SegmentType.Straight)
+        Dim s27 As New Segment(Points(17), Points(4), SegmentType.Straight)
+        Dim s28 As New Segment(Points(7), Points(20), SegmentType.Straight)
+        Dim s29 As New Segment(Points(23), Points(24), SegmentType.Straight)
+        Dim s30 As New Segment(Points(15), Points(10), SegmentType.Straight)
         EdgeSegments.Add(s25)
         EdgeSegments.Add(s26)
         EdgeSegments.Add(s27)
@@ -377,14 +377,14 @@ Imports Drawing2D = System.Drawing.Drawing2D
             ' These eight pieces are the seams each fillet shares with the main outline: the web
             ' face and flange underside next to each inner corner. A point lying exactly on one
             ' counts as inside, whatever Polygon.PointInside does on a boundary.
-            Dim s1 As New Segment(Points(21), Points(2), SegmentType.Line)
-            Dim s2 As New Segment(Points(24), Points(9), SegmentType.Line)
-            Dim s3 As New Segment(Points(22), Points(3), SegmentType.Line)
-            Dim s4 As New Segment(Points(23), Points(8), SegmentType.Line)
-            Dim s5 As New Segment(Points(2), Points(13), SegmentType.Line)
-            Dim s6 As New Segment(Points(9), Points(15), SegmentType.Line)
-            Dim s7 As New Segment(Points(3), Points(17), SegmentType.Line)
-            Dim s8 As New Segment(Points(8), Points(20), SegmentType.Line)
+            Dim s1 As New Segment(Points(21), Points(2), SegmentType.Straight)
+            Dim s2 As New Segment(Points(24), Points(9), SegmentType.Straight)
+            Dim s3 As New Segment(Points(22), Points(3), SegmentType.Straight)
+            Dim s4 As New Segment(Points(23), Points(8), SegmentType.Straight)
+            Dim s5 As New Segment(Points(2), Points(13), SegmentType.Straight)
+            Dim s6 As New Segment(Points(9), Points(15), SegmentType.Straight)
+            Dim s7 As New Segment(Points(3), Points(17), SegmentType.Straight)
+            Dim s8 As New Segment(Points(8), Points(20), SegmentType.Straight)
             If s1.PointOnSegment(p) Or
                s2.PointOnSegment(p) Or
                s3.PointOnSegment(p) Or

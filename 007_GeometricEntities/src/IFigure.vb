@@ -23,8 +23,8 @@ Imports Geometry
         Get
             Dim ar As Double = 0
             ' Computed afresh on every read, at angle 0. Each curvilinear polygon adds its
-            ' I(0, 0), and ones with MaterialIndex -1 subtract it instead, so parts of 10 and
-            ' a -1 part of 2 give 8.
+            ' I(0, 0); the strips of a -1 part come back as background strips, whose I(0, 0) is
+            ' negative, so parts of 10 and a -1 part of 2 give 8.
             For Each Q As CurviLinearPolygon In CreateCLPols(0)
                 Dim I(,) As Double = SectionAnalysis.Integrator.I(Q, False)
                 If Q.MaterialIndex = -1 Then ar -= I(0, 0) Else ar += I(0, 0)
@@ -34,8 +34,14 @@ Imports Geometry
     End Property
     Public Function CreateCLPols(thetaRad As Double) As List(Of CurviLinearPolygon)
         Dim Creator As New CLPolygonsCreator
-        ' The creator works on this figure's own Polygons list, not a copy.
-        Creator.Polygons = Polygons
+        ' The creator drops the strips of a -1 (void) polygon unless it has a background
+        ' material, so each void goes in as a copy with background 0 and yields negative strips.
+        Creator.Polygons = Polygons.ConvertAll(Function(pol)
+                                                   If pol.MaterialIndexProperty <> -1 Then Return pol
+                                                   Dim v As Polygon = pol.Clone()
+                                                   v.BackgroundMaterialIndexProperty = 0
+                                                   Return v
+                                               End Function)
         Creator.Create(thetaRad, False, True)
         ' The returned list is new, so adding or removing entries does not touch the creator,
         ' but its items are shared.

@@ -114,20 +114,20 @@ Public Class InvertedArcPolygon
         _OtherArcPoint = P3
 
         'Create Segments
-        Dim s3 As New Geometry.Segment(P1, P3, SegmentType.ArcSegment, InvertedArcCenter)
+        Dim s3 As New Geometry.Segment(P1, P3, SegmentType.CircleArc, InvertedArcCenter)
         ' Keep this order. Draw reads the arc from Segments(0) and the corner from Segments(2).P1
         ' by index.
         Segments.Add(s3)
         EdgeSegments.Add(s3)
-        Dim s2 As New Geometry.Segment(P3, P2, SegmentType.LineSegment)
+        Dim s2 As New Geometry.Segment(P3, P2, SegmentType.Straight)
         Segments.Add(s2)
         EdgeSegments.Add(s2)
-        Dim s1 As New Geometry.Segment(P2, P1, SegmentType.LineSegment)
+        Dim s1 As New Geometry.Segment(P2, P1, SegmentType.Straight)
         Segments.Add(s1)
         EdgeSegments.Add(s1)
 
         Dim poly0 As New Polygon
-        poly0.Type = PolygonType.Structural
+        poly0.Type = PolygonType.InvertedArc
         poly0.Segments = Segments
         poly0.MaterialIndexProperty = _MaterialIndexProperty
         Polygons.Add(poly0)

@@ -207,12 +207,12 @@ Public Class LPolygon
 
             If Me.IsMirror Then
                 'arc earlier
-                l6_7 = New Segment(Points(7), Points(6), SegmentType.arc, Points(9))
+                l6_7 = New Segment(Points(7), Points(6), SegmentType.CircleArc, Points(9))
                 l7_3 = New Segment(Points(6), Points(3))
                 l3_6 = New Segment(Points(3), Points(7))
             Else
                 'arc later
-                l6_7 = New Segment(Points(6), Points(7), SegmentType.arc, Points(9))
+                l6_7 = New Segment(Points(6), Points(7), SegmentType.CircleArc, Points(9))
                 l7_3 = New Segment(Points(7), Points(3))
                 l3_6 = New Segment(Points(3), Points(6))
             End If
@@ -222,7 +222,7 @@ Public Class LPolygon
             ListWithPolygonSegments.Add(l7_3)
             ListWithPolygonSegments.Add(l3_6)
             p.Segments = ListWithPolygonSegments
-            p.Type = PolygonType.Fillet
+            p.Type = PolygonType.InvertedArc
             p.MaterialIndexProperty = _MaterialIndexProperty
             Polygons.Add(p)
             Segments.AddRange(ListWithPolygonSegments)

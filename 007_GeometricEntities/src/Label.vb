@@ -72,7 +72,7 @@ Public Class Label
     End Function
 
     Public Function DiagonalSegment() As Segment
-        Return New Segment(New Point(xmin, ymin), New Point(xmax, ymax), SegmentType.Line, Nothing)
+        Return New Segment(New Point(xmin, ymin), New Point(xmax, ymax), SegmentType.Straight, Nothing)
     End Function
     Public Sub Draw(g As Graphics)
         Try
@@ -154,17 +154,17 @@ Public Class Label
             g.ResetTransform()
 
             g.DrawLine(New Pen(LineColorToUse, 1), _
-                       P1_LabelSurroundBox_DeviceOnly.x, P1_LabelSurroundBox_DeviceOnly.y, _
-                       P2_LabelSurroundBox_DeviceOnly.x, P2_LabelSurroundBox_DeviceOnly.y)
+                       CSng(P1_LabelSurroundBox_DeviceOnly.x), CSng(P1_LabelSurroundBox_DeviceOnly.y), _
+                       CSng(P2_LabelSurroundBox_DeviceOnly.x), CSng(P2_LabelSurroundBox_DeviceOnly.y))
             g.DrawLine(New Pen(LineColorToUse, 1), _
-                       P2_LabelSurroundBox_DeviceOnly.x, P2_LabelSurroundBox_DeviceOnly.y, _
-                       P3_LabelSurroundBox_DeviceOnly.x, P3_LabelSurroundBox_DeviceOnly.y)
+                       CSng(P2_LabelSurroundBox_DeviceOnly.x), CSng(P2_LabelSurroundBox_DeviceOnly.y), _
+                       CSng(P3_LabelSurroundBox_DeviceOnly.x), CSng(P3_LabelSurroundBox_DeviceOnly.y))
             g.DrawLine(New Pen(LineColorToUse, 1), _
-                       P3_LabelSurroundBox_DeviceOnly.x, P3_LabelSurroundBox_DeviceOnly.y, _
-                       P4_LabelSurroundBox_DeviceOnly.x, P4_LabelSurroundBox_DeviceOnly.y)
+                       CSng(P3_LabelSurroundBox_DeviceOnly.x), CSng(P3_LabelSurroundBox_DeviceOnly.y), _
+                       CSng(P4_LabelSurroundBox_DeviceOnly.x), CSng(P4_LabelSurroundBox_DeviceOnly.y))
             g.DrawLine(New Pen(LineColorToUse, 1), _
-                       P4_LabelSurroundBox_DeviceOnly.x, P4_LabelSurroundBox_DeviceOnly.y, _
-                       P1_LabelSurroundBox_DeviceOnly.x, P1_LabelSurroundBox_DeviceOnly.y)
+                       CSng(P4_LabelSurroundBox_DeviceOnly.x), CSng(P4_LabelSurroundBox_DeviceOnly.y), _
+                       CSng(P1_LabelSurroundBox_DeviceOnly.x), CSng(P1_LabelSurroundBox_DeviceOnly.y))
 
             Dim p As Pen = New Pen(LineColorToUse, 1)
             p.StartCap = Drawing2D.LineCap.ArrowAnchor
@@ -172,7 +172,7 @@ Public Class Label
             p.CustomStartCap = New Drawing2D.AdjustableArrowCap(capSize, capSize, False)
             'use below to display arrow (DEVICE)
             If HitTest(ArrowPoint) = False Then
-                g.DrawLine(p, ParrayF(0).X, ParrayF(0).Y, P_Line_end.x, P_Line_end.y)
+                g.DrawLine(p, ParrayF(0).X, ParrayF(0).Y, CSng(P_Line_end.x), CSng(P_Line_end.y))
             End If
             g.DrawString(LabelText, Font, New SolidBrush(TextColorToUse), ParrayF(1).X - textSize.Width / 2, _
                          ParrayF(1).Y - textSize.Height / 2)

@@ -205,16 +205,16 @@
         EdgeSegments = New List(Of Geometry.Segment)
         Polygons = New List(Of Geometry.Polygon)
         For i As Integer = 2 To Pts.Count
-            Dim seg As New Geometry.Segment(Pts(i - 2), Pts(i - 1), Geometry.SegmentType.Line, Nothing)
+            Dim seg As New Geometry.Segment(Pts(i - 2), Pts(i - 1), Geometry.SegmentType.Straight, Nothing)
             Segments.Add(seg)
             EdgeSegments.Add(seg)
         Next
         If Pts.Count = 0 Then Exit Sub
-        Dim seg2 As New Geometry.Segment(Pts(Pts.Count - 1), Pts(0), Geometry.SegmentType.Line, Nothing)
+        Dim seg2 As New Geometry.Segment(Pts(Pts.Count - 1), Pts(0), Geometry.SegmentType.Straight, Nothing)
         Segments.Add(seg2)
         EdgeSegments.Add(seg2)
         Dim Pol As New Geometry.Polygon
-        Pol.Type = Geometry.PolygonType.Inclusion
+        Pol.Type = Geometry.PolygonType.Normal
         Pol.Segments = Segments
         Pol.MaterialIndexProperty = Me._MaterialIndexProperty
         Polygons.Add(Pol)

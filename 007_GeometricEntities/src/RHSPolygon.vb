@@ -184,10 +184,10 @@ Partial Public Class RHSPolygon
             tmp.Add(s4)
             tmppol.Segments = tmp
             ' This is the sharp-cornered solid. When r2 > 0, the four corner pieces below are
-            ' typed HOLE with material -1 over the region between each sharp corner and its
+            ' typed InvertedArc with material -1 over the region between each sharp corner and its
             ' fillet.
             tmppol.MaterialIndexProperty = Me._MaterialIndexProperty
-            tmppol.Type = Geometry.PolygonType.POLYGON
+            tmppol.Type = Geometry.PolygonType.Normal
             Me.Polygons.Add(tmppol)
 
             Dim s5, s6, s7, s8, s9, s10, s11, s12, s12a As Segment 'segments interior angles
@@ -200,11 +200,11 @@ Partial Public Class RHSPolygon
                 ' winding as in the unmirrored case. The two straight sides always return from the
                 ' arc's end through the sharp corner to its start.
                 If Me.IsMirror Then
-                    s5 = New Segment(Points(5), Points(4), Geometry.SegmentType.CIRCLE_ARC, Points(24))
+                    s5 = New Segment(Points(5), Points(4), Geometry.SegmentType.CircleArc, Points(24))
                     s6 = New Segment(Points(4), Points(1))
                     s7 = New Segment(Points(1), Points(5))
                 Else
-                    s5 = New Segment(Points(4), Points(5), Geometry.SegmentType.CIRCLE_ARC, Points(24))
+                    s5 = New Segment(Points(4), Points(5), Geometry.SegmentType.CircleArc, Points(24))
                     s6 = New Segment(Points(5), Points(1))
                     s7 = New Segment(Points(1), Points(4))
                 End If
@@ -214,17 +214,17 @@ Partial Public Class RHSPolygon
                 l5.Add(s7)
                 pol5.Segments = l5
                 pol5.MaterialIndexProperty = -1
-                pol5.Type = Geometry.PolygonType.HOLE
+                pol5.Type = Geometry.PolygonType.InvertedArc
                 Polygons.Add(pol5)
 
                 Dim pol6 As New Polygon
                 Dim l6 As New List(Of Segment)
                 If Me.IsMirror Then
-                    s8 = New Segment(Points(7), Points(6), Geometry.SegmentType.CIRCLE_ARC, Points(25))
+                    s8 = New Segment(Points(7), Points(6), Geometry.SegmentType.CircleArc, Points(25))
                     s9 = New Segment(Points(6), Points(2))
                     s10 = New Segment(Points(2), Points(7))
                 Else
-                    s8 = New Segment(Points(6), Points(7), Geometry.SegmentType.CIRCLE_ARC, Points(25))
+                    s8 = New Segment(Points(6), Points(7), Geometry.SegmentType.CircleArc, Points(25))
                     s9 = New Segment(Points(7), Points(2))
                     s10 = New Segment(Points(2), Points(6))
                 End If
@@ -235,17 +235,17 @@ Partial Public Class RHSPolygon
                 l6.Add(s10)
                 pol6.Segments = l6
                 pol6.MaterialIndexProperty = -1
-                pol6.Type = Geometry.PolygonType.HOLE
+                pol6.Type = Geometry.PolygonType.InvertedArc
                 Me.Polygons.Add(pol6)
 
                 Dim pol7 As New Polygon
                 Dim l7 As New List(Of Segment)
                 If Me.IsMirror Then
-                    s11 = New Segment(Points(9), Points(8), Geometry.SegmentType.CIRCLE_ARC, Points(26))
+                    s11 = New Segment(Points(9), Points(8), Geometry.SegmentType.CircleArc, Points(26))
                     s12 = New Segment(Points(8), Points(3))
                     s12a = New Segment(Points(3), Points(9))
                 Else
-                    s11 = New Segment(Points(8), Points(9), Geometry.SegmentType.CIRCLE_ARC, Points(26))
+                    s11 = New Segment(Points(8), Points(9), Geometry.SegmentType.CircleArc, Points(26))
                     s12 = New Segment(Points(9), Points(3))
                     s12a = New Segment(Points(3), Points(8))
                 End If
@@ -255,17 +255,17 @@ Partial Public Class RHSPolygon
                 l7.Add(s12a)
                 pol7.Segments = l7
                 pol7.MaterialIndexProperty = -1
-                pol7.Type = Geometry.PolygonType.HOLE
+                pol7.Type = Geometry.PolygonType.InvertedArc
                 Me.Polygons.Add(pol7)
 
                 Dim pol8 As New Polygon
                 Dim l8 As New List(Of Segment)
                 If Me.IsMirror Then
-                    s8 = New Segment(Points(11), Points(10), Geometry.SegmentType.CIRCLE_ARC, Points(27))
+                    s8 = New Segment(Points(11), Points(10), Geometry.SegmentType.CircleArc, Points(27))
                     s9 = New Segment(Points(10), Points(0))
                     s10 = New Segment(Points(0), Points(11))
                 Else
-                    s8 = New Segment(Points(10), Points(11), Geometry.SegmentType.CIRCLE_ARC, Points(27))
+                    s8 = New Segment(Points(10), Points(11), Geometry.SegmentType.CircleArc, Points(27))
                     s9 = New Segment(Points(11), Points(0))
                     s10 = New Segment(Points(0), Points(10))
                 End If
@@ -275,7 +275,7 @@ Partial Public Class RHSPolygon
                 l8.Add(s10)
                 pol8.Segments = l8
                 pol8.MaterialIndexProperty = -1
-                pol8.Type = Geometry.PolygonType.HOLE
+                pol8.Type = Geometry.PolygonType.InvertedArc
                 Me.Polygons.Add(pol8)
             End If
 
@@ -293,11 +293,11 @@ Partial Public Class RHSPolygon
             s16 = New Segment(Points(15), Points(12))
             holeSegments.Add(s16)
             holePoly.Segments = holeSegments
-            ' The inner sharp rectangle has no material (-1) and is typed POLYGON. The inner
+            ' The inner sharp rectangle has no material (-1) and is typed Normal. The inner
             ' corner pieces below carry the section's material index, unlike the outer ones, while
-            ' being typed HOLE.
+            ' being typed InvertedArc.
             holePoly.MaterialIndexProperty = -1
-            holePoly.Type = Geometry.PolygonType.POLYGON
+            holePoly.Type = Geometry.PolygonType.Normal
             Me.Polygons.Add(holePoly)
             ' With r1 = 0 the inner void keeps sharp corners and no inner arcs are added.
             If Me.r1 > 0 Then
@@ -305,11 +305,11 @@ Partial Public Class RHSPolygon
                 Dim pol9 As New Polygon
                 Dim l9 As New List(Of Segment)
                 If Me.IsMirror Then
-                    s17 = New Segment(Points(17), Points(16), Geometry.SegmentType.CIRCLE_ARC, Points(28))
+                    s17 = New Segment(Points(17), Points(16), Geometry.SegmentType.CircleArc, Points(28))
                     s18 = New Segment(Points(16), Points(13))
                     s19 = New Segment(Points(13), Points(17))
                 Else
-                    s17 = New Segment(Points(16), Points(17), Geometry.SegmentType.CIRCLE_ARC, Points(28))
+                    s17 = New Segment(Points(16), Points(17), Geometry.SegmentType.CircleArc, Points(28))
                     s18 = New Segment(Points(17), Points(13))
                     s19 = New Segment(Points(13), Points(16))
                 End If
@@ -319,19 +319,19 @@ Partial Public Class RHSPolygon
                 l9.Add(s19)
                 pol9.Segments = l9
                 pol9.MaterialIndexProperty = Me._MaterialIndexProperty
-                pol9.Type = Geometry.PolygonType.HOLE
+                pol9.Type = Geometry.PolygonType.InvertedArc
                 Me.Polygons.Add(pol9)
 
                 Dim pol10 As New Polygon
                 Dim l10 As New List(Of Segment)
                 Dim s21, s22 As Segment
                 If Me.IsMirror Then
-                    s20 = New Segment(Points(19), Points(18), Geometry.SegmentType.CIRCLE_ARC, Points(29))
+                    s20 = New Segment(Points(19), Points(18), Geometry.SegmentType.CircleArc, Points(29))
                     s21 = New Segment(Points(18), Points(14))
                     s22 = New Segment(Points(14), Points(19))
                 Else
 
-                    s20 = New Segment(Points(18), Points(19), Geometry.SegmentType.CIRCLE_ARC, Points(29))
+                    s20 = New Segment(Points(18), Points(19), Geometry.SegmentType.CircleArc, Points(29))
                     s21 = New Segment(Points(19), Points(14))
                     s22 = New Segment(Points(14), Points(18))
                 End If
@@ -342,19 +342,19 @@ Partial Public Class RHSPolygon
                 l10.Add(s22)
                 pol10.Segments = l10
                 pol10.MaterialIndexProperty = Me._MaterialIndexProperty
-                pol10.Type = Geometry.PolygonType.HOLE
+                pol10.Type = Geometry.PolygonType.InvertedArc
                 Me.Polygons.Add(pol10)
 
                 Dim pol11 As New Polygon
                 Dim l11 As New List(Of Segment)
                 Dim s23, s24, s25 As Segment
                 If Me.IsMirror Then
-                    s23 = New Segment(Points(21), Points(20), Geometry.SegmentType.CIRCLE_ARC, Points(30))
+                    s23 = New Segment(Points(21), Points(20), Geometry.SegmentType.CircleArc, Points(30))
                     s24 = New Segment(Points(20), Points(15))
                     s25 = New Segment(Points(15), Points(21))
                 Else
 
-                    s23 = New Segment(Points(20), Points(21), Geometry.SegmentType.CIRCLE_ARC, Points(30))
+                    s23 = New Segment(Points(20), Points(21), Geometry.SegmentType.CircleArc, Points(30))
                     s24 = New Segment(Points(21), Points(15))
                     s25 = New Segment(Points(15), Points(20))
                 End If
@@ -365,19 +365,19 @@ Partial Public Class RHSPolygon
                 l11.Add(s25)
                 pol11.Segments = l11
                 pol11.MaterialIndexProperty = Me._MaterialIndexProperty
-                pol11.Type = Geometry.PolygonType.HOLE
+                pol11.Type = Geometry.PolygonType.InvertedArc
                 Me.Polygons.Add(pol11)
 
                 Dim pol12 As New Polygon
                 Dim l12 As New List(Of Segment)
                 Dim s26, s27, s28 As Segment
                 If Me.IsMirror Then
-                    s26 = New Segment(Points(23), Points(22), Geometry.SegmentType.CIRCLE_ARC, Points(31))
+                    s26 = New Segment(Points(23), Points(22), Geometry.SegmentType.CircleArc, Points(31))
                     s27 = New Segment(Points(22), Points(12))
                     s28 = New Segment(Points(12), Points(23))
                 Else
 
-                    s26 = New Segment(Points(22), Points(23), Geometry.SegmentType.CIRCLE_ARC, Points(31))
+                    s26 = New Segment(Points(22), Points(23), Geometry.SegmentType.CircleArc, Points(31))
                     s27 = New Segment(Points(23), Points(12))
                     s28 = New Segment(Points(12), Points(22))
                 End If
@@ -388,7 +388,7 @@ Partial Public Class RHSPolygon
                 l12.Add(s28)
                 pol12.Segments = l12
                 pol12.MaterialIndexProperty = Me._MaterialIndexProperty
-                pol12.Type = Geometry.PolygonType.HOLE
+                pol12.Type = Geometry.PolygonType.InvertedArc
                 Me.Polygons.Add(pol12)
 
 
@@ -427,15 +427,15 @@ Partial Public Class RHSPolygon
         Dim u2 As New Polygon
         Dim s2, s3, s4, s5, s6, s7, s8, s9 As Segment
         Dim s12, s13, s14, s15, s16, s17, s18, s19 As Segment
-        s2 = New Segment(Points(4), Points(5), Geometry.SegmentType.CIRCLE_ARC, Points(24))
+        s2 = New Segment(Points(4), Points(5), Geometry.SegmentType.CircleArc, Points(24))
         s3 = New Segment(Points(5), Points(10))
-        s4 = New Segment(Points(10), Points(11), Geometry.SegmentType.CIRCLE_ARC, Points(27))
+        s4 = New Segment(Points(10), Points(11), Geometry.SegmentType.CircleArc, Points(27))
         s5 = New Segment(Points(11), Points(8))
-        s6 = New Segment(Points(8), Points(9), Geometry.SegmentType.CIRCLE_ARC, Points(26))
+        s6 = New Segment(Points(8), Points(9), Geometry.SegmentType.CircleArc, Points(26))
         s7 = New Segment(Points(9), Points(6))
-        s8 = New Segment(Points(6), Points(7), Geometry.SegmentType.CIRCLE_ARC, Points(25))
+        s8 = New Segment(Points(6), Points(7), Geometry.SegmentType.CircleArc, Points(25))
         s9 = New Segment(Points(7), Points(4))
-        u1.Type = Geometry.PolygonType.POLYGON
+        u1.Type = Geometry.PolygonType.Normal
         u1.Segments.Add(s2)
         u1.Segments.Add(s3)
         u1.Segments.Add(s4)
@@ -445,15 +445,15 @@ Partial Public Class RHSPolygon
         u1.Segments.Add(s8)
         u1.Segments.Add(s9)
 
-        s12 = New Segment(Points(16), Points(17), Geometry.SegmentType.CIRCLE_ARC, Points(28))
+        s12 = New Segment(Points(16), Points(17), Geometry.SegmentType.CircleArc, Points(28))
         s13 = New Segment(Points(17), Points(22))
-        s14 = New Segment(Points(22), Points(23), Geometry.SegmentType.CIRCLE_ARC, Points(31))
+        s14 = New Segment(Points(22), Points(23), Geometry.SegmentType.CircleArc, Points(31))
         s15 = New Segment(Points(23), Points(20))
-        s16 = New Segment(Points(20), Points(21), Geometry.SegmentType.CIRCLE_ARC, Points(30))
+        s16 = New Segment(Points(20), Points(21), Geometry.SegmentType.CircleArc, Points(30))
         s17 = New Segment(Points(21), Points(18))
-        s18 = New Segment(Points(18), Points(19), Geometry.SegmentType.CIRCLE_ARC, Points(29))
+        s18 = New Segment(Points(18), Points(19), Geometry.SegmentType.CircleArc, Points(29))
         s19 = New Segment(Points(19), Points(16))
-        u2.Type = Geometry.PolygonType.POLYGON
+        u2.Type = Geometry.PolygonType.Normal
         u2.Segments.Add(s12)
         u2.Segments.Add(s13)
         u2.Segments.Add(s14)

@@ -144,7 +144,7 @@ Public Class ReinforcementCircle
         ' A reinforced circle is represented by multiple polygon with circular segments
         _Circles = New List(Of Circle)
 
-        Dim MainSegment As New Segment(PointOther, PointOther, SegmentType.Arc, PointCenter)
+        Dim MainSegment As New Segment(PointOther, PointOther, SegmentType.CircleArc, PointCenter)
 
         ' The sign is the opposite of the rectangle's test, but the result matches: by default
         ' the ring moves inward by OffsetToRebarCenter, and InsertRebarLineOnTop moves it
@@ -155,7 +155,7 @@ Public Class ReinforcementCircle
         ' 0.05 give 0.25 / 0.3 ≈ 0.833, a ring radius of 0.25. PointOther must differ from
         ' PointCenter, because R is the divisor.
         Dim ScaledPoint As Point = Tools.FindNewP2AfterScale(PointCenter, PointOther, (outwards * OffsetToRebarCenter + MainSegment.Radius) / MainSegment.Radius)
-        _ParallelSegment = New SingleSegment(New Segment(ScaledPoint, ScaledPoint, SegmentType.Arc, PointCenter))
+        _ParallelSegment = New SingleSegment(New Segment(ScaledPoint, ScaledPoint, SegmentType.CircleArc, PointCenter))
 
         Dim rebarCircle As New Circle(ScaledPoint, UnitsConverter.ConvertLength(Rebar.Diameter, Units.RebarDiameter, Units.Length), Units)
         rebarCircle.MaterialIndexProperty = MaterialIndexProperty
@@ -195,12 +195,12 @@ Public Class ReinforcementCircle
         Polygons = New List(Of Polygon)
         For Each c As Circle In _Circles
             Dim refPoint As New Point(c.Center.x + c.Diameter / 2, c.Center.y)
-            Dim refSeg As New Segment(refPoint, refPoint, SegmentType.Arc, c.Center)
+            Dim refSeg As New Segment(refPoint, refPoint, SegmentType.CircleArc, c.Center)
             Segments.Add(refSeg)
             EdgeSegments.Add(refSeg)
             Dim poly As New Polygon
             poly.IsReinforcement = True
-            poly.Type = PolygonType.InputElement
+            poly.Type = PolygonType.DoubleArc
             poly.KeepConstantDuringDesign = KeepConstantDuringDesign
             poly.GrowFactor = GrowFactor
             Dim segs As New List(Of Segment)

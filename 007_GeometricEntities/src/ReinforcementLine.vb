@@ -178,7 +178,7 @@ Public Class ReinforcementLine
     Private Sub CreateCircles()
         _Circles = New List(Of Circle)
         Dim length As Double = DistanceBetweenPoints(Point1, Point2)
-        Dim Seg As New Segment(Point1, Point2, SegmentType.Line, Nothing)
+        Dim Seg As New Segment(Point1, Point2, SegmentType.Straight, Nothing)
 
         ' Bars go to the positive side of Point1-Point2 when InsertRebarLineOnTop is set and
         ' to the negative side otherwise.
@@ -258,7 +258,7 @@ Public Class ReinforcementLine
             ' The segment starts and ends at the same rim point, to the right of the centre,
             ' which marks a full circle about c.Center.
             Dim P As New Point(c.Center.x + c.Diameter / 2, c.Center.y)
-            Dim S As New Segment(P, P, SegmentType.Circle, c.Center)
+            Dim S As New Segment(P, P, SegmentType.CircleArc, c.Center)
             Segments.Add(S)
             EdgeSegments.Add(S)
 
@@ -266,7 +266,7 @@ Public Class ReinforcementLine
             Poly.IsReinforcement = True
             Poly.KeepConstantDuringDesign = KeepConstantDuringDesign
             Poly.GrowFactor = GrowFactor
-            Poly.Type = PolygonType.Ordinary
+            Poly.Type = PolygonType.DoubleArc
             Dim CircleSegments As New List(Of Segment) From {S}
             Poly.Segments = CircleSegments
             Poly.MaterialIndexProperty = _MaterialIndexProperty

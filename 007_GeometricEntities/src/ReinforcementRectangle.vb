@@ -204,7 +204,7 @@ Public Class ReinforcementRectangle
         ' A reinforced rectangle is represented by circular reinforcements
         _Circles = New List(Of Circle)
 
-        Dim MainSegment As New Segment(Point2, Point2, SegmentType.Arc, Point1)
+        Dim MainSegment As New Segment(Point2, Point2, SegmentType.CircleArc, Point1)
 
         ' A value of 1 moves the lines inside the rectangle by OffsetToRebarCenter; -1 moves
         ' them outside.
@@ -219,16 +219,16 @@ Public Class ReinforcementRectangle
         ' Top line, running left to right. Each line's P1 is its left or lower end, and the
         ' spacing loops below count from P1.
         Dim parSeg1 As New SingleSegment(New Segment(New Point(ScaledPoint1.x + outwards * OffsetToRebarCenter, ScaledPoint1.y - outwards * OffsetToRebarCenter), _
-                                                     New Point(ScaledPoint2.x - outwards * OffsetToRebarCenter, ScaledPoint1.y - outwards * OffsetToRebarCenter), SegmentType.Line, Nothing))
+                                                     New Point(ScaledPoint2.x - outwards * OffsetToRebarCenter, ScaledPoint1.y - outwards * OffsetToRebarCenter), SegmentType.Straight, Nothing))
         ' Bottom line, running left to right.
         Dim parSeg2 As New SingleSegment(New Segment(New Point(ScaledPoint1.x + outwards * OffsetToRebarCenter, ScaledPoint2.y + outwards * OffsetToRebarCenter), _
-                                                     New Point(ScaledPoint2.x - outwards * OffsetToRebarCenter, ScaledPoint2.y + outwards * OffsetToRebarCenter), SegmentType.Line, Nothing))
+                                                     New Point(ScaledPoint2.x - outwards * OffsetToRebarCenter, ScaledPoint2.y + outwards * OffsetToRebarCenter), SegmentType.Straight, Nothing))
         ' Left line, running bottom to top.
         Dim parSeg3 As New SingleSegment(New Segment(New Point(ScaledPoint1.x + outwards * OffsetToRebarCenter, ScaledPoint2.y + outwards * OffsetToRebarCenter), _
-                                                     New Point(ScaledPoint1.x + outwards * OffsetToRebarCenter, ScaledPoint1.y - outwards * OffsetToRebarCenter), SegmentType.Line, Nothing))
+                                                     New Point(ScaledPoint1.x + outwards * OffsetToRebarCenter, ScaledPoint1.y - outwards * OffsetToRebarCenter), SegmentType.Straight, Nothing))
         ' Right line, running bottom to top.
         Dim parSeg4 As New SingleSegment(New Segment(New Point(ScaledPoint2.x - outwards * OffsetToRebarCenter, ScaledPoint2.y + outwards * OffsetToRebarCenter), _
-                                                     New Point(ScaledPoint2.x - outwards * OffsetToRebarCenter, ScaledPoint1.y - outwards * OffsetToRebarCenter), SegmentType.Line, Nothing))
+                                                     New Point(ScaledPoint2.x - outwards * OffsetToRebarCenter, ScaledPoint1.y - outwards * OffsetToRebarCenter), SegmentType.Straight, Nothing))
         _ParallelSegment = New List(Of SingleSegment)
         With _ParallelSegment
             .Add(parSeg1)
@@ -261,26 +261,22 @@ Public Class ReinforcementRectangle
 
             Dim rebarCircleC11 As Circle = rebarCircleCorner.Clone
             rebarCircleC11.Rebar = cornerRebar
-            rebarCircleC11.Center.x = parSeg1.Seg.P1.x
-            rebarCircleC11.Center.y = parSeg1.Seg.P1.y
+            rebarCircleC11.Center = New Point(parSeg1.Seg.P1.x, parSeg1.Seg.P1.y)
             Me._Circles.Add(rebarCircleC11)
 
             Dim rebarCircleC12 As Circle = rebarCircleCorner.Clone
             rebarCircleC12.Rebar = cornerRebar
-            rebarCircleC12.Center.x = parSeg1.Seg.P2.x
-            rebarCircleC12.Center.y = parSeg1.Seg.P2.y
+            rebarCircleC12.Center = New Point(parSeg1.Seg.P2.x, parSeg1.Seg.P2.y)
             Me._Circles.Add(rebarCircleC12)
 
             Dim rebarCircleC21 As Circle = rebarCircleCorner.Clone
             rebarCircleC21.Rebar = cornerRebar
-            rebarCircleC21.Center.x = parSeg2.Seg.P1.x
-            rebarCircleC21.Center.y = parSeg2.Seg.P1.y
+            rebarCircleC21.Center = New Point(parSeg2.Seg.P1.x, parSeg2.Seg.P1.y)
             Me._Circles.Add(rebarCircleC21)
 
             Dim rebarCircleC22 As Circle = rebarCircleCorner.Clone
             rebarCircleC22.Rebar = cornerRebar
-            rebarCircleC22.Center.x = parSeg2.Seg.P2.x
-            rebarCircleC22.Center.y = parSeg2.Seg.P2.y
+            rebarCircleC22.Center = New Point(parSeg2.Seg.P2.x, parSeg2.Seg.P2.y)
             Me._Circles.Add(rebarCircleC22)
         End If
 
@@ -293,13 +289,11 @@ Public Class ReinforcementRectangle
         For i As Int32 = 1 To RebarNrHorizontal
             Dim nextX As Double = parSeg1.Seg.P1.x + i * LengthH / (RebarNrHorizontal + 1)
             Dim rebarCircleH1 As Circle = rebarCircle.Clone
-            rebarCircleH1.Center.x = nextX
-            rebarCircleH1.Center.y = parSeg1.Seg.P1.y
+            rebarCircleH1.Center = New Point(nextX, parSeg1.Seg.P1.y)
             Me._Circles.Add(rebarCircleH1)
             ' The bottom bar shares the top bar's x.
             Dim rebarCircleH2 As Circle = rebarCircle.Clone
-            rebarCircleH2.Center.x = nextX
-            rebarCircleH2.Center.y = parSeg2.Seg.P1.y
+            rebarCircleH2.Center = New Point(nextX, parSeg2.Seg.P1.y)
             Me._Circles.Add(rebarCircleH2)
         Next
         ' The vertical lines use the same spacing, measured upward from their lower end.
@@ -307,12 +301,10 @@ Public Class ReinforcementRectangle
         For i As Int32 = 1 To RebarNrVertical
             Dim nextY As Double = parSeg3.Seg.P1.y + i * LengthV / (RebarNrVertical + 1)
             Dim rebarCircleV1 As Circle = rebarCircle.Clone
-            rebarCircleV1.Center.x = parSeg3.Seg.P1.x
-            rebarCircleV1.Center.y = nextY
+            rebarCircleV1.Center = New Point(parSeg3.Seg.P1.x, nextY)
             Me._Circles.Add(rebarCircleV1)
             Dim rebarCircleV2 As Circle = rebarCircle.Clone
-            rebarCircleV2.Center.x = parSeg4.Seg.P1.x
-            rebarCircleV2.Center.y = nextY
+            rebarCircleV2.Center = New Point(parSeg4.Seg.P1.x, nextY)
             Me._Circles.Add(rebarCircleV2)
         Next
     End Sub
@@ -331,12 +323,12 @@ Public Class ReinforcementRectangle
         Dim polyIndex As Int32 = 1
         For Each c As Circle In _Circles
             Dim refPoint As New Point(c.Center.x + c.Diameter / 2, c.Center.y)
-            Dim refSeg As New Segment(refPoint, refPoint, SegmentType.Arc, c.Center)
+            Dim refSeg As New Segment(refPoint, refPoint, SegmentType.CircleArc, c.Center)
             Segments.Add(refSeg)
             EdgeSegments.Add(refSeg)
             Dim poly As New Polygon
             poly.IsReinforcement = True
-            poly.Type = PolygonType.InputElement
+            poly.Type = PolygonType.DoubleArc
             poly.KeepConstantDuringDesign = KeepConstantDuringDesign
             ' polyIndex counts from 1, so indexes 1 to 4 are exactly the corner bars when
             ' PlaceRebarsAtCorners is on.

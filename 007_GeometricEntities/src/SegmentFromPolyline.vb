@@ -101,39 +101,39 @@ Public Class SegmentFromPolyline
             ' that were never filled.
             For i As Integer = 2 To PtsUp.GetLength(0)
                 If PtsUp(i - 2) IsNot Nothing And PtsUp(i - 1) IsNot Nothing Then
-                    Segments.Add(New Segment(PtsUp(i - 2), PtsUp(i - 1), SegmentType.Line, Nothing))
-                    EdgeSegments.Add(New Segment(PtsUp(i - 2), PtsUp(i - 1), SegmentType.Line, Nothing))
+                    Segments.Add(New Segment(PtsUp(i - 2), PtsUp(i - 1), SegmentType.Straight, Nothing))
+                    EdgeSegments.Add(New Segment(PtsUp(i - 2), PtsUp(i - 1), SegmentType.Straight, Nothing))
                 End If
             Next
             ' On a closed polyline the seam between the two edges goes into Segments only, so
             ' it closes the polygon but is not an edge.
             If _isClosed Then
                 If PtsUp(0) IsNot Nothing And PtsDown(0) IsNot Nothing Then
-                    Segments.Add(New Segment(PtsUp(0), PtsDown(0), SegmentType.Line, Nothing))
+                    Segments.Add(New Segment(PtsUp(0), PtsDown(0), SegmentType.Straight, Nothing))
                 End If
             Else
                 If PtsUp(PtsUp.GetLength(0) - 1) IsNot Nothing And PtsDown(PtsDown.GetLength(0) - 1) IsNot Nothing Then
-                    Segments.Add(New Segment(PtsUp(PtsUp.GetLength(0) - 1), PtsDown(PtsDown.GetLength(0) - 1), SegmentType.Line, Nothing))
-                    EdgeSegments.Add(New Segment(PtsUp(PtsUp.GetLength(0) - 1), PtsDown(PtsDown.GetLength(0) - 1), SegmentType.Line, Nothing))
+                    Segments.Add(New Segment(PtsUp(PtsUp.GetLength(0) - 1), PtsDown(PtsDown.GetLength(0) - 1), SegmentType.Straight, Nothing))
+                    EdgeSegments.Add(New Segment(PtsUp(PtsUp.GetLength(0) - 1), PtsDown(PtsDown.GetLength(0) - 1), SegmentType.Straight, Nothing))
                 End If
             End If
             For i As Integer = PtsDown.GetLength(0) To 2 Step -1
                 If PtsDown(i - 1) IsNot Nothing And PtsDown(i - 2) IsNot Nothing Then
-                    Segments.Add(New Segment(PtsDown(i - 1), PtsDown(i - 2), SegmentType.Line, Nothing))
-                    EdgeSegments.Add(New Segment(PtsDown(i - 1), PtsDown(i - 2), SegmentType.Line, Nothing))
+                    Segments.Add(New Segment(PtsDown(i - 1), PtsDown(i - 2), SegmentType.Straight, Nothing))
+                    EdgeSegments.Add(New Segment(PtsDown(i - 1), PtsDown(i - 2), SegmentType.Straight, Nothing))
                 End If
             Next
             If _isClosed Then
                 If PtsDown(0) IsNot Nothing And PtsUp(0) IsNot Nothing Then
-                    Segments.Add(New Segment(PtsDown(0), PtsUp(0), SegmentType.Line, Nothing))
+                    Segments.Add(New Segment(PtsDown(0), PtsUp(0), SegmentType.Straight, Nothing))
                 End If
             Else
                 If PtsDown(0) IsNot Nothing And PtsUp(0) IsNot Nothing Then
-                    Segments.Add(New Segment(PtsDown(0), PtsUp(0), SegmentType.Line, Nothing))
+                    Segments.Add(New Segment(PtsDown(0), PtsUp(0), SegmentType.Straight, Nothing))
                 End If
             End If
             ' The polygon uses the full Segments list, seams included.
-            Dim Poly As New Polygon(Segments, MaterialIndexProperty, PolygonType.Ordinary)
+            Dim Poly As New Polygon(Segments, MaterialIndexProperty, PolygonType.Normal)
             Polygons.Add(Poly)
 
         End If

@@ -24,7 +24,7 @@ Public Class SingleSegment
     ''' </summary>
     Public Sub Draw(ByVal g As Graphics, ByVal Pen As Pen)
         Try
-            If Me.Seg.Type = SegmentType.arc AndAlso Me.Seg.Radius < Geometry.GeometricParameters.ZeroDist Then
+            If Me.Seg.Type = SegmentType.CircleArc AndAlso Me.Seg.Radius < Geometry.GeometricParameters.ZeroDist Then
                 Exit Sub
             End If
             ' All four points go through one TransformPoints call. For a line, c and sw stay at
@@ -34,7 +34,7 @@ Public Class SingleSegment
             args(0).Y = Me.Seg.P1.y
             args(1).X = Me.Seg.P2.x
             args(1).Y = Me.Seg.P2.y
-            If Me.Seg.Type = SegmentType.arc Then
+            If Me.Seg.Type = SegmentType.CircleArc Then
                 c.X = Me.Seg.ArcCenter.x
                 c.Y = Me.Seg.ArcCenter.y
                 sw.X = Me.Seg.ArcCenter.x - Me.Seg.Radius
@@ -50,7 +50,7 @@ Public Class SingleSegment
             GS = g.Save()
             g.ResetTransform()
 
-            If Me.Seg.Type = SegmentType.line Then
+            If Me.Seg.Type = SegmentType.Straight Then
                 g.DrawLine(Pen, args(0), args(1))
             Else
 

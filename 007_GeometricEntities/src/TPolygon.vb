@@ -215,7 +215,7 @@ Public Class TPolygon
         ' Geometry.Polygon 0
         Dim poly0 As New Polygon
 
-        ' Polygon 0 is the outline 1-2-3-4-5-6-7-8 without fillets, typed Void. Segments s1, s4,
+        ' Polygon 0 is the outline 1-2-3-4-5-6-7-8 without fillets, typed Normal. Segments s1, s4,
         ' s7 and s8 (flange ends, web bottom, flange top) are edges in every case.
         Dim s1 As New Segment(Points(1), Points(2))
         EdgeSegments.Add(s1)
@@ -241,7 +241,7 @@ Public Class TPolygon
 
         poly0.Segments = pl0
         poly0.MaterialIndexProperty = _MaterialIndexProperty
-        poly0.Type = PolygonType.Void
+        poly0.Type = PolygonType.Normal
 
         Polygons.Add(poly0)
         Segments.AddRange(pl0)
@@ -261,13 +261,13 @@ Public Class TPolygon
             ' Mirroring reverses orientation, so each arc's start and end are swapped to keep the
             ' fillet triangle wound the same way.
             If Me.IsMirror Then
-                s1_1 = New Segment(Points(10), Points(9), SegmentType.ArcSegment, Points(11))
+                s1_1 = New Segment(Points(10), Points(9), SegmentType.CircleArc, Points(11))
                 s1_2 = New Segment(Points(9), Points(3))
                 s1_3 = New Segment(Points(3), Points(10))
             Else
                 ' The left fillet is arc 9→10 around center 11, then straight legs 10→3 along the
                 ' flange underside and 3→9 along the web side.
-                s1_1 = New Segment(Points(9), Points(10), SegmentType.ArcSegment, Points(11))
+                s1_1 = New Segment(Points(9), Points(10), SegmentType.CircleArc, Points(11))
                 s1_2 = New Segment(Points(10), Points(3))
                 s1_3 = New Segment(Points(3), Points(9))
             End If
@@ -278,7 +278,7 @@ Public Class TPolygon
             pl1.Add(s1_3)
 
             poly1.Segments = pl1
-            poly1.Type = PolygonType.Structural
+            poly1.Type = PolygonType.InvertedArc
             poly1.MaterialIndexProperty = _MaterialIndexProperty
 
             Polygons.Add(poly1)
@@ -293,12 +293,12 @@ Public Class TPolygon
 
             If IsMirror() Then
 
-                s2_1 = New Segment(Points(13), Points(12), SegmentType.ArcSegment, Points(14))
+                s2_1 = New Segment(Points(13), Points(12), SegmentType.CircleArc, Points(14))
                 s2_2 = New Segment(Points(12), Points(6))
                 s2_3 = New Segment(Points(6), Points(13))
             Else
                 ' The right fillet mirrors the left: arc 12→13 around 14, then legs 13→6 and 6→12.
-                s2_1 = New Segment(Points(12), Points(13), SegmentType.ArcSegment, Points(14))
+                s2_1 = New Segment(Points(12), Points(13), SegmentType.CircleArc, Points(14))
                 s2_2 = New Segment(Points(13), Points(6))
                 s2_3 = New Segment(Points(6), Points(12))
             End If
@@ -309,7 +309,7 @@ Public Class TPolygon
             pl2.Add(s2_3)
 
             poly2.Segments = pl2
-            poly2.Type = PolygonType.Structural
+            poly2.Type = PolygonType.InvertedArc
             poly2.MaterialIndexProperty = _MaterialIndexProperty
 
             Polygons.Add(poly2)

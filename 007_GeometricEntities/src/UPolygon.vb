@@ -188,7 +188,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
         PolySegments.Add(seg78)
         PolySegments.Add(seg81)
         Polygon.Segments = PolySegments : Polygon.MaterialIndexProperty = _MaterialIndexProperty
-        Polygon.Type = PolygonType.MAIN_POLYGON : Polygons.Add(Polygon)
+        Polygon.Type = PolygonType.Normal : Polygons.Add(Polygon)
 
         Segments.AddRange(PolySegments)
 
@@ -198,12 +198,12 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Dim seg91, seg910, seg106 As Segment
             'Sub-polygon
             If IsMirror() Then
-                seg91 = New Segment(Points(10), Points(9), SegmentType.ARC, Points(11))
+                seg91 = New Segment(Points(10), Points(9), SegmentType.CircleArc, Points(11))
                 EdgeSegments.Add(seg91)
                 seg910 = New Segment(Points(9), Points(5))
                 seg106 = New Segment(Points(5), Points(10))
             Else
-                seg91 = New Segment(Points(9), Points(10), SegmentType.ARC, Points(11))
+                seg91 = New Segment(Points(9), Points(10), SegmentType.CircleArc, Points(11))
                 EdgeSegments.Add(seg91)
                 seg910 = New Segment(Points(10), Points(5))
                 seg106 = New Segment(Points(5), Points(9))
@@ -212,19 +212,19 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
 
             PolySegments1.Add(seg910)
             PolySegments1.Add(seg106)
-            Polygon1.Segments = PolySegments1 : Polygon1.Type = PolygonType.VOID_POLYGON : Polygon1.MaterialIndexProperty = _MaterialIndexProperty
+            Polygon1.Segments = PolySegments1 : Polygon1.Type = PolygonType.InvertedArc : Polygon1.MaterialIndexProperty = _MaterialIndexProperty
             Polygons.Add(Polygon1)
 
             Dim PolySegments2 As New List(Of Segment)
             Dim Polygon2 As New Polygon
             Dim seg1213, seg136, seg612 As Segment
             If IsMirror() Then
-                seg1213 = New Segment(Points(13), Points(12), SegmentType.ARC, Points(14))
+                seg1213 = New Segment(Points(13), Points(12), SegmentType.CircleArc, Points(14))
                 EdgeSegments.Add(seg1213)
                 seg136 = New Segment(Points(12), Points(6))
                 seg612 = New Segment(Points(6), Points(13))
             Else
-                seg1213 = New Segment(Points(12), Points(13), SegmentType.ARC, Points(14))
+                seg1213 = New Segment(Points(12), Points(13), SegmentType.CircleArc, Points(14))
                 EdgeSegments.Add(seg1213)
                 seg136 = New Segment(Points(13), Points(6))
                 seg612 = New Segment(Points(6), Points(12))
@@ -232,7 +232,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             PolySegments2.Add(seg1213)
             PolySegments2.Add(seg136)
             PolySegments2.Add(seg612)
-            Polygon2.Segments = PolySegments2 : Polygon2.Type = PolygonType.VOID_POLYGON : Polygon2.MaterialIndexProperty = _MaterialIndexProperty
+            Polygon2.Segments = PolySegments2 : Polygon2.Type = PolygonType.InvertedArc : Polygon2.MaterialIndexProperty = _MaterialIndexProperty
             Polygons.Add(Polygon2)
 
             Segments.AddRange(PolySegments1)

@@ -70,10 +70,10 @@ Public Class InteractionDataCreator
             ' Without codeBased all three segments stay empty, so the titles carry no resistance
             ' notation or code name.
             If codeBased Then
-                If CurrentLoadCase.Type = InteractionType.PMyMz Then
+                If CurrentLoadCase.Type = InteractionType.NMy Then
                     ' These five regulations use the φPn/φMn notation. Every other regulation gets
                     ' Nrd/Mrd.
-                    If RCCode.Regulation = ReinforcedConcreteCode.NTC2008 Or RCCode.Regulation = ReinforcedConcreteCode.NTC2018 Or RCCode.Regulation = ReinforcedConcreteCode.Eurocode2 Or RCCode.Regulation = ReinforcedConcreteCode.CIRC2005 Or RCCode.Regulation = ReinforcedConcreteCode.ACI318_14 Then
+                    If RCCode.Regulation = ReinforcedConcreteCode.EUROCODE_2_2004 Or RCCode.Regulation = ReinforcedConcreteCode.ACI_318_19 Then
                         ' Gives text such as " (φPn - φMn,<horizontal axis> as per <code name>)",
                         ' which is appended to the chart title.
                         additionalTitleSegmentPMM = " (φPn - φMn," + Section.UserViewOptions.AxesConvention.getHorAxisName() + " as per " + RCCode.name() + ")"
@@ -84,8 +84,8 @@ Public Class InteractionDataCreator
                         additionalTitleSegmentM = " (Mrd," + Section.UserViewOptions.AxesConvention.getHorAxisName() + ")"
                         additionalTitleSegmentP = " (Nrd)"
                     End If
-                ElseIf CurrentLoadCase.Type = InteractionType.PMzMy Then
-                    If RCCode.Regulation = ReinforcedConcreteCode.NTC2008 Or RCCode.Regulation = ReinforcedConcreteCode.NTC2018 Or RCCode.Regulation = ReinforcedConcreteCode.Eurocode2 Or RCCode.Regulation = ReinforcedConcreteCode.CIRC2005 Or RCCode.Regulation = ReinforcedConcreteCode.ACI318_14 Then
+                ElseIf CurrentLoadCase.Type = InteractionType.NMz Then
+                    If RCCode.Regulation = ReinforcedConcreteCode.EUROCODE_2_2004 Or RCCode.Regulation = ReinforcedConcreteCode.ACI_318_19 Then
                         additionalTitleSegmentPMM = " (φPn - φMn," + Section.UserViewOptions.AxesConvention.getVerAxisName() + " as per " + RCCode.name() + ")"
                         additionalTitleSegmentM = " (φMn," + Section.UserViewOptions.AxesConvention.getVerAxisName() + ")"
                         additionalTitleSegmentP = " (φPn)"
@@ -98,7 +98,7 @@ Public Class InteractionDataCreator
 
                     ' This branch covers every type other than the two P-M ones, which is the
                     ' moment-moment diagram.
-                    If RCCode.Regulation = ReinforcedConcreteCode.NTC2008 Or RCCode.Regulation = ReinforcedConcreteCode.NTC2018 Or RCCode.Regulation = ReinforcedConcreteCode.Eurocode2 Or RCCode.Regulation = ReinforcedConcreteCode.CIRC2005 Or RCCode.Regulation = ReinforcedConcreteCode.ACI318_14 Then
+                    If RCCode.Regulation = ReinforcedConcreteCode.EUROCODE_2_2004 Or RCCode.Regulation = ReinforcedConcreteCode.ACI_318_19 Then
                         additionalTitleSegmentPMM = " (φMn," + Section.UserViewOptions.AxesConvention.getHorAxisName() + " - φMn," + Section.UserViewOptions.AxesConvention.getVerAxisName() + " as per " + RCCode.name() + ")"
                         additionalTitleSegmentM = " (φMn," + Section.UserViewOptions.AxesConvention.getHorAxisName() + ")"
                         additionalTitleSegmentP = " (φMn," + Section.UserViewOptions.AxesConvention.getVerAxisName() + ")"
@@ -112,13 +112,13 @@ Public Class InteractionDataCreator
             End If
 
 
-            If CurrentLoadCase.Type = InteractionType.PMyMz Then
+            If CurrentLoadCase.Type = InteractionType.NMy Then
 
                 .Title.Text = "Axial force - Moment about " + Section.UserViewOptions.AxesConvention.getHorAxisName() + additionalTitleSegmentPMM + " - " + CurrentLoadCase.Name
                 .XAxis.Title.Text = "Moment about " + Section.UserViewOptions.AxesConvention.getHorAxisName() + additionalTitleSegmentM & " [" & Section.Units.Moment_string & "]"
                 .YAxis.Title.Text = "Axial force" + additionalTitleSegmentP + " [" + Section.Units.Force_string & "]"
 
-            ElseIf CurrentLoadCase.Type = InteractionType.PMzMy Then
+            ElseIf CurrentLoadCase.Type = InteractionType.NMz Then
 
                 .Title.Text = "Axial force - Moment about " + Section.UserViewOptions.AxesConvention.getVerAxisName() + additionalTitleSegmentPMM + " - " + CurrentLoadCase.Name
                 .XAxis.Title.Text = "Moment about " + Section.UserViewOptions.AxesConvention.getVerAxisName() + additionalTitleSegmentM & " [" & Section.Units.Moment_string & "]"
@@ -130,10 +130,10 @@ Public Class InteractionDataCreator
                 .YAxis.Title.Text = "Moment about " + Section.UserViewOptions.AxesConvention.getVerAxisName() + additionalTitleSegmentP + " [" + Section.Units.Moment_string & "]"
 
             End If
-            .cameraImage = My.Resources.cam
+            Dim cameraImage As New ImageObj(My.Resources.cam, New RectangleF(0.96F, 0.01F, 0.03F, 0.04F), CoordType.PaneFraction, AlignH.Left, AlignV.Top)
 
             ' The camera icon appears only on screen and is left out of the saved image.
-            .showCameraImage = Not [forReport]
+            If Not [forReport] AndAlso Not .GraphObjList.Exists(Function(o) TypeOf o Is ImageObj) Then .GraphObjList.Add(cameraImage)
             ' When true, ZedGraph scales fonts with the pane size, so the report image of
             ' imageWidth by imageHeight gets proportionate text. On screen the user's font sizes
             ' stay fixed.
@@ -166,10 +166,10 @@ Public Class InteractionDataCreator
 
             ' Curve data is chosen by the results type, while the titles above are chosen by the
             ' load case type. Both must agree, or the axes are labelled for a different diagram.
-            If CurrentResults.Type = InteractionType.PMyMz Or CurrentResults.Type = InteractionType.PMzMy Then
-                ' Parameter variation draws only the first curve, so valuesPMM must hold at least
+            If CurrentResults.Type = InteractionType.NMy Or CurrentResults.Type = InteractionType.NMz Then
+                ' No variation draws only the first curve, so valuesPMM must hold at least
                 ' one entry. Its legend label is hidden because there is nothing to tell apart.
-                If CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.Parameter Then
+                If CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.NoVariation Then
                     Dim c = CurrentResults.valuesPMM(0).color
                     Dim List As New PointPairList
                     ' The loop is 1-based and reads index i - 1. My_values and Mz_values must hold
@@ -178,7 +178,7 @@ Public Class InteractionDataCreator
                         Dim Mx, N As Double
                         ' For PMyMz the X value is My, and otherwise it is Mz. Mx only holds the
                         ' chosen moment.
-                        If CurrentResults.Type = InteractionType.PMyMz Then
+                        If CurrentResults.Type = InteractionType.NMy Then
                             Mx = CurrentResults.valuesPMM(0).InteractionSurface.My_values(i - 1)
                         Else
                             Mx = CurrentResults.valuesPMM(0).InteractionSurface.Mz_values(i - 1)
@@ -200,15 +200,15 @@ Public Class InteractionDataCreator
                     myCurve.Symbol.Border.IsVisible = True
                     myCurve.Symbol.Fill = New Fill(Color.Firebrick)
                     myCurve.Label.IsVisible = False
-                ElseIf CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.StrainPlain Then
-                    ' Every strain-plane curve is drawn with its own colour and a visible ρ label.
+                ElseIf CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.ReinforcementRatio Then
+                    ' Every reinforcement-ratio curve is drawn with its own colour and a visible ρ label.
                     ' Any other variation leaves the pane with no curves.
                     For Each Curve As Results.SingleInteractionCurvePMM In CurrentResults.valuesPMM
                         Dim c = Curve.color
                         Dim List As New PointPairList
                         For i As Integer = 1 To Curve.InteractionSurface.N_values.Count
                             Dim Mx, N As Double
-                            If CurrentResults.Type = InteractionType.PMyMz Then
+                            If CurrentResults.Type = InteractionType.NMy Then
                                 Mx = Curve.InteractionSurface.My_values(i - 1)
                             Else
                                 Mx = Curve.InteractionSurface.Mz_values(i - 1)
@@ -229,9 +229,9 @@ Public Class InteractionDataCreator
                     Next
                 End If
             ElseIf CurrentResults.Type = InteractionType.MyMz Then
-                ' MM with Parameter variation also draws only the first curve, so valuesMM must
+                ' MM with no variation also draws only the first curve, so valuesMM must
                 ' not be empty.
-                If CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.Parameter Then
+                If CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.NoVariation Then
                     Dim c = CurrentResults.valuesMM(0).color
                     Dim List As New PointPairList
                     For i As Integer = 1 To CurrentResults.valuesMM(0).InteractionList.My_values.Count
@@ -253,7 +253,7 @@ Public Class InteractionDataCreator
                     myCurve.Symbol.Border.IsVisible = True
                     myCurve.Symbol.Fill = New Fill(Color.Firebrick)
                     myCurve.Label.IsVisible = False
-                ElseIf CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.LoadCases Then
+                ElseIf CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.AxialForce Then
                     For Each Curve As Results.SingleInteractionCurveMM In CurrentResults.valuesMM
                         Dim c = Curve.color
                         Dim List As New PointPairList
@@ -274,7 +274,7 @@ Public Class InteractionDataCreator
                         myCurve.Symbol.Fill = New Fill(Color.Firebrick)
                         myCurve.Label.IsVisible = True
                     Next
-                ElseIf CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.StrainPlain Then
+                ElseIf CurrentLoadCase.Variation = Parameters.LoadCaseInteraction.ValueToVary.ReinforcementRatio Then
                     For Each Curve As Results.SingleInteractionCurveMM In CurrentResults.valuesMM
                         Dim c = Curve.color
                         Dim List As New PointPairList

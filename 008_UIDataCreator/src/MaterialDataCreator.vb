@@ -50,9 +50,9 @@ Public Class MaterialDataCreator
         myPane.CurveList.Clear()
 
         'Sets the Camera image if you choose the option to save images
-        myPane.cameraImage = My.Resources.cam
+        Dim cameraImage As New ImageObj(My.Resources.cam, New RectangleF(0.96F, 0.01F, 0.03F, 0.04F), CoordType.PaneFraction, AlignH.Left, AlignV.Top)
         ' The camera icon appears only on screen, so saved images never contain it.
-        myPane.showCameraImage = Not forReport
+        If Not forReport AndAlso Not myPane.GraphObjList.Exists(Function(o) TypeOf o Is ImageObj) Then myPane.GraphObjList.Add(cameraImage)
 
         'Generally, it is preferred that Mouse Pan and Zoom be disabled when 
         'adding Custom Context Menu items because it is easy for the user

@@ -20,7 +20,7 @@ Public Class MomentCurvatureDataCreator
     End Sub
 
     ''' <summary>
-    ''' A Biaxial load case plots axial force against strain; any other type plots moment against
+    ''' An Axial load case plots axial force against strain; any other type plots moment against
     ''' curvature. With forReport a new off-screen control of imageWidth by imageHeight is drawn and
     ''' saved as a JPEG to imageFileNameReport. Otherwise ZedGraph1 on screen is used.
     ''' </summary>
@@ -81,7 +81,7 @@ Public Class MomentCurvatureDataCreator
 
 
         'Set title and axes titles
-        If CurrentLoadCase.Type = LoadCaseMomentCurvature.MomentCurvatureType.Biaxial Then
+        If CurrentLoadCase.Type = LoadCaseMomentCurvature.MomentCurvatureType.Axial Then
             myPane.Title.Text = "Axial force - Strain Curve (" + CurrentLoadCase.Name + ")"
             myPane.XAxis.Title.Text = "Strain"
             myPane.YAxis.Title.Text = "Axial force [" + Section.Units.Force_string + "]"
@@ -92,9 +92,9 @@ Public Class MomentCurvatureDataCreator
         End If
 
         'Sets the Camera image if you choose the option to save images
-        myPane.cameraImage = My.Resources.cam
+        Dim cameraImage As New ImageObj(My.Resources.cam, New RectangleF(0.96F, 0.01F, 0.03F, 0.04F), CoordType.PaneFraction, AlignH.Left, AlignV.Top)
 
-        myPane.showCameraImage = Not forReport
+        If Not forReport AndAlso Not myPane.GraphObjList.Exists(Function(o) TypeOf o Is ImageObj) Then myPane.GraphObjList.Add(cameraImage)
         ' Fonts scale with the pane size only for report images, so text stays in proportion to
         ' the fixed image size. On screen the set sizes are kept.
         myPane.IsFontsScaled = forReport
@@ -135,9 +135,9 @@ Public Class MomentCurvatureDataCreator
         ' when curvature varies. Any other Variation leaves the prefix and legend empty.
         Dim VariationValue As String = ""
 
-        If CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.No Or CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.N_const Then
+        If CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.AxialForce Or CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.NoVariation Then
             VariationValue = "N"
-        ElseIf CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.Curvature Then
+        ElseIf CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.ReinforcementRatio Then
             VariationValue = "ρ"
         End If
 
@@ -158,11 +158,11 @@ Public Class MomentCurvatureDataCreator
 
             Dim strLegend As String = ""
 
-            If CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.No Or CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.N_const Then
+            If CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.AxialForce Or CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.NoVariation Then
                 ' Axial force values carry the force unit; curvature values are written without a
                 ' unit.
                 strLegend = VariationValue + "=" + Number.ConvertToString(Results.value) + " " + Section.Units.Force_string
-            ElseIf CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.Curvature Then
+            ElseIf CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.ReinforcementRatio Then
                 strLegend = VariationValue + "=" + Number.ConvertToString(Results.value)
             End If
 
@@ -176,7 +176,7 @@ Public Class MomentCurvatureDataCreator
             myCurve.Symbol.Fill = New Fill(Color.Firebrick)
 
             ' Legend entries are hidden when the axial force is held constant.
-            myCurve.Label.IsVisible = CurrentLoadCase.Variation <> LoadCaseMomentCurvature.ValueToVary.N_const
+            myCurve.Label.IsVisible = CurrentLoadCase.Variation <> LoadCaseMomentCurvature.ValueToVary.NoVariation
 
             ' An empty result set gets no end marks, since ppl(0) would throw on an empty list.
             If ppl.Count > 0 Then

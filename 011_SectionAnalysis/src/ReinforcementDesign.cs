@@ -92,7 +92,7 @@ namespace SectionAnalysis
 
             // We will verify intersection of the line with each segment of the M-N curve
             // This is a line connecting (Myed,Mz,ed) to the centre of the interaction curve:
-            Segment LinhaPorOrigem = new Segment(new Point(Mz0, My0), new Point(Myed, Mzed), SegmentType.line);
+            Segment LinhaPorOrigem = new Segment(new Point(Mz0, My0), new Point(Myed, Mzed), SegmentType.Straight);
             // Runs from iPoint 2 to Count+1 so that the last pass closes the polygon from the last
             // vertex back to vertex 0.
             for (int iPoint = 2; iPoint <= curve.My_values.Count + 1; iPoint++)
@@ -105,7 +105,7 @@ namespace SectionAnalysis
 
                 if (iPoint == curve.My_values.Count + 1)
                 {
-                    SecaoMN = new Segment(new Point(curve.My_values[iPoint - 2], curve.Mz_values[iPoint - 2]), new Point(curve.My_values[0], curve.Mz_values[0]), SegmentType.line);
+                    SecaoMN = new Segment(new Point(curve.My_values[iPoint - 2], curve.Mz_values[iPoint - 2]), new Point(curve.My_values[0], curve.Mz_values[0]), SegmentType.Straight);
 
                     e0_i = curve.e0s[iPoint - 2];
                     phi_i = curve.phis[iPoint - 2];
@@ -116,7 +116,7 @@ namespace SectionAnalysis
                 }
                 else
                 {
-                    SecaoMN = new Segment(new Point(curve.My_values[iPoint - 2], curve.Mz_values[iPoint - 2]), new Point(curve.My_values[iPoint - 1], curve.Mz_values[iPoint - 1]), SegmentType.line);
+                    SecaoMN = new Segment(new Point(curve.My_values[iPoint - 2], curve.Mz_values[iPoint - 2]), new Point(curve.My_values[iPoint - 1], curve.Mz_values[iPoint - 1]), SegmentType.Straight);
 
                     e0_i = curve.e0s[iPoint - 2];
                     phi_i = curve.phis[iPoint - 2];

@@ -446,7 +446,7 @@ namespace SectionAnalysis
                     // A horizontal line at yi spanning the full x range of the created strips.
                     // Intersecting it with the left and right sides gives the corner points of the
                     // cut.
-                    Segment LL = new Segment(new Point(clPcr.minx, yi), new Point(clPcr.maxx, yi), SegmentType.Line, null);
+                    Segment LL = new Segment(new Point(clPcr.minx, yi), new Point(clPcr.maxx, yi), SegmentType.Straight, null);
                     Point _P = null;
                     Point _P2 = null;
                     bool insideline;
@@ -637,9 +637,9 @@ namespace SectionAnalysis
             MomentForce_CurvatureStrainResults res = new MomentForce_CurvatureStrainResults(lCase.Name);
             res.values = new List<SingleMomentForce_CurvatureStrainCurve>();
 
-            if (lCase.Type == LoadCaseMomentCurvature.MomentCurvatureType.UnsymmetricBending)
+            if (lCase.Type == LoadCaseMomentCurvature.MomentCurvatureType.Axial)
             {
-                if (lCase.Variation == LoadCaseMomentCurvature.ValueToVary.Nothing)
+                if (lCase.Variation == LoadCaseMomentCurvature.ValueToVary.NoVariation)
                 {
                     List<double> e_phis = new List<double>();
                     List<double> forces = new List<double>();
@@ -812,16 +812,16 @@ namespace SectionAnalysis
             else
             {
                 double thetaRad = 0;
-                if (lCase.Type == LoadCaseMomentCurvature.MomentCurvatureType.Strong_Axis_Bending)
+                if (lCase.Type == LoadCaseMomentCurvature.MomentCurvatureType.AboutY)
                 {
                     thetaRad = (Math.PI * lCase.CustomAngle) / 180;
                 }
-                else if (lCase.Type == LoadCaseMomentCurvature.MomentCurvatureType.Weak_Axis_Bending)
+                else if (lCase.Type == LoadCaseMomentCurvature.MomentCurvatureType.AboutZ)
                 {
                     thetaRad = (Math.PI * (lCase.CustomAngle + 90)) / 180;
                 }
 
-                if (lCase.Variation == LoadCaseMomentCurvature.ValueToVary.Nothing)
+                if (lCase.Variation == LoadCaseMomentCurvature.ValueToVary.NoVariation)
                 {
                     List<double> e_phis = new List<double>();
                     List<double> forces = new List<double>();
@@ -1805,9 +1805,9 @@ namespace SectionAnalysis
 
             InteractionResults res = new InteractionResults(lCase.Name);
             res.Type = lCase.Type;
-            if (lCase.Type == LoadCaseInteraction.InteractionType.PMM || lCase.Type == LoadCaseInteraction.InteractionType.PMM_unit)
+            if (lCase.Type == LoadCaseInteraction.InteractionType.NMy || lCase.Type == LoadCaseInteraction.InteractionType.NMz)
             {
-                if (lCase.Variation == LoadCaseInteraction.ValueToVary.Nothing)
+                if (lCase.Variation == LoadCaseInteraction.ValueToVary.NoVariation)
                 {
                     //Calculate
                     res.valuesPMM = new List<SingleInteractionCurvePMM>();
@@ -1820,7 +1820,7 @@ namespace SectionAnalysis
                     {
                         for (int i = 1; i <= interMN.N_values.Count; i++)
                         {
-                            if (lCase.Type == LoadCaseInteraction.InteractionType.PMM)
+                            if (lCase.Type == LoadCaseInteraction.InteractionType.NMy)
                             {
                                 points.Add(new Point_phi(interMN.My_values[i - 1], interMN.N_values[i - 1], interMN.phiFactors[i - 1]));
                             }
@@ -1840,7 +1840,7 @@ namespace SectionAnalysis
                     newInteractionCurve.InteractionSurface = new SingleInteractionCurvePMM.InteractionMN();
                     foreach (Point_phi pphi in boundaryPointsOfConvex)
                     {
-                        if (lCase.Type == LoadCaseInteraction.InteractionType.PMM)
+                        if (lCase.Type == LoadCaseInteraction.InteractionType.NMy)
                         {
                             newInteractionCurve.InteractionSurface.My_values.Add(pphi.x);
                         }
@@ -1885,7 +1885,7 @@ namespace SectionAnalysis
                         {
                             for (int i = 1; i <= interMN.N_values.Count; i++)
                             {
-                                if (lCase.Type == LoadCaseInteraction.InteractionType.PMM)
+                                if (lCase.Type == LoadCaseInteraction.InteractionType.NMy)
                                 {
                                     points.Add(new Point_phi(interMN.My_values[i - 1], interMN.N_values[i - 1], interMN.phiFactors[i - 1]));
                                 }
@@ -1906,7 +1906,7 @@ namespace SectionAnalysis
                             newInteractionCurve.InteractionSurface = new SingleInteractionCurvePMM.InteractionMN();
                             foreach (Point_phi pphi in boundaryPointsOfConvex)
                             {
-                                if (lCase.Type == LoadCaseInteraction.InteractionType.PMM)
+                                if (lCase.Type == LoadCaseInteraction.InteractionType.NMy)
                                 {
                                     newInteractionCurve.InteractionSurface.My_values.Add(pphi.x);
                                 }
@@ -1936,9 +1936,9 @@ namespace SectionAnalysis
 
 
             }
-            else if (lCase.Type == LoadCaseInteraction.InteractionType.MM)
+            else if (lCase.Type == LoadCaseInteraction.InteractionType.MyMz)
             {
-                if (lCase.Variation == LoadCaseInteraction.ValueToVary.Nothing)
+                if (lCase.Variation == LoadCaseInteraction.ValueToVary.NoVariation)
                 {
                     res.valuesMM = new List<SingleInteractionCurveMM>();
 
@@ -2055,7 +2055,7 @@ namespace SectionAnalysis
             double MaxTensileStrainReinf = GetTensile_esu_fromAllReinf(CLPols);
 
             double Mu0 = 0, Mud = 0, Nuo = 0, Nuot = 0, Nub = 0;
-            if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS3600_18)
+            if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS_3600_18)
             {
                 calculate_Muo_Mud_AS3600(CLPols, theta, MaxCompressiveStrainConcBending, out Mu0, out Mud, out Nuo, out Nuot, out Nub);
             }
@@ -2123,23 +2123,23 @@ namespace SectionAnalysis
                 // is defined. Other codes fall back to calculate_PhiFactor.
                 if (r == max_rRoot)
                 {
-                    if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_08)
+                    if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_2017)
                     {
                         multiplier = ((ANP_AASHTO_LRFD_2017)analysisModel.AnalysisParams).phi_CompressionControlled;
                     }
-                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.UBC_97)
+                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.UBC97)
                     {
                         multiplier = ((ANP_UBC97)analysisModel.AnalysisParams).phi_AxialCompression_Or_AxialCompressionAndFlexure;
                     }
-                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS3600_18)
+                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS_3600_18)
                     {
                         multiplier = ((ANP_AS_3600_18)analysisModel.AnalysisParams).phi_CompressionControlled;
                     }
-                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_05)
+                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_19)
                     {
                         multiplier = ((ANP_ACI_318_05)analysisModel.AnalysisParams).phi_CompressionControlled;
                     }
-                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_06)
+                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_2006)
                     {
                         multiplier = ((ANP_NZS_3101_06)analysisModel.AnalysisParams).phi_Compression;
                     }
@@ -2239,7 +2239,7 @@ namespace SectionAnalysis
                 double MaxTensileStrainReinf = GetTensile_esu_fromAllReinf(CLPols);
 
                 double Mu0 = 0, Mud = 0, Nuo = 0, Nuot = 0, Nub = 0;
-                if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS3600_18)
+                if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS_3600_18)
                 {
                     calculate_Muo_Mud_AS3600(CLPols, theta, MaxCompressiveStrainConcBending, out Mu0, out Mud, out Nuo, out Nuot, out Nub);
                 }
@@ -2262,11 +2262,11 @@ namespace SectionAnalysis
                     NeutralAxisLocations(CLPols, h, static_d, yMax_conc, yMin_conc, yMax_reinf, yMin_reinf, theta, r, MaxTensileStrainReinf, MaxCompressiveStrainConcBending, MaxCompressiveStrainConcAxial,
                         YieldStrainLowerReinforcement, true, out _N, out _My, out _Mz, out _e0, out _phi, out NconcReinf);
                 }
-                else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_06 ||
-                         analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.UBC_97 ||
-                         analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS3600_18 ||
-                         analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_08 ||
-                         analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_05)
+                else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_2006 ||
+                         analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.UBC97 ||
+                         analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS_3600_18 ||
+                         analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_2017 ||
+                         analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_19)
                 {
                     double _phiFactor = 1;
                     double desiredN = N;
@@ -2614,7 +2614,7 @@ namespace SectionAnalysis
             if (IsConfined)
             {
                 MaxCompressiveStrainConcBending = analysisModel.AnalysisParams.AnalysisParams_ConcreteData.ecu_confinedFactor * (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.ecu);
-                if (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.CurveType_Compression == AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Sargin)
+                if (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.CurveType_Compression == AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Type7_Eurocode2SLS)
                 {
                     MaxCompressiveStrainConcAxial = analysisModel.AnalysisParams.AnalysisParams_ConcreteData.ec1_confinedFactor * (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.ec1);
                 }
@@ -2626,7 +2626,7 @@ namespace SectionAnalysis
             else
             {
                 MaxCompressiveStrainConcBending = (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.ecu);
-                if (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.CurveType_Compression == AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Sargin)
+                if (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.CurveType_Compression == AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Type7_Eurocode2SLS)
                 {
                     MaxCompressiveStrainConcAxial = (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.ec1);
                 }
@@ -2662,7 +2662,7 @@ namespace SectionAnalysis
                         // 0.06 = 0.79.
                         concCoef = Math.Max(0.67, 0.85 - 0.0015 * mat.fc / 1000);
                     }
-                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_06)
+                    else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_2006)
                     {
                         // Clamped to [0.75, 0.85]. Example: fc = 60000 gives 0.85 - 0.004 * 5 =
                         // 0.83.
@@ -2685,11 +2685,11 @@ namespace SectionAnalysis
                 counter++;
             }
             double Pn_max = 0;
-            if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_08)
+            if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_2017)
             {
 
                 double nonSpiralCoef;
-                if (((RCC_AASHTO_LRFD_2017)analysisModel.RCRegulation).StirrupType == RCC_AASHTO_LRFD_2017.Stirrup_Type.Spiral)
+                if (((RCC_AASHTO_LRFD_2017)analysisModel.RCRegulation).StirrupType == RCC_AASHTO_LRFD_2017.Stirrup_Type.Spirally)
                 {
                     nonSpiralCoef = 0.85;
                 }
@@ -2699,10 +2699,10 @@ namespace SectionAnalysis
                 }
                 Pn_max = nonSpiralCoef * (0.85 * Concrete_max_compressive_force + Reinf_compressive_force);
             }
-            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.UBC_97)
+            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.UBC97)
             {
                 double nonSpiralCoef;
-                if (((RCC_UBC97)analysisModel.RCRegulation).StirrupType == RCC_UBC97.Stirrup_Type.Spiral)
+                if (((RCC_UBC97)analysisModel.RCRegulation).StirrupType == RCC_UBC97.Stirrup_Type.Spirally)
                 {
                     nonSpiralCoef = 0.85;
                 }
@@ -2712,7 +2712,7 @@ namespace SectionAnalysis
                 }
                 Pn_max = nonSpiralCoef * (0.85 * Concrete_max_compressive_force + Reinf_compressive_force);
             }
-            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS3600_18)
+            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS_3600_18)
             {
                 double fc_max = double.MaxValue;
                 foreach (Material mat in analysisModel.Materials)
@@ -2740,7 +2740,7 @@ namespace SectionAnalysis
             else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.IS_456_2000)
             {
                 double nonSpiralCoef;
-                if (((RCC_IS_456_2000)analysisModel.RCRegulation).StirrupType == RCC_IS_456_2000.Stirrup_Type.Spiral)
+                if (((RCC_IS_456_2000)analysisModel.RCRegulation).StirrupType == RCC_IS_456_2000.Stirrup_Type.Spirally)
                 {
                     nonSpiralCoef = 1.05;
                     Pn_max = nonSpiralCoef * (0.4 * Concrete_max_compressive_force + 0.67 * Reinf_compressive_force);
@@ -2750,10 +2750,10 @@ namespace SectionAnalysis
                     Pn_max = (0.4 * Concrete_max_compressive_force + 0.67 * Reinf_compressive_force);
                 }
             }
-            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_05)
+            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_19)
             {
                 double nonSpiralCoef;
-                if (((RCC_ACI_318_05)analysisModel.RCRegulation).StirrupType == RCC_ACI_318_05.Stirrup_Type.Spiral)
+                if (((RCC_ACI_318_05)analysisModel.RCRegulation).StirrupType == RCC_ACI_318_05.Stirrup_Type.Spirally)
                 {
                     nonSpiralCoef = 0.85;
                 }
@@ -2768,7 +2768,7 @@ namespace SectionAnalysis
                 double phi_c = ((ANP_CSA_A233_19)analysisModel.AnalysisParams).phi_c;
                 double phi_s = ((ANP_CSA_A233_19)analysisModel.AnalysisParams).phi_s;
                 double nonSpiralCoef;
-                if (((RCC_CSA_A233_19)analysisModel.RCRegulation).StirrupType == RCC_CSA_A233_19.Stirrup_Type.Spiral)
+                if (((RCC_CSA_A233_19)analysisModel.RCRegulation).StirrupType == RCC_CSA_A233_19.Stirrup_Type.Spirally)
                 {
                     nonSpiralCoef = 0.85;
                 }
@@ -2778,9 +2778,9 @@ namespace SectionAnalysis
                 }
                 Pn_max = nonSpiralCoef * (phi_c * Concrete_max_compressive_force + phi_s * Reinf_compressive_force);
             }
-            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_06)
+            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_2006)
             {
-                if (((RCC_NZS_3101_06)analysisModel.RCRegulation).DuctilityClass == RCC_NZS_3101_06.Ductility_Class.Limted_Ductility)
+                if (((RCC_NZS_3101_06)analysisModel.RCRegulation).DuctilityClass == RCC_NZS_3101_06.Ductility_Class.DuctileLimited)
                 {
                     Pn_max = 0.7 * (Concrete_max_compressive_force + Reinf_compressive_force);
                 }
@@ -2797,9 +2797,9 @@ namespace SectionAnalysis
         {
             InteractionResults res = new InteractionResults(lCase.Name);
             res.Type = lCase.Type;
-            if (lCase.Type == LoadCaseInteraction.InteractionType.PMM || lCase.Type == LoadCaseInteraction.InteractionType.PMM_unit)
+            if (lCase.Type == LoadCaseInteraction.InteractionType.NMy || lCase.Type == LoadCaseInteraction.InteractionType.NMz)
             {
-                if (lCase.Variation == LoadCaseInteraction.ValueToVary.Nothing)
+                if (lCase.Variation == LoadCaseInteraction.ValueToVary.NoVariation)
                 {
                     //Calculate
                     res.valuesPMM = new List<SingleInteractionCurvePMM>();
@@ -2812,7 +2812,7 @@ namespace SectionAnalysis
                     {
                         for (int i = 1; i <= interMN.N_values.Count; i++)
                         {
-                            if (lCase.Type == LoadCaseInteraction.InteractionType.PMM)
+                            if (lCase.Type == LoadCaseInteraction.InteractionType.NMy)
                             {
                                 points.Add(new Point_phi(interMN.My_values[i - 1], interMN.N_values[i - 1]));
                             }
@@ -2832,7 +2832,7 @@ namespace SectionAnalysis
                     newInteractionCurve.InteractionSurface = new SingleInteractionCurvePMM.InteractionMN();
                     foreach (Point_phi pphi in boundaryPointsOfConvex)
                     {
-                        if (lCase.Type == LoadCaseInteraction.InteractionType.PMM)
+                        if (lCase.Type == LoadCaseInteraction.InteractionType.NMy)
                         {
                             newInteractionCurve.InteractionSurface.My_values.Add(pphi.x);
                         }
@@ -2872,7 +2872,7 @@ namespace SectionAnalysis
                         {
                             for (int i = 1; i <= interMN.N_values.Count; i++)
                             {
-                                if (lCase.Type == LoadCaseInteraction.InteractionType.PMM)
+                                if (lCase.Type == LoadCaseInteraction.InteractionType.NMy)
                                 {
                                     points.Add(new Point_phi(interMN.My_values[i - 1], interMN.N_values[i - 1]));
                                 }
@@ -2893,7 +2893,7 @@ namespace SectionAnalysis
                             newInteractionCurve.InteractionSurface = new SingleInteractionCurvePMM.InteractionMN();
                             foreach (Point_phi pphi in boundaryPointsOfConvex)
                             {
-                                if (lCase.Type == LoadCaseInteraction.InteractionType.PMM)
+                                if (lCase.Type == LoadCaseInteraction.InteractionType.NMy)
                                 {
                                     newInteractionCurve.InteractionSurface.My_values.Add(pphi.x);
                                 }
@@ -2920,9 +2920,9 @@ namespace SectionAnalysis
                     }
                 }
             }
-            else if (lCase.Type == LoadCaseInteraction.InteractionType.MM)
+            else if (lCase.Type == LoadCaseInteraction.InteractionType.MyMz)
             {
-                if (lCase.Variation == LoadCaseInteraction.ValueToVary.Nothing)
+                if (lCase.Variation == LoadCaseInteraction.ValueToVary.NoVariation)
                 {
                     res.valuesMM = new List<SingleInteractionCurveMM>();
 
@@ -4124,7 +4124,7 @@ namespace SectionAnalysis
                 {
                     //Note that the following code is ONLY correct when dealing with concrete.
                     //But, for other materials it can cause unexpected results since YieldedLeft/YieldedRight is for yield in tension while both ends are in compression.
-                    if (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.CurveType_Compression == AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Linear_Elastic_Perfectly_Plastic)
+                    if (analysisModel.AnalysisParams.AnalysisParams_ConcreteData.CurveType_Compression == AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Type3_Bilinear)
                     {
                         // For an elastic-perfectly-plastic concrete curve, crushing is judged by
                         // the confined ultimate strain. Other curve types rely on the yield flag
@@ -4677,17 +4677,17 @@ namespace SectionAnalysis
             {
                 return ((ANP_CSA_A233_19)analysisModel.AnalysisParams).phi_m;
             }
-            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_08 ||
-                     analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_05)
+            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_2017 ||
+                     analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_19)
             {
                 double multiplierMaxTension = 0;
                 double multiplierMaxCompression = 0;
-                if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_08)
+                if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AASHTO_LRFD_2017)
                 {
                     multiplierMaxTension = ((ANP_AASHTO_LRFD_2017)analysisModel.AnalysisParams).phi_CompressionControlled;
                     multiplierMaxCompression = ((ANP_AASHTO_LRFD_2017)analysisModel.AnalysisParams).phi_TensionControlled;
                 }
-                else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_05)
+                else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.ACI_318_19)
                 {
                     multiplierMaxTension = ((ANP_ACI_318_05)analysisModel.AnalysisParams).phi_CompressionControlled;
                     multiplierMaxCompression = ((ANP_ACI_318_05)analysisModel.AnalysisParams).phi_TensionControlled;
@@ -4709,7 +4709,7 @@ namespace SectionAnalysis
                     return multiplierMaxCompression - (multiplierMaxCompression - multiplierMaxTension) * (0.005 - minPositiveStrain) / (0.005 - MaxTensileStrainReinf);
                 }
             }
-            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS3600_18)
+            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.AS_3600_18)
             {
                 double phiTension = ((ANP_AS_3600_18)analysisModel.AnalysisParams).phi_TensionControlled;
                 double phiCompr = ((ANP_AS_3600_18)analysisModel.AnalysisParams).phi_CompressionControlled;
@@ -4763,7 +4763,7 @@ namespace SectionAnalysis
 
                 if (Math.Abs(N) < 0.01)
                 {
-                    if (((RCC_AS_3600_18)analysisModel.RCRegulation).ReinforcementDuctilityClass == RCC_AS_3600_18.Reinforcement_Ductility_Class.N)
+                    if (((RCC_AS_3600_18)analysisModel.RCRegulation).ReinforcementDuctilityClass == RCC_AS_3600_18.Reinforcement_Ductility_Class.Class_N)
                     {
                         // Class N: 1.24 - 13*g/12 clamped to [0.65, 0.85]. Example: g = 0.3 gives
                         // 0.915, clamped to 0.85. Other classes use 0.65.
@@ -4777,7 +4777,7 @@ namespace SectionAnalysis
                 else if (N > 0)
                 {
                     double prop_mult;
-                    if (((RCC_AS_3600_18)analysisModel.RCRegulation).ReinforcementDuctilityClass == RCC_AS_3600_18.Reinforcement_Ductility_Class.N)
+                    if (((RCC_AS_3600_18)analysisModel.RCRegulation).ReinforcementDuctilityClass == RCC_AS_3600_18.Reinforcement_Ductility_Class.Class_N)
                     {
                         prop_mult = Math.Min(Math.Max(1.24 - (13 * gArg / 12), 0.65), 0.85);
                     }
@@ -4801,7 +4801,7 @@ namespace SectionAnalysis
                     else
                     {
                         double max_mult;
-                        if (((RCC_AS_3600_18)analysisModel.RCRegulation).ReinforcementDuctilityClass == RCC_AS_3600_18.Reinforcement_Ductility_Class.N)
+                        if (((RCC_AS_3600_18)analysisModel.RCRegulation).ReinforcementDuctilityClass == RCC_AS_3600_18.Reinforcement_Ductility_Class.Class_N)
                         {
                             max_mult = Math.Min(Math.Max(1.24 - (13 * gArg / 12), 0.65), 0.85);
                         }
@@ -4814,7 +4814,7 @@ namespace SectionAnalysis
                 }
 
             }
-            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.UBC_97)
+            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.UBC97)
             {
                 ANP_UBC97 anp = ((ANP_UBC97)analysisModel.AnalysisParams);
                 if (Math.Abs(N) < 0.01)
@@ -4841,7 +4841,7 @@ namespace SectionAnalysis
                     }
                 }
             }
-            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_06)
+            else if (analysisModel.RCRegulation.Regulation == ReinforcedConcreteCode.NZS_3101_2006)
             {
                 ANP_NZS_3101_06 anp = ((ANP_NZS_3101_06)analysisModel.AnalysisParams);
                 if (N < 0)
@@ -4998,8 +4998,8 @@ namespace SectionAnalysis
             double yNew = yN - (xN - x) * secondBranchSlope;
 
             List<Point> interSec = new List<Point>();
-            Segment l1 = new Segment(new Point(0, 0), new Point(x, yNew), SegmentType.Line, null);
-            Segment l2 = new Segment(new Point(x, yNew), new Point(xN, yN), SegmentType.Line, null);
+            Segment l1 = new Segment(new Point(0, 0), new Point(x, yNew), SegmentType.Straight, null);
+            Segment l2 = new Segment(new Point(x, yNew), new Point(xN, yN), SegmentType.Straight, null);
             List<int> _indices = new List<int>();
             List<Point> InsertedPoints = new List<Point>();
             int insertedPoints = 0;
@@ -5007,7 +5007,7 @@ namespace SectionAnalysis
             {
                 Point p1 = new Point(_xs[i - 2], _ys[i - 2]);
                 Point p2 = new Point(_xs[i - 1], _ys[i - 1]);
-                Segment seg = new Segment(p1, p2, SegmentType.Line, null);
+                Segment seg = new Segment(p1, p2, SegmentType.Straight, null);
                 Point pp1;
                 Point pp2;
                 bool insideLine;
@@ -5064,12 +5064,12 @@ namespace SectionAnalysis
 
                     Polygon pol = new Polygon();
                     pol.MaterialIndexProperty = 0;
-                    pol.Type = PolygonType.Concrete;
+                    pol.Type = PolygonType.Normal;
                     for (int j = index_start + 1; j <= index_end; j++)
                     {
                         Point p1 = new Point(_xs[j - 1], _ys[j - 1]);
                         Point p2 = new Point(_xs[j], _ys[j]);
-                        Segment s = new Segment(p1, p2, SegmentType.Line, null);
+                        Segment s = new Segment(p1, p2, SegmentType.Straight, null);
                         pol.Segments.Add(s);
                     }
                     if (index_start != index_end)
@@ -5078,13 +5078,13 @@ namespace SectionAnalysis
                         if ((pol.Segments[0].P1.x <= x) && (pol.Segments[pol.Segments.Count - 1].P2.x >= x))
                         {
                             Point _p = new Point(x, yNew);
-                            Segment _s = new Segment(p.Clone(), _p, SegmentType.Line, null);
+                            Segment _s = new Segment(p.Clone(), _p, SegmentType.Straight, null);
                             pol.Segments.Add(_s);
                             p = _p.Clone();
                         }
 
                         Point _p2 = new Point(_xs[index_start], _ys[index_start]);
-                        Segment _s2 = new Segment(p, _p2, SegmentType.Line, null);
+                        Segment _s2 = new Segment(p, _p2, SegmentType.Straight, null);
                         pol.Segments.Add(_s2);
 
 

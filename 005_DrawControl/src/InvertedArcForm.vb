@@ -1,0 +1,73 @@
+''' <summary>
+''' Modeless input dialog of the drawing control. The control binds the text boxes, radio
+''' buttons, check boxes and ComboBox1 to its own points and form data, and reads
+''' DialogResult, CheckBoxHole and ComboBox1 when the dialog closes.
+''' </summary>
+Public Class InvertedArcForm
+
+    Public Locked As Boolean = False
+    Public Modifying As Boolean = False
+    Public units As Global.Parameters.Units
+    Public axesConvcention As Global.GeneralTools.AxesConvention
+
+    Public Event cancelAction()
+    Public Event UseCurrentCenterPoint()
+    Public Event UseCurrentPoint1()
+
+    Private Sub InvertedArcForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        If units IsNot Nothing Then
+            If axesConvcention IsNot Nothing Then
+                Me.LabelHor.Text = axesConvcention.getHorAxisName() & " [" & units.Length_string & "]"
+                Me.LabelVer.Text = axesConvcention.getVerAxisName() & " [" & units.Length_string & "]"
+            End If
+        End If
+        ' While inserting, the figure is finished by picking its points; OK only applies an edit.
+        Me.ButtonOK.Visible = Me.Modifying
+        Me.ButtonOK.Enabled = Not Me.Locked
+        ' While inserting, the first point is asked for first; the control shows the next buttons.
+        Me.CenterPointLabel(Not Me.Modifying)
+        Me.Point1Label(False)
+    End Sub
+
+    Public Sub CenterPointLabel(ByVal isVisible As Boolean)
+        Me.ButtonCenterPoint.Visible = isVisible
+    End Sub
+
+    Public Sub Point1Label(ByVal isVisible As Boolean)
+        Me.ButtonPoint1.Visible = isVisible
+    End Sub
+
+    Private Sub ButtonCenterPoint_Click(sender As Object, e As EventArgs) Handles ButtonCenterPoint.Click
+        RaiseEvent UseCurrentCenterPoint()
+    End Sub
+
+    Private Sub ButtonPoint1_Click(sender As Object, e As EventArgs) Handles ButtonPoint1.Click
+        RaiseEvent UseCurrentPoint1()
+    End Sub
+
+    Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        ' The control's FormClosing handler checks the data and may keep the dialog open.
+        Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The control cancels its action and closes this dialog; it is closed here only when no
+    ''' handler did so.
+    ''' </summary>
+    Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click
+        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        RaiseEvent cancelAction()
+        If Not Me.IsDisposed AndAlso Me.Visible Then Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' A close without OK or Cancel (window button, or the control closing the dialog) counts
+    ''' as Cancel. This runs before the FormClosing handlers.
+    ''' </summary>
+    Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
+        If Me.DialogResult = System.Windows.Forms.DialogResult.None Then Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        MyBase.OnFormClosing(e)
+    End Sub
+
+End Class

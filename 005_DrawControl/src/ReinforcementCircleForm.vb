@@ -1,0 +1,64 @@
+Imports GeneralTools
+
+''' <summary>
+''' Modeless input dialog for a reinforcement circle. The drawing control binds its fields, reacts to its
+''' events and applies the result when it closes.
+''' </summary>
+Public Class ReinforcementCircleForm
+
+    Public Locked As Boolean = False
+    Public Modifying As Boolean = False
+    Public units As Global.Parameters.Units
+    Public axesConvcention As AxesConvention
+
+    Public Event cancelAction()
+    Public Event UseCurrentPoint1()
+    Public Event UseCurrentPoint2()
+
+    ''' <summary>
+    ''' Shows the button that takes the typed first point while that point is the next one to give.
+    ''' </summary>
+    Public Sub Point1Label(show As Boolean)
+        ButtonPoint1.Visible = show
+    End Sub
+
+    Public Sub Point2Label(show As Boolean)
+        ButtonPoint2.Visible = show
+    End Sub
+
+    Private Sub ReinforcementCircleForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' A locked model cannot be changed, so OK is disabled.
+        ButtonOK.Enabled = Not Locked
+        If Modifying Then Text = "Modify reinforcement circle"
+        Dim lengthUnit As String = " [" & units.Length_string & "]"
+        Label1.Text = axesConvcention.getHorAxisName & lengthUnit
+        Label2.Text = axesConvcention.getVerAxisName & lengthUnit
+        Label3.Text = axesConvcention.getHorAxisName & lengthUnit
+        Label4.Text = axesConvcention.getVerAxisName & lengthUnit
+    End Sub
+
+    Private Sub ButtonPoint1_Click(sender As Object, e As EventArgs) Handles ButtonPoint1.Click
+        RaiseEvent UseCurrentPoint1()
+    End Sub
+
+    Private Sub ButtonPoint2_Click(sender As Object, e As EventArgs) Handles ButtonPoint2.Click
+        RaiseEvent UseCurrentPoint2()
+    End Sub
+
+    Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
+        DialogResult = DialogResult.OK
+        Close()
+    End Sub
+
+    Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click
+        DialogResult = DialogResult.Cancel
+        RaiseEvent cancelAction()
+        If Not IsDisposed Then Close()
+    End Sub
+
+    Private Sub ReinforcementCircleForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+        ' Closing with the window button sets no result, so it is treated as Cancel.
+        If DialogResult = DialogResult.None Then DialogResult = DialogResult.Cancel
+    End Sub
+
+End Class

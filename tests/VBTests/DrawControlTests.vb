@@ -1,0 +1,58 @@
+Imports System.ComponentModel
+Imports GeometricEntities
+Imports Xunit
+Imports P = Geometry.Point
+
+Public Class DrawControlTests
+
+    ''' <summary>
+    ''' A control on a shown window, painted once with a view of one world unit per pixel.
+    ''' </summary>
+    Private Shared Function ShownControl(host As Form) As DrawControl.Control
+        Dim ctl As New DrawControl.Control With {.Size = New Size(400, 400)}
+        host.Controls.Add(ctl)
+        ctl.Section = New Section.Section
+        host.Show()
+        ctl.VO.xmin = -200 : ctl.VO.xmax = 200 : ctl.VO.ymin = -200 : ctl.VO.ymax = 200
+        ctl.Refresh()
+        Return ctl
+    End Function
+
+    <Fact>
+    Public Sub RectangleToolAddsTheRectangleBetweenTwoClicks()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            ctl.Flags.InsertRectangle = True
+            ctl.ClickAt(-100, -50)
+            ctl.ClickAt(100, 50)
+
+            Assert.False(ctl.Flags.InsertRectangle)
+            Assert.Equal(1, ctl.Section.GeometricData.Figures.Count)
+            Assert.Equal(200 * 100, ctl.Section.GeometricData.Figures(0).Area, 6)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FullZoomWithoutResultsFramesTheFigures()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            ctl.Section.GeometricData.Figures.Add(New PointPolygon(New BindingList(Of P) From {New P(0, 0), New P(3, 0), New P(3, 1), New P(0, 1)}, PointPolygon.PointPolygonType.Polygon))
+            ctl.Parameters.DrawRuler = False
+
+            ctl.FullZoom(False)
+
+            Assert.InRange(ctl.VO.xmin, -0.2, 0)
+            Assert.InRange(ctl.VO.xmax, 3, 3.2)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RebarSpacingDefaultIsTheSameLengthInEveryUnit()
+        Dim units As New Parameters.Units
+        units.Length = Parameters.UnitsEnums.Length.mm
+        Assert.Equal(100, New DrawControl.ReinforcementLineFormData(units).RebarDistance)
+        units.Length = Parameters.UnitsEnums.Length.m
+        Assert.Equal(0.1, New DrawControl.ReinforcementLineFormData(units).RebarDistance)
+    End Sub
+
+End Class
