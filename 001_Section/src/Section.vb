@@ -105,7 +105,7 @@ Public Class Section
     End Sub
 
     ''' <summary>
-    ''' A new section: metric units, one concrete and one reinforcement material, Eurocode 2 with
+    ''' A new section: metric units, one concrete and one reinforcement material, rebar sizes Φ8 to Φ32 (in mm), Eurocode 2 with
     ''' one analysis parameter set (also used for the inertia calculations), no load cases, no
     ''' figures and no results.
     ''' </summary>
@@ -117,6 +117,9 @@ Public Class Section
         With ParametersData
             .Materials.ConcreteMaterials.Add(concrete)
             .Materials.ReinforcementMaterials.Add(reinforcement)
+            For Each d In {8, 10, 12, 14, 16, 20, 25, 32}
+                .ReinforcementRebars.Add(New ReinforcementRebar("Φ" & d, d))
+            Next
             Dim code As New RCC_EUROCODE_2_2004
             .RCRegulation = code
             Dim params As New ANP_EUROCODE_2_2004("Analysis Parameters 1", code)

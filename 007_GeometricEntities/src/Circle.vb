@@ -206,7 +206,7 @@ Imports Geometry
                              New PointF(CSng(Center.x - UnscaledReinforcementDiameter / 2), CSng(Center.y))}
         ' The radius is measured in device pixels because the path is drawn after the transform is
         ' reset.
-        g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, r)
+        g.Transform.TransformPoints(r)
         Dim radius As Double
         If Me.IsReinforcement Then
             If Me.DrawReinforcementScaled Then

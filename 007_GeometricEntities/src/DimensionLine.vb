@@ -268,7 +268,7 @@ Public Class DimensionLine
 
             ' From here on, all drawing is in device pixels. Indexes 0 and 1 are the measured
             ' points, and 2 and 3 are the drawn line.
-            g.TransformPoints(Drawing2D.CoordinateSpace.device, Drawing2D.CoordinateSpace.world, ParrayF)
+            g.Transform.TransformPoints(ParrayF)
 
             ' ASSUME DOESNT CROSS ONE ANGLE - SO WE WANT THE SHORTEST ONE
             Dim ParrayF_Ellipse() As PointF = New PointF(3) {}
@@ -292,7 +292,7 @@ Public Class DimensionLine
                                                     seg.ArcCenter.y - seg.Radius)
                     ParrayF_Ellipse(2) = New PointF(seg.P1.x, seg.P1.y)
                     ParrayF_Ellipse(3) = New PointF(seg.P2.x, seg.P2.y)
-                    g.TransformPoints(Drawing2D.CoordinateSpace.device, Drawing2D.CoordinateSpace.world, ParrayF_Ellipse)
+                    g.Transform.TransformPoints(ParrayF_Ellipse)
 
                 End If
             End If

@@ -242,7 +242,7 @@ Imports Geometry
                 ' arc's bounding square in device space.
                 r(5) = New PointF(CSng(DoubleArcCenter.x - r1), CSng(DoubleArcCenter.y + r1))
                 r(6) = New PointF(CSng(DoubleArcCenter.x - r2), CSng(DoubleArcCenter.y + r2))
-                g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, r)
+                g.Transform.TransformPoints(r)
                 ' Equal radii enclose no area, including both zero. The comparison is exact.
                 If r1 = r2 Then Exit Sub
                 Dim radius1 As Double = Math.Sqrt((r(0).X - r(1).X) ^ 2 + (r(0).Y - r(1).Y) ^ 2)

@@ -242,7 +242,7 @@ Public Class ArcPolygon
 
             ' After ResetTransform the path is drawn in device space, so every point is
             ' converted from world coordinates first.
-            g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, Points)
+            g.Transform.TransformPoints(Points)
 
             ' Radius in device pixels, measured from centre to PointA; the square of side 2 *
             ' rrr assumes equal x and y scaling.
@@ -462,7 +462,7 @@ Public Class CHSPolygon
                 Points(1) = New PointF(PointCenter.X - Me.D / 2, PointCenter.Y + Me.D / 2)
                 Points(2) = cornerSE
 
-                g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, Points)
+                g.Transform.TransformPoints(Points)
 
                 ' Outer radius in device pixels, from the centre to the outer rim point.
                 Dim rrr As Double = Math.Sqrt(Math.Pow(Points(2).X - Points(0).X, 2) + Math.Pow(Points(2).Y - Points(0).Y, 2))
@@ -478,7 +478,7 @@ Public Class CHSPolygon
                 Points(1) = New PointF(PointCenter.X - Me.D / 2 + Me.t, PointCenter.Y + Me.D / 2 - Me.t)
                 Points(2) = cornerSW
 
-                g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, Points)
+                g.Transform.TransformPoints(Points)
 
                 rrr = Math.Sqrt(Math.Pow(Points(2).X - Points(0).X, 2) + Math.Pow(Points(2).Y - Points(0).Y, 2))
                 rectF = New RectangleF(Points(1).X, Points(1).Y, 2 * rrr, 2 * rrr)

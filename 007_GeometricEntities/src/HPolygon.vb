@@ -503,7 +503,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
 
                 ' The outline points are converted to device coordinates here, because the path is
                 ' drawn later with the transform reset.
-                g.TransformPoints(Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, pts2)
+                g.Transform.TransformPoints(pts2)
 
                 .AddLine(pts2(0), pts2(1))
                 .AddLine(pts2(1), pts2(2))
@@ -526,7 +526,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
                     ' axis-aligned at any rotation.
                     pts2F(1) = New PointF(CSng(Center.X - r), CSng(Center.Y + r))
                     pts2F(2) = after
-                    g.TransformPoints(Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, pts2F)
+                    g.Transform.TransformPoints(pts2F)
 
                     ' This is the radius in device units, measured from points 31 and 32. With r =
                     ' 10 and a world-to-device scale of 2 it is 20. Only this first fillet sets
@@ -553,7 +553,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
                     ReDim pts2F(0)
                     pts2F(0) = New PointF(CSng(Center.X - r), CSng(Center.Y + r))
 
-                    g.TransformPoints(Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, pts2F)
+                    g.Transform.TransformPoints(pts2F)
 
                     Dim Rect_top_left As New RectangleF(pts2F(0).X, pts2F(0).Y, CSng(2 * Arc_radius), CSng(2 * Arc_radius))
 
@@ -575,7 +575,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
 
                     ReDim pts2F(0)
                     pts2F(0) = New PointF(CSng(Center.X - r), CSng(Center.Y + r))
-                    g.TransformPoints(Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, pts2F)
+                    g.Transform.TransformPoints(pts2F)
 
                     Dim Rect_top_left As New RectangleF(pts2F(0).X, pts2F(0).Y, CSng(2 * Arc_radius), CSng(2 * Arc_radius))
 
@@ -594,7 +594,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
 
                     ReDim pts2F(0)
                     pts2F(0) = New PointF(CSng(Center.X - r), CSng(Center.Y + r))
-                    g.TransformPoints(Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, pts2F)
+                    g.Transform.TransformPoints(pts2F)
 
                     Dim Rect_top_left As New RectangleF(pts2F(0).X, pts2F(0).Y, CSng(2 * Arc_radius), CSng(2 * Arc_radius))
 

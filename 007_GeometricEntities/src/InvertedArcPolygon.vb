@@ -221,7 +221,7 @@ Public Class InvertedArcPolygon
 
             ' Points go to device pixels because the transform is reset before drawing. The radius
             ' is therefore measured again in pixels from the converted center and arc start.
-            g.TransformPoints(Drawing.Drawing2D.CoordinateSpace.Device, Drawing.Drawing2D.CoordinateSpace.World, Points)
+            g.Transform.TransformPoints(Points)
 
             Dim Radius As Double = Math.Sqrt((Points(0).X - Points(1).X) ^ 2 + (Points(0).Y - Points(1).Y) ^ 2)
 

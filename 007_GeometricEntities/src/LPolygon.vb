@@ -334,7 +334,7 @@ Public Class LPolygon
                 pts(6) = New Drawing.PointF(Me.Points(5).x, Me.Points(5).y)
 
 
-                g.TransformPoints(Drawing.Drawing2D.CoordinateSpace.Device, Drawing.Drawing2D.CoordinateSpace.World, pts)
+                g.Transform.TransformPoints(pts)
                 'outer edge
                 .AddLine(pts(0), pts(1))
                 .AddLine(pts(1), pts(2))
@@ -344,7 +344,7 @@ Public Class LPolygon
                     args(0) = New Drawing.PointF(Me.Points(0).x, Me.Points(0).y)
                     args(1) = New Drawing.PointF(ArcCentre.X - r, ArcCentre.Y + r)
                     args(2) = New Drawing.PointF(Me.Points(11).x, Me.Points(11).y)
-                    g.TransformPoints(Drawing.Drawing2D.CoordinateSpace.Device, Drawing.Drawing2D.CoordinateSpace.World, args)
+                    g.Transform.TransformPoints(args)
                     ' The device radius is the transformed distance from point 0 to point 11,
                     ' which is r before placement. For example, r = 5 at a uniform scale of 4
                     ' gives 20.

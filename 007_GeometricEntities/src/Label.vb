@@ -92,7 +92,7 @@ Public Class Label
             Dim ParrayF() As PointF = New PointF(1) {}
             ParrayF(0) = New PointF(ArrowPoint.x, ArrowPoint.y)
             ParrayF(1) = New PointF(LabelCenterPoint.x, LabelCenterPoint.y)
-            g.TransformPoints(Drawing2D.CoordinateSpace.device, Drawing2D.CoordinateSpace.world, ParrayF)
+            g.Transform.TransformPoints(ParrayF)
 
             Dim textSize As SizeF = g.MeasureString(LabelText, Font)
             Dim P1_LabelSurroundBox_DeviceOnly As Point _
@@ -116,7 +116,7 @@ Public Class Label
             Dim Parray() As PointF = New PointF(1) {}
             Parray(0) = New PointF(P1_LabelSurroundBox_DeviceOnly.x, P1_LabelSurroundBox_DeviceOnly.y)
             Parray(1) = New PointF(P3_LabelSurroundBox_DeviceOnly.x, P3_LabelSurroundBox_DeviceOnly.y)
-            g.TransformPoints(Drawing2D.CoordinateSpace.world, Drawing2D.CoordinateSpace.device, Parray)
+            With g.Transform : .Invert() : .TransformPoints(Parray) : End With
             xmin = Parray(0).X
             xmax = Parray(1).X
             ymin = Parray(0).Y

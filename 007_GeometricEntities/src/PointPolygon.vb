@@ -141,7 +141,7 @@
             ' Points are taken to device coordinates and the transform is reset before
             ' drawing, so the pen width stays in pixels and is not scaled by the world
             ' transform. Save and Restore put the caller's transform back.
-            g.TransformPoints(Drawing2D.CoordinateSpace.Device, Drawing2D.CoordinateSpace.World, devPts)
+            g.Transform.TransformPoints(devPts)
 
             For i As Integer = 2 To Pts.Count - 1
                 p.AddLine(devPts(i - 2), devPts(i - 1))

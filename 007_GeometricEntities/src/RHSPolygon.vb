@@ -565,7 +565,7 @@ Partial Public Class RHSPolygon
 
                 ' The path is built in device coordinates so that arcs can use axis-aligned
                 ' rectangles sized in device units.
-                g.TransformPoints(System.Drawing.Drawing2D.CoordinateSpace.Device, System.Drawing.Drawing2D.CoordinateSpace.World, pfa)
+                g.Transform.TransformPoints(pfa)
 
                 If Me.r2 > 0 Then
                     cpt = New System.Drawing.PointF(Me.Points(24).x, Me.Points(24).y)
@@ -581,7 +581,7 @@ Partial Public Class RHSPolygon
                     ar(1) = two
                     ar(2) = tre
 
-                    g.TransformPoints(System.Drawing.Drawing2D.CoordinateSpace.Device, System.Drawing.Drawing2D.CoordinateSpace.World, ar)
+                    g.Transform.TransformPoints(ar)
                     ' This is the radius in device units, taken from the transformed 32–33
                     ' distance. For example, r2 = 10 at a scale of 2 gives rad = 20 and a 40 × 40
                     ' rectangle. The three remaining outer corners share r2 and reuse this rad.
@@ -613,7 +613,7 @@ Partial Public Class RHSPolygon
 
                     Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
                     ar(0) = two
-                    g.TransformPoints(System.Drawing.Drawing2D.CoordinateSpace.Device, System.Drawing.Drawing2D.CoordinateSpace.World, ar)
+                    g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror Then
                         .AddArc(rec, -270 - Me.angle(), -90)
@@ -630,7 +630,7 @@ Partial Public Class RHSPolygon
 
                     Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
                     ar(0) = two
-                    g.TransformPoints(System.Drawing.Drawing2D.CoordinateSpace.Device, System.Drawing.Drawing2D.CoordinateSpace.World, ar)
+                    g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror Then
                         .AddArc(rec, +0 - Me.angle(), -90)
@@ -648,7 +648,7 @@ Partial Public Class RHSPolygon
 
                     Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
                     ar(0) = two
-                    g.TransformPoints(System.Drawing.Drawing2D.CoordinateSpace.Device, System.Drawing.Drawing2D.CoordinateSpace.World, ar)
+                    g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror Then
                         .AddArc(rec, -90 - Me.angle(), -90)
@@ -673,7 +673,7 @@ Partial Public Class RHSPolygon
                     ar(1) = two
                     ar(2) = tre
 
-                    g.TransformPoints(System.Drawing.Drawing2D.CoordinateSpace.Device, System.Drawing.Drawing2D.CoordinateSpace.World, ar)
+                    g.Transform.TransformPoints(ar)
                     rad = Math.Sqrt(((ar(2).X - ar(0).X) ^ 2 + (ar(2).Y - ar(0).Y) ^ 2))
 
                     rec = New System.Drawing.RectangleF(ar(1).X, ar(1).Y, 2 * rad, 2 * rad)
@@ -697,7 +697,7 @@ Partial Public Class RHSPolygon
 
                     Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
                     ar(0) = two
-                    g.TransformPoints(System.Drawing.Drawing2D.CoordinateSpace.Device, System.Drawing.Drawing2D.CoordinateSpace.World, ar)
+                    g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror() Then
                         .AddArc(rec, -270 - Me.angle(), -90)
@@ -714,7 +714,7 @@ Partial Public Class RHSPolygon
 
                     Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
                     ar(0) = two
-                    g.TransformPoints(System.Drawing.Drawing2D.CoordinateSpace.Device, System.Drawing.Drawing2D.CoordinateSpace.World, ar)
+                    g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror() Then
                         .AddArc(rec, +0 - Me.angle(), -90)
@@ -732,7 +732,7 @@ Partial Public Class RHSPolygon
 
                     Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
                     ar(0) = two
-                    g.TransformPoints(System.Drawing.Drawing2D.CoordinateSpace.Device, System.Drawing.Drawing2D.CoordinateSpace.World, ar)
+                    g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror() Then
                         .AddArc(rec, -90 - Me.angle(), -90)

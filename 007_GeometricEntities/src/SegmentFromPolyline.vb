@@ -261,9 +261,9 @@ Public Class SegmentFromPolyline
                 k += 1
             Next
 
-            g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, PtsUpF)
-            g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, PtsDownF)
-            g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, PtsF)
+            g.Transform.TransformPoints(PtsUpF)
+            g.Transform.TransformPoints(PtsDownF)
+            g.Transform.TransformPoints(PtsF)
 
             Dim gsave As System.Drawing.Drawing2D.GraphicsState
             ' Save graphics settings.

@@ -44,7 +44,7 @@ Public Class SingleSegment
             args(2) = c
             args(3) = sw
 
-            g.TransformPoints(Drawing.Drawing2D.CoordinateSpace.Device, Drawing.Drawing2D.CoordinateSpace.World, args)
+            g.Transform.TransformPoints(args)
 
             Dim GS As System.Drawing.Drawing2D.GraphicsState
             GS = g.Save()

@@ -460,7 +460,7 @@ Public Class TPolygon
 
                 ' Points are converted to device pixels because the transform is reset before
                 ' drawing.
-                g.TransformPoints(Drawing.Drawing2D.CoordinateSpace.Device, Drawing.Drawing2D.CoordinateSpace.World, Arr1)
+                g.Transform.TransformPoints(Arr1)
 
                 .AddLine(Arr1(0), Arr1(1))
                 .AddLine(Arr1(1), Arr1(2))
@@ -479,7 +479,7 @@ Public Class TPolygon
                     Points(1) = New Drawing.PointF(CSng(Corner.X - r), CSng(Corner.Y + r))
                     Points(2) = EndPoint
 
-                    g.TransformPoints(Drawing.Drawing2D.CoordinateSpace.Device, Drawing.Drawing2D.CoordinateSpace.World, Points)
+                    g.Transform.TransformPoints(Points)
 
 
                     ' The distance from point 0 to point 17 is r in pixels. alpha holds that
@@ -505,7 +505,7 @@ Public Class TPolygon
                     Corner = New Drawing.PointF(Me.Points(11).x, Me.Points(11).y)
                     ReDim Points(0)
                     Points(0) = New Drawing.PointF(CSng(Corner.X - r), CSng(Corner.Y + r))
-                    g.TransformPoints(Drawing.Drawing2D.CoordinateSpace.Device, Drawing.Drawing2D.CoordinateSpace.World, Points)
+                    g.Transform.TransformPoints(Points)
 
 
                     R1 = New Drawing.RectangleF(Points(0).X, Points(0).Y, 2 * alpha, 2 * alpha)

@@ -331,7 +331,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
 
                 'limits is stored in memory, q_world is stored in graph.transform
                 'Transform limits to graph.transform:
-                g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, p_i_f)
+                g.Transform.TransformPoints(p_i_f)
 
                 'Draw segments in graph.transform
                 .AddLine(p_i_f(0), p_i_f(1))
@@ -348,7 +348,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
                     limits(1) = New PointF(cp_arc_i.X - r, cp_arc_i.Y + r)
                     limits(2) = p2_i_a
                     'q_world are stored in graph.transform
-                    g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, limits)
+                    g.Transform.TransformPoints(limits)
                     'R is stored in memory
                     radius = CSng(Math.Sqrt((limits(2).X - limits(0).X) ^ 2 + (limits(2).Y - limits(0).Y) ^ 2))
                     'store a rectangle in limits
@@ -371,7 +371,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
                     ReDim limits(0)
                     limits(0) = New PointF(cp_arc_i.X - r, cp_arc_i.Y + r)
                     'q_world are stored in graph.transform
-                    g.TransformPoints(CoordinateSpace.Device, CoordinateSpace.World, limits)
+                    g.Transform.TransformPoints(limits)
                     'store a rectangle in limits
                     Dim rec As New RectangleF(limits(0).X, limits(0).Y, 2 * radius, 2 * radius)
                     'Draw arc using q_world values from limits

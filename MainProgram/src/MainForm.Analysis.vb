@@ -1,0 +1,6 @@
+Partial Public Class MainForm
+
+    Private Sub BuildAnalysisMenu()
+    End Sub
+
+End Class

@@ -1,0 +1,6 @@
+Partial Public Class MainForm
+
+    Private Sub BuildModelMenus()
+    End Sub
+
+End Class

@@ -1,0 +1,6 @@
+Partial Public Class MainForm
+
+    Private Sub BuildProfileMenu(draw As ToolStripMenuItem)
+    End Sub
+
+End Class
