@@ -14,6 +14,11 @@ Partial Public Class AnalysisParametersForm
     ''' follows renames.
     ''' </summary>
     Public analysisParamsForInertiaCalcName As String
+    ''' <summary>
+    ''' Each set's name as it was after the last list change, so a rename knows the name it
+    ''' replaces.
+    ''' </summary>
+    Private namesBeforeEdit As New Dictionary(Of AnalysisParameters, String)
 #End Region
 #Region "List of Analysis pParameters changed"
 
@@ -21,27 +26,21 @@ Partial Public Class AnalysisParametersForm
         ' Only an edit to the Name property renames references. Any other list change just reruns
         ' GetErrors below.
         If e.ListChangedType = ListChangedType.ItemChanged AndAlso e.PropertyDescriptor Is TypeDescriptor.GetProperties(GetType(AnalysisParameters))("Name") Then
-            ' This relies on ComboBox1 still showing the name as it was before the edit, and on
-            ' TextBox1 holding the edited name, when this event fires.
-            Dim oldName As String = ComboBox1.Text
-            Dim newName As String = TextBox1.Text
+            Dim oldName As String = Nothing
+            namesBeforeEdit.TryGetValue(list_AnalysisParams(e.NewIndex), oldName)
+            Dim newName As String = list_AnalysisParams(e.NewIndex).Name
             ' Keep the inertia set name in step with the rename. Otherwise the delete guard would
             ' no longer recognise the set.
             If analysisParamsForInertiaCalcName = oldName Then
                 analysisParamsForInertiaCalcName = newName
             End If
-            Dim AnalysisParamsIndex As Integer
-            ' Each load case collection stores the set by name, so a rename has to be carried into
-            ' all three collections below.
-            AnalysisParamsIndex = Me.LoadCases.LoadCasesDeformed.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(LoadCaseNMM))("AnalysisParamsName"), oldName)
-            If AnalysisParamsIndex > -1 Then Me.LoadCases.LoadCasesDeformed(AnalysisParamsIndex).AnalysisParamsName = newName
-            '---------------------------------------------------------------------------
-            AnalysisParamsIndex = Me.LoadCases.LoadCasesMomentCurvature.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(LoadCaseMomentCurvature))("AnalysisParamsName"), oldName)
-            If AnalysisParamsIndex > -1 Then Me.LoadCases.LoadCasesMomentCurvature(AnalysisParamsIndex).AnalysisParamsName = newName
-            '---------------------------------------------------------------------------
-            AnalysisParamsIndex = Me.LoadCases.LoadCasesInteractionRCcodeBased.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(LoadCaseInteraction))("AnalysisParamsName"), oldName)
-            If AnalysisParamsIndex > -1 Then Me.LoadCases.LoadCasesInteractionRCcodeBased(AnalysisParamsIndex).AnalysisParamsName = newName
+            ' Each load case stores the set by name, so a rename has to be carried into every load
+            ' case of every collection.
+            For Each lc As Loadcase In AllLoadCases()
+                If lc.AnalysisParamsName = oldName Then lc.AnalysisParamsName = newName
+            Next
         End If
+        namesBeforeEdit = list_AnalysisParams.ToDictionary(Function(anp) anp, Function(anp) anp.Name)
         ' Runs for every kind of list change, not only renames.
         GetErrors()
     End Sub
@@ -53,7 +52,7 @@ Partial Public Class AnalysisParametersForm
         Dim newParameterSet As AnalysisParameters = Nothing
         Select Case RCCRegulation.Regulation
 
-            Case ReinforcedConcreteCode.UBC_97
+            Case ReinforcedConcreteCode.UBC97
                 ' With a current item, the new set starts as a copy of it. With an empty list or
                 ' no position, a fresh set is built for the active code.
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
@@ -83,7 +82,7 @@ Partial Public Class AnalysisParametersForm
                         CType(newParameterSet, ANP_AASHTO_LRFD_2017).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
-            Case ReinforcedConcreteCode.ACI_318_05
+            Case ReinforcedConcreteCode.ACI_318_19
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
                     newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_ACI_318_05).Clone, AnalysisParameters)
                 Else
@@ -107,7 +106,7 @@ Partial Public Class AnalysisParametersForm
                         CType(newParameterSet, ANP_CSA_A233_19).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
-            Case ReinforcedConcreteCode.EUROCODE_2_1992
+            Case ReinforcedConcreteCode.EUROCODE_2_2004
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
                     newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_EUROCODE_2_2004).Clone, AnalysisParameters)
                 Else
@@ -131,7 +130,7 @@ Partial Public Class AnalysisParametersForm
                         CType(newParameterSet, ANP_IS_456_2000).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
-            Case ReinforcedConcreteCode.NZS_3101_06
+            Case ReinforcedConcreteCode.NZS_3101_2006
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
                     newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_NZS_3101_06).Clone, AnalysisParameters)
                 Else
@@ -201,15 +200,9 @@ Partial Public Class AnalysisParametersForm
     ''' </summary>
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         Dim i As Integer = ComboBox1.SelectedIndex
-        Dim anaParamsInUseIndex3 As Integer
-        ' A set named by any load case in any of the three collections cannot be deleted. The
-        ' checks use names, so they depend on the rename handler having kept those names current.
-        anaParamsInUseIndex3 = Me.LoadCases.LoadCasesInteractionRCcodeBased.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Loadcase))("AnalysisParamsName"), Me.list_AnalysisParams(i).Name)
-        Dim anaParamsInUseIndex2 As Integer
-        anaParamsInUseIndex2 = Me.LoadCases.LoadCasesMomentCurvature.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Loadcase))("AnalysisParamsName"), Me.list_AnalysisParams(i).Name)
-        Dim anaParamsInUseIndex1 As Integer
-        anaParamsInUseIndex1 = Me.LoadCases.LoadCasesDeformed.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Loadcase))("AnalysisParamsName"), Me.list_AnalysisParams(i).Name)
-        If anaParamsInUseIndex3 > -1 Or anaParamsInUseIndex2 > -1 Or anaParamsInUseIndex1 > -1 Then
+        ' A set named by any load case in any collection cannot be deleted. The check uses names,
+        ' so it depends on the rename handler having kept those names current.
+        If AllLoadCases().Exists(Function(lc) lc.AnalysisParamsName = Me.list_AnalysisParams(i).Name) Then
             MessageBox.Show("Current Analysis Parameters set cannot be deleted, since it is used in one or more load cases", "Cannot delete Analysis Parameters", MessageBoxButtons.OK, MessageBoxIcon.Information)
         ElseIf list_AnalysisParams(i).Name = analysisParamsForInertiaCalcName Then
             MessageBox.Show("Current Analysis Parameters set cannot be deleted, since it has been assigned for the inertia data calculations. This can be changed from the Analysis->Calculation Parameters menu item.", "Cannot delete Analysis Parameters", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -229,6 +222,15 @@ Partial Public Class AnalysisParametersForm
             m_CurrencyManager.Refresh()
         End If
     End Sub
+
+    ''' <summary>
+    ''' The load cases of every collection in LoadCases.
+    ''' </summary>
+    Private Function AllLoadCases() As List(Of Loadcase)
+        With Me.LoadCases
+            Return .LoadCasesDeformed.Cast(Of Loadcase).Concat(.LoadCasesReinforcementCheck).Concat(.LoadCasesReinforcementDesign).Concat(.LoadCasesStrainPlane).Concat(.LoadCasesMomentCurvature).Concat(.LoadCasesInteractionRCcodeBased).Concat(.LoadCasesInteractionGeneral).ToList
+        End With
+    End Function
 #End Region
 
 End Class

@@ -26,7 +26,7 @@ Partial Public Class AnalysisParametersForm
         ' Undefined. The safety factor and tension stiffening checks further down run in every
         ' case.
         If Not RCCRegulation Is Nothing Then
-            If Not RCCRegulation.Regulation = ReinforcedConcreteCode.Undefined Then
+            If Not RCCRegulation.Regulation = ReinforcedConcreteCode.None Then
                 'err from ShortParameters Control
                 If Panel14.Visible And IsNumeric(TextBox43.Text) Then
                     ' The accepted range is -0.1 <= value < 0. For example, -0.0035 passes, while

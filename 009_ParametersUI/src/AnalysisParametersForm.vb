@@ -97,7 +97,7 @@ Partial Public Class AnalysisParametersForm
             For Each anp In list_AnalysisParams
                 Dim anpInUse As Boolean = False
                 For Each lc In LoadCases.LoadCasesMomentCurvature
-                    If lc.AnalysisParamsName = anp.Name And anp.AnalysisParams_ConcreteData.CurveType_Compression = AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Rectangular Then
+                    If lc.AnalysisParamsName = anp.Name And anp.AnalysisParams_ConcreteData.CurveType_Compression = AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Type1_Rectangular Then
                         NamesList = NamesList & anp.Name & ", "
                         anpInUse = True
                     End If
@@ -106,7 +106,7 @@ Partial Public Class AnalysisParametersForm
                 ' deformed or strain plane cases.
                 If anpInUse = False Then
                     For Each lc In LoadCases.LoadCasesDeformed
-                        If lc.AnalysisParamsName = anp.Name And anp.AnalysisParams_ConcreteData.CurveType_Compression = AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Rectangular Then
+                        If lc.AnalysisParamsName = anp.Name And anp.AnalysisParams_ConcreteData.CurveType_Compression = AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Type1_Rectangular Then
                             NamesList = NamesList & anp.Name & ", "
                             anpInUse = True
                         End If
@@ -114,7 +114,7 @@ Partial Public Class AnalysisParametersForm
                 End If
                 If anpInUse = False Then
                     For Each lc In LoadCases.LoadCasesStrainPlane
-                        If lc.AnalysisParamsName = anp.Name And anp.AnalysisParams_ConcreteData.CurveType_Compression = AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Rectangular Then
+                        If lc.AnalysisParamsName = anp.Name And anp.AnalysisParams_ConcreteData.CurveType_Compression = AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Type1_Rectangular Then
                             NamesList = NamesList & anp.Name & ", "
                         End If
                     Next

@@ -480,18 +480,18 @@ Public Class ConcreteLibraryForm
         ' Values are read in cs.units and written in the form's units, but cs.units is never
         ' updated, so each set must pass through here only once or its numbers are converted
         ' twice.
-        If Not cs.units.DeepEquals(toUnits) Then
-            For Each cm As Parameters.ConcreteMaterial In cs.concMats
+        For Each cm As Parameters.ConcreteMaterial In cs.concMats
+            If Not cs.units.DeepEquals(toUnits) Then
                 ' The modulus converts with the ElastisityModulus unit and the strength with the
                 ' Stress unit. These are separate unit settings, so Euser and fc need not share a
                 ' scale.
                 cm.Euser = Parameters.UnitsConverter.ConvertStress(cm.Euser, cs.units.ElastisityModulus, toUnits.ElastisityModulus)
                 cm.fc = Parameters.UnitsConverter.ConvertStress(cm.fc, cs.units.Stress, toUnits.Stress)
-                ' After conversion every material in the set shares the form's Units instance.
-                ' When no conversion was needed, each keeps its own clone.
-                cm.units = Me.Units
-            Next
-        End If
+            End If
+            ' Every material in the set then shares the form's Units instance, also when its
+            ' values were already in those units.
+            cm.units = Me.Units
+        Next
     End Sub
 
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click

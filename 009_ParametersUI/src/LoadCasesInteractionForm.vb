@@ -122,11 +122,11 @@ Public Class LoadCasesInteractionForm
         ' There is no Case Else, so any other value keeps the designer text about the plastic
         ' center.
         Select Case Me.LoadsApplicationPoint
-            Case Loads_Application_Point.At_Axes_Origin
+            Case Loads_Application_Point.AxesOrigin
                 Me.Label1.Text = "Loads are reported at the axes origin." & vbCrLf & "Use Analysis -> Calculation parameters menu to change."
-            Case Loads_Application_Point.At_GeometricCentroid_Of_Section
+            Case Loads_Application_Point.Centroid
                 Me.Label1.Text = "Loads are reported at the geometric centroid of the cross section." & vbCrLf & "Use Analysis -> Calculation parameters menu to change."
-            Case Loads_Application_Point.At_PlasticCentroid_Of_Section
+            Case Loads_Application_Point.PlasticCenter
                 Me.Label1.Text = "Loads are reported at the plastic center of the cross section." & vbCrLf & "Use Analysis -> Calculation parameters menu to change."
         End Select
     End Sub
@@ -193,11 +193,11 @@ Public Class LoadCasesInteractionForm
         End If
         If index = 0 Then
             ' Column 1 is unbound, so the choice is written to the load case itself.
-            Me.LoadCases(Me.LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseInteraction.InteractionType.Mx_My
+            Me.LoadCases(Me.LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseInteraction.InteractionType.MyMz
         ElseIf index = 1 Then
-            Me.LoadCases(Me.LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseInteraction.InteractionType.N_Mx
+            Me.LoadCases(Me.LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseInteraction.InteractionType.NMy
         Else
-            Me.LoadCases(Me.LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseInteraction.InteractionType.N_My
+            Me.LoadCases(Me.LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseInteraction.InteractionType.NMz
         End If
 
     End Sub
@@ -250,11 +250,11 @@ Public Class LoadCasesInteractionForm
 
         For i As Integer = 1 To count
             Select Case LoadCases(i - 1).Type
-                Case LoadCaseInteraction.InteractionType.Mx_My
+                Case LoadCaseInteraction.InteractionType.MyMz
                     Me.LoadCasesDataGridView.Item(1, i - 1).Value = "Moment about " + Me.axesConvention.getHorAxisName + " - Moment about " + Me.axesConvention.getVerAxisName
-                Case LoadCaseInteraction.InteractionType.N_Mx
+                Case LoadCaseInteraction.InteractionType.NMy
                     Me.LoadCasesDataGridView.Item(1, i - 1).Value = "Axial force - Moment about " + Me.axesConvention.getHorAxisName
-                Case LoadCaseInteraction.InteractionType.N_My
+                Case LoadCaseInteraction.InteractionType.NMz
                     Me.LoadCasesDataGridView.Item(1, i - 1).Value = "Axial force - Moment about " + Me.axesConvention.getVerAxisName
             End Select
         Next
@@ -323,7 +323,7 @@ Public Class LoadCasesInteractionForm
     Private Function GetToolTipText(ByVal lCase As LoadCaseInteraction) As String
 
         With lCase
-            If .Variation = LoadCaseInteraction.ValueToVary.none Then
+            If .Variation = LoadCaseInteraction.ValueToVary.NoVariation Then
                 Return ""
             Else
                 Dim st As String = "Analysis for "
@@ -340,7 +340,7 @@ Public Class LoadCasesInteractionForm
                             st &= ", "
                         End If
                     Next
-                ElseIf .Variation = LoadCaseInteraction.ValueToVary.Reinforcement_Ratio Then
+                ElseIf .Variation = LoadCaseInteraction.ValueToVary.ReinforcementRatio Then
                     st &= "reinforcement ratio values: "
                     For i As Integer = .ReinforcementRatioValues.Count - 1 To 0 Step -1
                         Dim val As Double = .ReinforcementRatioValues(i)
@@ -472,11 +472,11 @@ Public Class LoadCasesInteractionForm
         ' type unchanged.
         If cell.ColumnIndex = 1 Then ' Interaction Type column
             If val = "Moment about " + Me.axesConvention.getHorAxisName + " - Moment about " + Me.axesConvention.getVerAxisName Then
-                LoadCases(cell.RowIndex).Type = LoadCaseInteraction.InteractionType.Mx_My
+                LoadCases(cell.RowIndex).Type = LoadCaseInteraction.InteractionType.MyMz
             ElseIf val = "Axial force - Moment about " + Me.axesConvention.getHorAxisName Then
-                LoadCases(cell.RowIndex).Type = LoadCaseInteraction.InteractionType.N_Mx
+                LoadCases(cell.RowIndex).Type = LoadCaseInteraction.InteractionType.NMy
             ElseIf val = "Axial force - Moment about " + Me.axesConvention.getVerAxisName Then
-                LoadCases(cell.RowIndex).Type = LoadCaseInteraction.InteractionType.N_My
+                LoadCases(cell.RowIndex).Type = LoadCaseInteraction.InteractionType.NMz
             End If
             LoadValues()
         ElseIf cell.ColumnIndex = 2 Then ' Analysis parameters column

@@ -71,7 +71,7 @@ Public Class LoadCasesMomentCurvatureForm
                 ' Each case refers to its parameter set by name, so the set is found by matching
                 ' its Name property.
                 Dim index As Integer = AnalysisParams.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(AnalysisParameters))("Name"), lc.AnalysisParamsName)
-                If AnalysisParams(index).AnalysisParams_ConcreteData.CurveType_Compression = AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Constant Then
+                If AnalysisParams(index).AnalysisParams_ConcreteData.CurveType_Compression = AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Type1_Rectangular Then
                     loadCasesWithRectBlockStress &= lc.Name & ", "
                 End If
             Next
@@ -163,7 +163,7 @@ Public Class LoadCasesMomentCurvatureForm
         End If
 
         Select Case LoadsApplicationPoint
-            Case Parameters.CalculationParameters.Loads_Application_Point.Origin
+            Case Parameters.CalculationParameters.Loads_Application_Point.AxesOrigin
                 Label1.Text = "Loads are reported at the axes origin." & vbNewLine &
                               "Use Analysis -> Calculation parameters menu to change."
             Case Parameters.CalculationParameters.Loads_Application_Point.Centroid
@@ -242,11 +242,11 @@ Public Class LoadCasesMomentCurvatureForm
         ' An index of -1 means nothing is chosen, and the case's Type is left unchanged.
         If selectedIndex >= 0 Then
             If selectedIndex = 0 Then
-                LoadCases(LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseMomentCurvature.MomentCurvatureType.AxialForce
+                LoadCases(LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseMomentCurvature.MomentCurvatureType.Axial
             ElseIf selectedIndex = 1 Then
-                LoadCases(LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseMomentCurvature.MomentCurvatureType.MomentAboutYAxis
+                LoadCases(LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseMomentCurvature.MomentCurvatureType.AboutY
             Else
-                LoadCases(LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseMomentCurvature.MomentCurvatureType.MomentAboutXAxis
+                LoadCases(LoadCasesDataGridView.CurrentRow.Index).Type = LoadCaseMomentCurvature.MomentCurvatureType.AboutZ
             End If
         End If
     End Sub
@@ -305,11 +305,11 @@ Public Class LoadCasesMomentCurvatureForm
         Dim rcount As Integer = LoadCases.Count
         For r As Integer = 1 To rcount
             Select Case LoadCases(r - 1).Type
-                Case LoadCaseMomentCurvature.MomentCurvatureType.MomentAboutYAxis
+                Case LoadCaseMomentCurvature.MomentCurvatureType.AboutY
                     LoadCasesDataGridView(1, r - 1).Value = "Moment about " & axesConvention.getHorAxisName()
-                Case LoadCaseMomentCurvature.MomentCurvatureType.MomentAboutXAxis
+                Case LoadCaseMomentCurvature.MomentCurvatureType.AboutZ
                     LoadCasesDataGridView(1, r - 1).Value = "Moment about " & axesConvention.getVerAxisName()
-                Case LoadCaseMomentCurvature.MomentCurvatureType.AxialForce
+                Case LoadCaseMomentCurvature.MomentCurvatureType.Axial
                     LoadCasesDataGridView(1, r - 1).Value = "Axial force"
             End Select
         Next
@@ -363,7 +363,7 @@ Public Class LoadCasesMomentCurvatureForm
 
     Private Function GetToolTipText(lCase As LoadCaseMomentCurvature) As String
         With lCase
-            If .Variation = LoadCaseMomentCurvature.ValueToVary.None Then
+            If .Variation = LoadCaseMomentCurvature.ValueToVary.NoVariation Then
                 GetToolTipText = ""
             Else
                 Dim ToolTipText As String = "Analysis for "
@@ -380,7 +380,7 @@ Public Class LoadCasesMomentCurvatureForm
                             ToolTipText &= ", "
                         End If
                     Next
-                ElseIf .Variation = LoadCaseMomentCurvature.ValueToVary.Rhos Then
+                ElseIf .Variation = LoadCaseMomentCurvature.ValueToVary.ReinforcementRatio Then
                     ToolTipText &= "reinforcement ratio values: "
                     For ff As Integer = .ReinforcementRatioValues.Count - 1 To 0 Step -1
                         Dim val As Double = .ReinforcementRatioValues(ff)
@@ -504,11 +504,11 @@ Public Class LoadCasesMomentCurvatureForm
         ' redrawn. Text matching no choice is ignored.
         If cell.ColumnIndex = 1 Then
             If val = "Axial force" Then
-                LoadCases(cell.RowIndex).Type = LoadCaseMomentCurvature.MomentCurvatureType.AxialForce
+                LoadCases(cell.RowIndex).Type = LoadCaseMomentCurvature.MomentCurvatureType.Axial
             ElseIf val = "Moment about " & axesConvention.getHorAxisName() Then
-                LoadCases(cell.RowIndex).Type = LoadCaseMomentCurvature.MomentCurvatureType.MomentAboutYAxis
+                LoadCases(cell.RowIndex).Type = LoadCaseMomentCurvature.MomentCurvatureType.AboutY
             ElseIf val = "Moment about " & axesConvention.getVerAxisName() Then
-                LoadCases(cell.RowIndex).Type = LoadCaseMomentCurvature.MomentCurvatureType.MomentAboutXAxis
+                LoadCases(cell.RowIndex).Type = LoadCaseMomentCurvature.MomentCurvatureType.AboutZ
             End If
             LoadValues()
         ElseIf cell.ColumnIndex = 3 Then

@@ -100,7 +100,7 @@ Public Class LoadCasesNMMForm
             For Each Loadcase As Parameters.LoadCaseNMM In Me.LoadCases
                 ' Each load case's set is found by name in AnalysisParams. Any rectangular
                 ' compression curve blocks closing with OK.
-                If Me.AnalysisParams(AnalysisParams.FindIndexByProperty(System.ComponentModel.TypeDescriptor.GetProperties(GetType(Parameters.AnalysisParameters))("Name"), Loadcase.AnalysisParamsName)).AnalysisParams_ConcreteData.CurveType_Compression = Parameters.AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Rectangular Then
+                If Me.AnalysisParams(AnalysisParams.FindIndexByProperty(System.ComponentModel.TypeDescriptor.GetProperties(GetType(Parameters.AnalysisParameters))("Name"), Loadcase.AnalysisParamsName)).AnalysisParams_ConcreteData.CurveType_Compression = Parameters.AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Type1_Rectangular Then
                     'remember the load case name to be included in the alert msg to the user
                     msg = msg & Loadcase.Name & ", "
                 End If
@@ -181,11 +181,11 @@ Public Class LoadCasesNMMForm
 
         'put the label for aplication point of loads
         Select Case LoadsApplicationPoint
-            Case CalculationParameters.Loads_Application_Point.Axis
+            Case CalculationParameters.Loads_Application_Point.AxesOrigin
                 Me.Label1.Text = "Loads are applied to axes origin." & vbCrLf & "Use Analysis -> Calculation parameters menu to change."
-            Case CalculationParameters.Loads_Application_Point.Cent_of_geom
+            Case CalculationParameters.Loads_Application_Point.Centroid
                 Me.Label1.Text = "Loads are applied to the geometric centroid of the cross section." & vbCrLf & "Use Analysis -> Calculation parameters menu to change."
-            Case CalculationParameters.Loads_Application_Point.Cent_of_plast
+            Case CalculationParameters.Loads_Application_Point.PlasticCenter
                 Me.Label1.Text = "Loads are applied to the plastic center of the cross section." & vbCrLf & "Use Analysis -> Calculation parameters menu to change."
         End Select
 

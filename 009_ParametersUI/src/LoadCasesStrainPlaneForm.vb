@@ -71,6 +71,11 @@ Public Class LoadCasesStrainPlaneForm
         BtnHelp.SetToolTip(DirectCast(sender, Button), "Paste values")
     End Sub
 
+    Private Sub Button4_MouseHover(sender As Object, e As System.EventArgs) Handles Button4.MouseHover
+        Dim BtnHelp As New ToolTip
+        BtnHelp.SetToolTip(DirectCast(sender, Button), "Accept load cases and close")
+    End Sub
+
 #End Region
 
 #Region "Form load/close events"
@@ -93,7 +98,7 @@ Public Class LoadCasesStrainPlaneForm
             For Each lc In Me.LoadCases
 
                 ' If a Rectangular concrete block has been assigned, ask to change the selection
-                If Me.AnalysisParams(Me.AnalysisParams.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Parameters.AnalysisParameters))("Name"), lc.AnalysisParamsName)).AnalysisParams_ConcreteData.CurveType_Compression = Parameters.AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Rectangular Then
+                If Me.AnalysisParams(Me.AnalysisParams.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Parameters.AnalysisParameters))("Name"), lc.AnalysisParamsName)).AnalysisParams_ConcreteData.CurveType_Compression = Parameters.AnalysisParameters_ConcreteData.ConcreteCurve_CompressionPart.Type1_Rectangular Then
                     name = name & lc.Name & ", "
                 End If
             Next
@@ -142,11 +147,11 @@ Public Class LoadCasesStrainPlaneForm
             .HeaderText = "e0"
             ' For any other application point the column gets no tooltip.
             Select Case Me.LoadsApplicationPoint
-                Case Parameters.CalculationParameters.Loads_Application_Point.Origin
+                Case Parameters.CalculationParameters.Loads_Application_Point.AxesOrigin
                     .ToolTipText = "Strain at origin (positive value means tension!)"
                 Case Parameters.CalculationParameters.Loads_Application_Point.Centroid
                     .ToolTipText = "Strain at centroid (positive value means tension!)"
-                Case Parameters.CalculationParameters.Loads_Application_Point.PlasticCentre
+                Case Parameters.CalculationParameters.Loads_Application_Point.PlasticCenter
                     .ToolTipText = "Strain at plastic center (positive value means tension!)"
             End Select
             .SortMode = DataGridViewColumnSortMode.NotSortable
@@ -207,11 +212,11 @@ Public Class LoadCasesStrainPlaneForm
 
         ' Informative message about application point
         Select Case Me.LoadsApplicationPoint
-            Case Parameters.CalculationParameters.Loads_Application_Point.Origin
+            Case Parameters.CalculationParameters.Loads_Application_Point.AxesOrigin
                 Me.Label1.Text = "e0 strain is applied to the axes origin." & ControlChars.NewLine & "Use Analysis -> Calculation parameters menu to change."
             Case Parameters.CalculationParameters.Loads_Application_Point.Centroid
                 Me.Label1.Text = "e0 strain is applied to the geometric centroid of the cross section." & ControlChars.NewLine & "Use Analysis -> Calculation parameters menu to change."
-            Case Parameters.CalculationParameters.Loads_Application_Point.PlasticCentre
+            Case Parameters.CalculationParameters.Loads_Application_Point.PlasticCenter
                 Me.Label1.Text = "e0 strain is applied to the plastic center of the cross section." & ControlChars.NewLine & "Use Analysis -> Calculation parameters menu to change."
         End Select
 

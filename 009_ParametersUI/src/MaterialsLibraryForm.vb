@@ -198,19 +198,19 @@ Public Class MaterialsLibraryForm
                         ' Codes 1 to 4 carry one to four stress-strain points. Any other code
                         ' still adds a segment, left with its default values.
                         If line(0) = "1" Then
-                            ms.Type = Parameters.Material_Segment.SegmentType.eErrotica
+                            ms.Type = Parameters.Material_Segment.SegmentType.Constant
                             ms.eStart = Parser.toDbl(line(1))
                             ms.sStart = Parser.toDbl(line(2))
 
                         ElseIf line(0) = "2" Then
-                            ms.Type = Parameters.Material_Segment.SegmentType.eLinear
+                            ms.Type = Parameters.Material_Segment.SegmentType.Linear
                             ms.eStart = Parser.toDbl(line(1))
                             ms.sStart = Parser.toDbl(line(2))
                             ms.eEnd = Parser.toDbl(line(3))
                             ms.sEnd = Parser.toDbl(line(4))
 
                         ElseIf line(0) = "3" Then
-                            ms.Type = Parameters.Material_Segment.SegmentType.eHorizontal
+                            ms.Type = Parameters.Material_Segment.SegmentType.Quadratic
                             ms.eStart = Parser.toDbl(line(1))
                             ms.sStart = Parser.toDbl(line(2))
                             ms.eEnd = Parser.toDbl(line(3))
@@ -219,7 +219,7 @@ Public Class MaterialsLibraryForm
                             ms.s3 = Parser.toDbl(line(6))
 
                         ElseIf line(0) = "4" Then
-                            ms.Type = Parameters.Material_Segment.SegmentType.eCurve
+                            ms.Type = Parameters.Material_Segment.SegmentType.Cubic
                             ms.eStart = Parser.toDbl(line(1))
                             ms.sStart = Parser.toDbl(line(2))
                             ms.eEnd = Parser.toDbl(line(3))

@@ -735,7 +735,7 @@ Public Class OtherMaterialGeneralForm
 
         ZedGraphControl1.GraphPane.ReverseTransform(mousePt, x, y)
 
-        Dim sch As New ZedGraph.Location(x, y, ZedGraph.CoordType.XYScale)
+        Dim sch As New ZedGraph.Location(x, y, ZedGraph.CoordType.AxisXYScale)
         sch.Transform(ZedGraphControl1.GraphPane)
 
         Dim y2 As Double
@@ -770,8 +770,8 @@ Public Class OtherMaterialGeneralForm
 
                 End Select
 
-                Dim nn1 As New ZedGraph.Location(x, y, ZedGraph.CoordType.XYScale)
-                Dim nn2 As New ZedGraph.Location(x, y2, ZedGraph.CoordType.XYScale)
+                Dim nn1 As New ZedGraph.Location(x, y, ZedGraph.CoordType.AxisXYScale)
+                Dim nn2 As New ZedGraph.Location(x, y2, ZedGraph.CoordType.AxisXYScale)
                 Dim p1, p2 As System.Drawing.PointF
 
                 p1 = nn1.Transform(ZedGraphControl1.GraphPane)

@@ -370,20 +370,20 @@ Public Class OtherMaterialLinearForm
         For Each seg As Material_Segment In materialToDraw.Segments
             If ep >= seg.eStart And ep <= seg.eEnd Then
                 Select Case seg.Type
-                    Case Material_Segment.SegmentType.Horizontal
+                    Case Material_Segment.SegmentType.Constant
                         s = seg.sStart
-                    Case Material_Segment.SegmentType.Straight
+                    Case Material_Segment.SegmentType.Linear
                         ' Linear interpolation. With a strain of 0 to 0.002 and a stress of 0 to
                         ' 58, a strain of 0.001 gives 29.
                         s = seg.sStart + (seg.sEnd - seg.sStart) / (seg.eEnd - seg.eStart) * (ep - seg.eStart)
-                    Case Material_Segment.SegmentType.Parabolic
+                    Case Material_Segment.SegmentType.Quadratic
                         Dim a, b, c As Double
 
                         ' A parabolic segment is fitted through its start, end and third point; an
                         ' STG segment is fitted as a cubic through four points.
                         Geometry.Tools.FitToQuadraticCurve(seg.eStart, seg.sStart, seg.eEnd, seg.sEnd, seg.e3, seg.s3, a, b, c)
                         s = a * ep ^ 2 + b * ep + c
-                    Case Material_Segment.SegmentType.STG
+                    Case Material_Segment.SegmentType.Cubic
                         Dim a, b, c, d As Double
                         Geometry.Tools.FitToCubicCurve(seg.eStart, seg.sStart, seg.eEnd, seg.sEnd, seg.e3, seg.s3, seg.e4, seg.s4, a, b, c, d)
                         s = a * ep ^ 3 + b * ep ^ 2 + c * ep + d

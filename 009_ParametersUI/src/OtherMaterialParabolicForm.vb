@@ -497,18 +497,18 @@ Public Class OtherMaterialParabolicForm
             If x >= segment.eStart And x <= segment.eEnd Then
                 'calculate segments's stress-strain diagram
                 Select Case segment.Type
-                    Case Material_Segment.SegmentType.ConstantStress 'constant stress
+                    Case Material_Segment.SegmentType.Constant 'constant stress
                         stress = segment.sStart
                     Case Material_Segment.SegmentType.Linear
                         ' Linear interpolation. For example, with e 0 to 0.002 and stress 0 to 30,
                         ' x = 0.001 gives 15.
                         stress = segment.sStart + (segment.sEnd - segment.sStart) / (segment.eEnd - segment.eStart) * (x - segment.eStart)
 
-                    Case Material_Segment.SegmentType.Parabolic
+                    Case Material_Segment.SegmentType.Quadratic
                         Dim a As Double, b As Double, c As Double
                         Geometry.Tools.FitToQuadraticCurve(segment.eStart, segment.sStart, segment.eEnd, segment.sEnd, segment.e3, segment.s3, a, b, c)
                         stress = a * x ^ 2 + b * x + c
-                    Case Material_Segment.SegmentType.CubicSpline
+                    Case Material_Segment.SegmentType.Cubic
                         Dim a As Double, b As Double, c As Double, d As Double
                         Geometry.Tools.FitToCubicCurve(segment.eStart, segment.sStart, segment.eEnd, segment.sEnd, segment.e3, segment.s3, segment.e4, segment.s4, a, b, c, d)
                         stress = a * x ^ 3 + b * x ^ 2 + c * x + d

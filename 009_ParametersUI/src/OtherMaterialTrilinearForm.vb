@@ -455,17 +455,17 @@ Public Class OtherMaterialTrilinearForm
 
         Dim xValue, yValue As Double
         Me.ZedGraphControl1.GraphPane.ReverseTransform(mousePt, xValue, yValue)
-        Dim cursorLocation As New ZedGraph.Location(xValue, yValue, ZedGraph.CoordType.XY)
+        Dim cursorLocation As New ZedGraph.Location(xValue, yValue, ZedGraph.CoordType.AxisXYScale)
         cursorLocation.Transform(Me.ZedGraphControl1.GraphPane)
 
         Dim f As Double
         For Each seg As Material_Segment In materialToDraw.Segments
             If xValue >= seg.eStart And xValue <= seg.eEnd Then
                 Select Case seg.Type
-                    ' A Linear segment is treated as constant stress at sStart.
-                    Case Material_Segment.SegmentType.Linear
+                    ' A Constant segment keeps the stress at sStart.
+                    Case Material_Segment.SegmentType.Constant
                         f = seg.sStart
-                    Case Material_Segment.SegmentType.ConstantE
+                    Case Material_Segment.SegmentType.Linear
                         ' Straight-line interpolation. Example: eStart 0, eEnd 0.002, sStart 0 and
                         ' sEnd 400 give 200 at 0.001.
                         f = seg.sStart + (seg.sEnd - seg.sStart) / (seg.eEnd - seg.eStart) * (xValue - seg.eStart)
@@ -488,8 +488,8 @@ Public Class OtherMaterialTrilinearForm
                         f = A * xValue ^ 3 + B * xValue ^ 2 + C * xValue + d
                 End Select
                 Dim loc1_Object, Loc2_Object As ZedGraph.Location
-                loc1_Object = New ZedGraph.Location(xValue, yValue, ZedGraph.CoordType.XY)
-                Loc2_Object = New ZedGraph.Location(xValue, f, ZedGraph.CoordType.XY)
+                loc1_Object = New ZedGraph.Location(xValue, yValue, ZedGraph.CoordType.AxisXYScale)
+                Loc2_Object = New ZedGraph.Location(xValue, f, ZedGraph.CoordType.AxisXYScale)
                 Dim loc1pt As PointF = loc1_Object.Transform(Me.ZedGraphControl1.GraphPane)
                 Dim loc2pt As PointF = Loc2_Object.Transform(Me.ZedGraphControl1.GraphPane)
                 Dim d1 As Double = Math.Abs(loc2pt.Y - loc1pt.Y)

@@ -113,7 +113,7 @@ Partial Class RCRegulationForm
         Me.RadioButton15.Size = New System.Drawing.Size(87, 17)
         Me.RadioButton15.TabIndex = 2
         Me.RadioButton15.TabStop = True
-        Me.RadioButton15.Tag = "1"
+        Me.RadioButton15.Tag = "2"
         Me.RadioButton15.Text = "Zone III or IV"
         Me.RadioButton15.UseVisualStyleBackColor = True
         '

@@ -34,17 +34,17 @@ Public Class RCRegulationForm
                     ComboBox1.SelectedIndex = 0
                 Case ReinforcedConcreteCode.AASHTO_LRFD_2017
                     ComboBox1.SelectedIndex = 1
-                Case ReinforcedConcreteCode.UBC_1997
+                Case ReinforcedConcreteCode.UBC97
                     ComboBox1.SelectedIndex = 2
-                Case ReinforcedConcreteCode.AS_3600_2018
+                Case ReinforcedConcreteCode.AS_3600_18
                     ComboBox1.SelectedIndex = 3
                 Case ReinforcedConcreteCode.IS_456_2000
                     ComboBox1.SelectedIndex = 4
-                Case ReinforcedConcreteCode.ACI_318_2019
+                Case ReinforcedConcreteCode.ACI_318_19
                     ComboBox1.SelectedIndex = 5
-                Case ReinforcedConcreteCode.BS_8110_1997
+                Case ReinforcedConcreteCode.BS_8110_97
                     ComboBox1.SelectedIndex = 6
-                Case ReinforcedConcreteCode.CSA_A23_3_2019
+                Case ReinforcedConcreteCode.CSA_A233_19
                     ComboBox1.SelectedIndex = 7
                 Case ReinforcedConcreteCode.EUROCODE_2_2004
                     ComboBox1.SelectedIndex = 8

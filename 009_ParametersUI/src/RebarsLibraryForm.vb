@@ -17,7 +17,7 @@ Public Class RebarsLibraryForm
     ''' </summary>
     Public Sub addDefaultSets()
         With USCustomary_RS
-            .DiametersUnits = UnitsEnums.Length.Inch
+            .DiametersUnits = UnitsEnums.Length.inches
             .rebars.Add(New ReinforcementRebar("#2", 0.25))
             .rebars.Add(New ReinforcementRebar("#3", 0.375))
             .rebars.Add(New ReinforcementRebar("#4", 0.5))
@@ -32,7 +32,7 @@ Public Class RebarsLibraryForm
             .rebars.Add(New ReinforcementRebar("#18", 2.257))
         End With
         With SI_RS
-            .DiametersUnits = UnitsEnums.Length.Milimeter
+            .DiametersUnits = UnitsEnums.Length.mm
             .rebars.Add(New ReinforcementRebar("Φ6", 6))
             .rebars.Add(New ReinforcementRebar("Φ8", 8))
             .rebars.Add(New ReinforcementRebar("Φ10", 10))
@@ -50,7 +50,7 @@ Public Class RebarsLibraryForm
             .rebars.Add(New ReinforcementRebar("Φ50", 50))
         End With
         With Canadian_RS
-            .DiametersUnits = UnitsEnums.Length.Milimeter
+            .DiametersUnits = UnitsEnums.Length.mm
             .rebars.Add(New ReinforcementRebar("10M", 11.3))
             .rebars.Add(New ReinforcementRebar("15M", 16))
             .rebars.Add(New ReinforcementRebar("20M", 19.5))
@@ -61,7 +61,7 @@ Public Class RebarsLibraryForm
             .rebars.Add(New ReinforcementRebar("55M", 56.4))
         End With
         With USsoftMetric_RS
-            .DiametersUnits = UnitsEnums.Length.Milimeter
+            .DiametersUnits = UnitsEnums.Length.mm
             .rebars.Add(New ReinforcementRebar("#10SM", 9.525))
             .rebars.Add(New ReinforcementRebar("#13SM", 12.7))
             .rebars.Add(New ReinforcementRebar("#16SM", 15.875))

@@ -148,6 +148,7 @@ Partial Public Class MainForm
     Private Sub SetSection(s As Section.Section, path As String)
         _Section = s
         DrawingControl.Section = s
+        ClearResultsView()
         currentFile = path
         modelChanged = False
         SyncViewOptions()

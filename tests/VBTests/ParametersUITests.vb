@@ -1,0 +1,157 @@
+Imports System.ComponentModel
+Imports Xunit
+Imports GeneralTools
+Imports Parameters
+Imports ParametersUI
+
+Public Class ParametersUITests
+
+    ''' <summary>
+    ''' Answers the modal dialogs (message boxes, library forms) that a click opens: each tick the
+    ''' first open form that is not one of the test's own forms is handed to answer.
+    ''' </summary>
+    Private Shared Function Answer(ownForms As Form(), answerForm As Action(Of Form)) As Timer
+        Dim t As New Timer With {.Interval = 50}
+        AddHandler t.Tick, Sub()
+                               For Each f As Form In Application.OpenForms
+                                   If Not ownForms.Contains(f) AndAlso f.Visible Then
+                                       answerForm(f)
+                                       Exit For
+                                   End If
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>
+    ''' Clicks the message box button giving result, or sets the result when no button has it.
+    ''' </summary>
+    Private Shared Sub Click(f As Form, result As DialogResult)
+        Dim b = AllControls(f).OfType(Of Button).FirstOrDefault(Function(x) x.DialogResult = result)
+        If b IsNot Nothing Then b.PerformClick() Else f.DialogResult = result
+    End Sub
+
+    ''' <summary>
+    ''' A designer control of the form, found by its name (the fields are Friend).
+    ''' </summary>
+    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return DirectCast(f.Controls.Find(name, True)(0), T)
+    End Function
+
+    Private Shared Function AllControls(c As Control) As IEnumerable(Of Control)
+        Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(AllControls(x)))
+    End Function
+
+    Private Shared Function NewConcreteForm(units As Units, ParamArray others As MaterialBaseClass()) As ConcreteForm
+        Dim concrete As New ConcreteMaterial With {.units = units.Clone, .NameUI = "Concrete 1", .fc = 30}
+        Dim frm As New ConcreteForm With {.Units = units, .Figures = New List(Of GeometricEntities.IFigure),
+            .ReinforcedConcreteRegulation = New RCC_EUROCODE_2_2004,
+            .concreteList = New SortableBindingList(Of ConcreteMaterial) From {concrete},
+            .allMaterialsList = New SortableBindingList(Of MaterialBaseClass) From {concrete}}
+        For Each m In others
+            frm.allMaterialsList.Add(m)
+        Next
+        Return frm
+    End Function
+
+    <Fact>
+    Public Sub AddingConcreteGivesNameUnusedByAnyMaterial()
+        Dim steel As New ReinforcementMaterial With {.units = New Units, .NameUI = "Concrete 2"}
+        Using frm = NewConcreteForm(New Units, steel)
+            frm.Show()
+            Ctl(Of Button)(frm, "Button1").PerformClick()
+            Dim names = frm.allMaterialsList.Select(Function(m) m.NameUI).ToList()
+            Assert.Equal(3, names.Count)
+            Assert.Contains("Concrete 3", names)
+            Assert.Equal(names.Count, names.Distinct().Count())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeletingConcreteUsedByFigureIsRefused()
+        Using frm = NewConcreteForm(New Units)
+            ' The host marks the materials its figures use before showing the dialog.
+            frm.concreteList(0).AssignedToEntity = True
+            frm.Show()
+            Dim boxes As New List(Of String)
+            Using Answer({frm}, Sub(f)
+                                    boxes.Add(f.Text)
+                                    Click(f, If(boxes.Count = 1, DialogResult.Yes, DialogResult.OK))
+                                End Sub)
+                Ctl(Of Button)(frm, "Button2").PerformClick()
+            End Using
+            Assert.Equal({"Confirm deletion", "Cannot delete material"}, boxes.ToArray())
+            Assert.Single(frm.concreteList)
+            Assert.Single(frm.allMaterialsList)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConcreteLibraryInsertsMaterialsInSectionUnits()
+        Dim us As New Units
+        us.Set_US_Units()
+        Using frm = NewConcreteForm(us)
+            frm.Show()
+            Using Answer({frm}, Sub(f)
+                                    Ctl(Of ComboBox)(f, "ComboBox1").SelectedIndex = 5 ' US set, already in ksi
+                                    Ctl(Of Button)(f, "Button1").PerformClick()
+                                End Sub)
+                Ctl(Of Button)(frm, "Button6").PerformClick()
+            End Using
+            Dim inserted = frm.concreteList.First(Function(m) m.NameUI = "Conc3000/NW")
+            Assert.Equal(3.0, inserted.fc)
+            Assert.True(inserted.units.DeepEquals(us))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RenamingParameterSetRenamesItInEveryLoadCase()
+        Dim code As New RCC_EUROCODE_2_2004
+        Dim params As New SortableBindingList(Of AnalysisParameters)
+        For Each name In {"ULS", "SLS", "Set A"}
+            Dim p As New ANP_EUROCODE_2_2004(name, code)
+            p.ApplyDefaultValues(code.Regulation, 30, New Units)
+            params.Add(p)
+        Next
+        Dim cases As New LoadCasesCollection
+        cases.LoadCasesDeformed.Add(New LoadCaseNMM With {.Name = "LC1", .AnalysisParamsName = "Set A"})
+        cases.LoadCasesDeformed.Add(New LoadCaseNMM With {.Name = "LC2", .AnalysisParamsName = "Set A"})
+        cases.LoadCasesStrainPlane.Add(New LoadCaseStrainPlane With {.Name = "LC3", .AnalysisParamsName = "Set A"})
+        cases.LoadCasesMomentCurvature.Add(New LoadCaseMomentCurvature With {.Name = "LC4", .AnalysisParamsName = "ULS"})
+
+        Using frm As New AnalysisParametersForm With {.list_AnalysisParams = params, .RCCRegulation = code, .Units = New Units, .LoadCases = cases, .anpNameToShow = "Set A"}
+            frm.Show()
+            Ctl(Of TextBox)(frm, "TextBox1").Text = "Set B"
+        End Using
+
+        Assert.Equal({"Set B", "Set B"}, cases.LoadCasesDeformed.Select(Function(lc) lc.AnalysisParamsName).ToArray())
+        Assert.Equal("Set B", cases.LoadCasesStrainPlane(0).AnalysisParamsName)
+        Assert.Equal("ULS", cases.LoadCasesMomentCurvature(0).AnalysisParamsName)
+    End Sub
+
+    <Fact>
+    Public Sub DuplicateLoadCaseNameDisablesOk()
+        Dim code As New RCC_EUROCODE_2_2004
+        Dim cases As New SortableBindingList(Of LoadCaseStrainPlane) From {
+            New LoadCaseStrainPlane With {.Name = "LC1", .AnalysisParamsName = "ULS"},
+            New LoadCaseStrainPlane With {.Name = "LC2", .AnalysisParamsName = "ULS"}}
+        Using frm As New LoadCasesStrainPlaneForm With {.Units = New Units, .LoadCases = cases,
+                .AnalysisParams = New SortableBindingList(Of AnalysisParameters) From {New ANP_EUROCODE_2_2004("ULS", code)}}
+            frm.Show()
+            Dim grid = Ctl(Of DataGridView)(frm, "LoadCasesDataGridView")
+            grid.CurrentCell = grid(0, 1)
+            grid.CurrentCell.Value = "LC1"
+            grid.BeginEdit(True)
+            grid.CurrentCell = grid(0, 0)
+            Assert.False(Ctl(Of Button)(frm, "Button4").Enabled)
+
+            grid.CurrentCell = grid(0, 1)
+            grid.CurrentCell.Value = "LC3"
+            grid.BeginEdit(True)
+            grid.CurrentCell = grid(0, 0)
+            Assert.True(Ctl(Of Button)(frm, "Button4").Enabled)
+        End Using
+    End Sub
+
+End Class
