@@ -149,8 +149,8 @@ Partial Public Class MainForm
     Private Sub InsertOtherMaterials(data As ModelData, figs As List(Of IFigure), chosen As IEnumerable(Of OtherMaterial))
         Dim before = data.Materials.GetAllMaterials
         Dim used = figs.Select(Function(f) If(f.MaterialIndexProperty >= 0 AndAlso f.MaterialIndexProperty < before.Count, before(f.MaterialIndexProperty), Nothing)).ToList
-        For Each m In chosen
-            Dim mat = DirectCast(m.Clone, OtherMaterial)
+        For Each m In chosen.ToList
+            Dim mat = m
             Dim names = data.Materials.GetAllMaterials.Select(Function(x) x.NameUI).ToList
             If names.Contains(mat.NameUI) Then mat.NameUI = Tools.FindNextAvailableName(names, mat.NameUI & " ")
             If TypeOf mat Is LinearMaterial Then
