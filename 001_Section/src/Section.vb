@@ -106,7 +106,7 @@ Public Class Section
 
     ''' <summary>
     ''' A new section: metric units, one concrete and one reinforcement material, rebar sizes Φ8 to Φ32 (in mm), Eurocode 2 with
-    ''' one analysis parameter set (also used for the inertia calculations), no load cases, no
+    ''' the parameter sets SLS (also used for the inertia calculations) and ULS, no load cases, no
     ''' figures and no results.
     ''' </summary>
     Public Sub New()
@@ -122,10 +122,13 @@ Public Class Section
             Next
             Dim code As New RCC_EUROCODE_2_2004
             .RCRegulation = code
-            Dim params As New ANP_EUROCODE_2_2004("Analysis Parameters 1", code)
-            params.ApplyDefaultValues(code.Regulation, concrete.fc, _Units)
-            .AnalysisParams.Add(params)
-            .AnalysisParamsForInertiaCalculations = params
+            ' New load cases name the set "ULS", or "SLS" for a deformed state.
+            For Each name In {"SLS", "ULS"}
+                Dim params As New ANP_EUROCODE_2_2004(name, code)
+                params.ApplyDefaultValues(code.Regulation, concrete.fc, _Units)
+                .AnalysisParams.Add(params)
+            Next
+            .AnalysisParamsForInertiaCalculations = .AnalysisParams(0)
         End With
     End Sub
 

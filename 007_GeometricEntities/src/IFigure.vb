@@ -72,11 +72,12 @@ Imports Geometry
         Set(ByVal value As Integer)
             ' Existing polygons are updated here, and polygons built later take
             ' _MaterialIndexProperty when CreateSegmentsAndPolygons runs. Polygons is Nothing
-            ' before the first build.
+            ' before the first build. The hole pieces (-1) of a figure with a material stay holes.
+            Dim oldValue = _MaterialIndexProperty
             _MaterialIndexProperty = value
             If Not Polygons Is Nothing Then
                 For Each Pol In Polygons
-                    Pol.MaterialIndexProperty = _MaterialIndexProperty
+                    If Pol.MaterialIndexProperty <> -1 OrElse oldValue = -1 Then Pol.MaterialIndexProperty = _MaterialIndexProperty
                 Next
             End If
         End Set

@@ -13,8 +13,19 @@ Partial Public Class MainForm
         AddItem(analysis, "Reinforcement check", AddressOf ShowReinforcementCheck)
         AddItem(analysis, "Reinforcement design", AddressOf ShowReinforcementDesign)
         analysis.DropDownItems.Add(New ToolStripSeparator)
+        AddItem(analysis, "Calculation parameters...", AddressOf EditCalculationParameters)
         AddItem(analysis, "Unlock model (clear results)", AddressOf UnlockModel, Keys.Control Or Keys.U)
         AddItem(analysis, "Write report images...", AddressOf WriteReportImagesToFolder)
+    End Sub
+
+    ''' <summary>
+    ''' The load application point and the solver's tolerances, named by the load case dialogs.
+    ''' </summary>
+    Private Sub EditCalculationParameters()
+        Dim calc = _Section.ParametersData.CalculationParams.Clone
+        If Not EditInGrid("Calculation parameters", {"Calculation parameters"}, {calc}) OrElse _Section.modelIsLocked() Then Return
+        _Section.ParametersData.CalculationParams = calc
+        MarkChanged()
     End Sub
 
     ''' <summary>

@@ -258,24 +258,31 @@ Partial Public Class MainForm
     Private Sub EditViewOptionsAndUnits()
         Dim vo = _Section.UserViewOptions.Clone
         Dim units = _Section.Units.Clone
-        Using dlg As New Form With {.Text = "View options and units", .Size = New Size(450, 600), .StartPosition = FormStartPosition.CenterParent}
+        If Not EditInGrid("View options and units", {"View options", "Units"}, {vo, units}) Then Return
+        _Section.UserViewOptions = vo
+        _Section.Units = units
+        MarkChanged()
+        DrawingControl.FullZoom()
+    End Sub
+
+    ''' <summary>
+    ''' Shows objects in a plain dialog, a property grid on a tab each; True on OK.
+    ''' </summary>
+    Private Function EditInGrid(title As String, names As String(), objects As Object()) As Boolean
+        Using dlg As New Form With {.Text = title, .Size = New Size(450, 600), .StartPosition = FormStartPosition.CenterParent}
             Dim tabs As New TabControl With {.Dock = DockStyle.Fill}
-            For Each item In {New KeyValuePair(Of String, Object)("View options", vo), New KeyValuePair(Of String, Object)("Units", units)}
-                Dim page As New TabPage(item.Key)
-                page.Controls.Add(New PropertyGrid With {.Dock = DockStyle.Fill, .SelectedObject = item.Value})
+            For i = 0 To objects.Length - 1
+                Dim page As New TabPage(names(i))
+                page.Controls.Add(New PropertyGrid With {.Dock = DockStyle.Fill, .SelectedObject = objects(i)})
                 tabs.TabPages.Add(page)
             Next
             Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
             dlg.Controls.Add(tabs)
             dlg.Controls.Add(ok)
             dlg.AcceptButton = ok
-            If dlg.ShowDialog(Me) <> DialogResult.OK Then Return
+            Return dlg.ShowDialog(Me) = DialogResult.OK
         End Using
-        _Section.UserViewOptions = vo
-        _Section.Units = units
-        MarkChanged()
-        DrawingControl.FullZoom()
-    End Sub
+    End Function
 
 #End Region
 
