@@ -663,10 +663,12 @@ namespace SectionAnalysis
 
         /// <summary>
         /// Returns sEnd of the first segment that straddles zero from the tension side. Returns 0
-        /// if there is no such segment.
+        /// if there is no such segment. Concrete, which carries (almost) no tension, yields at the
+        /// peak stress of its compression side.
         /// </summary>
         internal double FindYieldStress()
         {
+            if (Type == MaterialType.Concrete) return -StressStrainCurve.Min(s => Math.Min(s.sStart, s.sEnd));
             foreach (StressStrainSegment seg in this.StressStrainCurve)
             {
                 if (seg.eStart <= 0 && seg.eEnd > 0)

@@ -4092,13 +4092,21 @@ namespace SectionAnalysis
         /// <summary>
         /// True when any strip end reaches a limit from the analysis parameters: concrete crushing,
         /// reinforcement yield in the checked sign, or one of the stop criteria for other
-        /// materials. MinStress and MaxStress collect the extreme end stresses seen before any
-        /// early return.
+        /// materials. MinStress and MaxStress are the extreme end stresses of all strips.
         /// </summary>
         private bool CheckForConventionalFailure(List<CurviLinearPolygon> _clPolygons, double e0, double phi, out double MinStress, out double MaxStress)
         {
             MinStress = double.MaxValue;
             MaxStress = double.MinValue;
+            foreach (CurviLinearPolygon cl in _clPolygons)
+            {
+                foreach (double y in new[] { cl.Point1.y, cl.Point3.y })
+                {
+                    double stress = analysisModel.Materials[cl.MaterialIndex].FindStressAtStrain(e0 + phi * y);
+                    MinStress = Math.Min(MinStress, stress);
+                    MaxStress = Math.Max(MaxStress, stress);
+                }
+            }
             List<CurviLinearPolygon> newCLPols = new List<CurviLinearPolygon>();
             foreach (CurviLinearPolygon pol in _clPolygons)
             {
@@ -4114,11 +4122,6 @@ namespace SectionAnalysis
                 double stressL = mat.FindStressAtStrain(eleft, out YieldedLeft);
                 double eright = e0 + phi * cl.Point3.y;
                 double stressR = mat.FindStressAtStrain(eright, out YieldedRight);
-
-                MinStress = Math.Min(MinStress, stressL);
-                MinStress = Math.Min(MinStress, stressR);
-                MaxStress = Math.Max(MaxStress, stressL);
-                MaxStress = Math.Max(MaxStress, stressR);
 
                 if (mat.Type == Material.MaterialType.Concrete)
                 {
@@ -4438,6 +4441,7 @@ namespace SectionAnalysis
                     Area = clp.Integrations[0, 0];
                     dist_fromZeroToCentroid = clp.Integrations[0, 1] / clp.Integrations[0, 0];
                 }
+                if (Area == 0) continue; // zero-height piece left at a bar's centre: 0/0 above
 
                 if (clp.Point1.y > StratinValue_where_yieldForceIsZero || clp.Point3.y > StratinValue_where_yieldForceIsZero)
                 {
@@ -4503,6 +4507,7 @@ namespace SectionAnalysis
                     Area = clp.Integrations[0, 0];
                     dist_fromZeroToCentroid = clp.Integrations[0, 1] / clp.Integrations[0, 0];
                 }
+                if (Area == 0) continue; // zero-height piece left at a bar's centre: 0/0 above
 
                 if (clp.Point1.y > StratinValue_where_yieldForceIsZero_2 || clp.Point3.y > StratinValue_where_yieldForceIsZero_2)
                 {
