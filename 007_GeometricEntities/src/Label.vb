@@ -94,7 +94,12 @@ Public Class Label
             ParrayF(1) = New PointF(LabelCenterPoint.x, LabelCenterPoint.y)
             g.Transform.TransformPoints(ParrayF)
 
+            ' Measured without the world transform, as DimensionLine does: under Mono's libgdiplus a
+            ' measure through the model's scale breaks the Graphics for all later drawing.
+            Dim gsMeasure As Drawing2D.GraphicsState = g.Save
+            g.ResetTransform()
             Dim textSize As SizeF = g.MeasureString(LabelText, Font)
+            g.Restore(gsMeasure)
             Dim P1_LabelSurroundBox_DeviceOnly As Point _
                 = New Point(ParrayF(1).X - textSize.Width / 2 - textOffsetToBox, ParrayF(1).Y + textSize.Height / 2 + textOffsetToBox)
             Dim P2_LabelSurroundBox_DeviceOnly As Point _

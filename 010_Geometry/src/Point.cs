@@ -10,13 +10,13 @@ namespace Geometry
         public double x
         {
             get { return _x; }
-            set { _x = value; NotifyPropertyChanged("x"); }
+            set { _x = value; NotifyPropertyChanged("x"); xChanged?.Invoke(this, EventArgs.Empty); }
         }
         private double _y = 0;
         public double y
         {
             get { return _y; }
-            set { _y = value; NotifyPropertyChanged("y"); }
+            set { _y = value; NotifyPropertyChanged("y"); yChanged?.Invoke(this, EventArgs.Empty); }
         }
 
         /// <summary>
@@ -24,6 +24,11 @@ namespace Geometry
         /// </summary>
         [field: NonSerialized]
         public event PropertyChangedEventHandler PropertyChanged;
+        /// <summary>
+        /// Mono's data binding listens to these rather than to PropertyChanged.
+        /// </summary>
+        [field: NonSerialized]
+        public event EventHandler xChanged, yChanged;
         private void NotifyPropertyChanged(String info)
         {
             if (PropertyChanged != null)

@@ -30,6 +30,7 @@ Partial Public Class MainForm
         MainMenuStrip = MainMenu
         BuildMenus()
         DrawingControl.Parameters.showCameraImage = True
+        DrawingControl.Parameters.highliteSelected = True
         SetSection(New Section.Section, "")
     End Sub
 
