@@ -8,13 +8,14 @@ Public Class ParametersUITests
 
     ''' <summary>
     ''' Answers the modal dialogs (message boxes, library forms) that a click opens: each tick the
-    ''' first open form that is not one of the test's own forms is handed to answer.
+    ''' first form opened since and not one of the test's own forms is handed to answer, once.
     ''' </summary>
     Private Shared Function Answer(ownForms As Form(), answerForm As Action(Of Form)) As Timer
         Dim t As New Timer With {.Interval = 50}
+        Dim answered As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)) ' left open by earlier tests
         AddHandler t.Tick, Sub()
                                For Each f As Form In Application.OpenForms
-                                   If Not ownForms.Contains(f) AndAlso f.Visible Then
+                                   If Not ownForms.Contains(f) AndAlso f.Visible AndAlso answered.Add(f) Then
                                        answerForm(f)
                                        Exit For
                                    End If
