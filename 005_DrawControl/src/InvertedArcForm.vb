@@ -5,12 +5,6 @@
 ''' </summary>
 Public Class InvertedArcForm
 
-    Public Locked As Boolean = False
-    Public Modifying As Boolean = False
-    Public units As Global.Parameters.Units
-    Public axesConvcention As Global.GeneralTools.AxesConvention
-
-    Public Event cancelAction()
     Public Event UseCurrentCenterPoint()
     Public Event UseCurrentPoint1()
 
@@ -46,28 +40,11 @@ Public Class InvertedArcForm
     End Sub
 
     Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
-        Me.DialogResult = System.Windows.Forms.DialogResult.OK
-        ' The control's FormClosing handler checks the data and may keep the dialog open.
-        Me.Close()
+        AcceptInput()
     End Sub
 
-    ''' <summary>
-    ''' The control cancels its action and closes this dialog; it is closed here only when no
-    ''' handler did so.
-    ''' </summary>
     Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click
-        Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        RaiseEvent cancelAction()
-        If Not Me.IsDisposed AndAlso Me.Visible Then Me.Close()
-    End Sub
-
-    ''' <summary>
-    ''' A close without OK or Cancel (window button, or the control closing the dialog) counts
-    ''' as Cancel. This runs before the FormClosing handlers.
-    ''' </summary>
-    Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
-        If Me.DialogResult = System.Windows.Forms.DialogResult.None Then Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        MyBase.OnFormClosing(e)
+        CancelInput()
     End Sub
 
 End Class

@@ -1,17 +1,9 @@
-Imports GeneralTools
-
 ''' <summary>
 ''' Modeless input dialog for a reinforcement rectangle. The drawing control binds its fields, reacts to its
 ''' events and applies the result when it closes.
 ''' </summary>
 Public Class ReinforcementRectangleForm
 
-    Public Locked As Boolean = False
-    Public Modifying As Boolean = False
-    Public units As Global.Parameters.Units
-    Public axesConvcention As AxesConvention
-
-    Public Event cancelAction()
     Public Event UseCurrentPoint1()
     Public Event UseCurrentPoint2()
 
@@ -46,19 +38,11 @@ Public Class ReinforcementRectangleForm
     End Sub
 
     Private Sub ButtonOK_Click(sender As Object, e As EventArgs) Handles ButtonOK.Click
-        DialogResult = DialogResult.OK
-        Close()
+        AcceptInput()
     End Sub
 
     Private Sub ButtonCancel_Click(sender As Object, e As EventArgs) Handles ButtonCancel.Click
-        DialogResult = DialogResult.Cancel
-        RaiseEvent cancelAction()
-        If Not IsDisposed Then Close()
-    End Sub
-
-    Private Sub ReinforcementRectangleForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing with the window button sets no result, so it is treated as Cancel.
-        If DialogResult = DialogResult.None Then DialogResult = DialogResult.Cancel
+        CancelInput()
     End Sub
 
 End Class
