@@ -1324,7 +1324,9 @@ namespace SectionAnalysis
         }
 
         /// <summary>
-        /// Moments for a curvature at axial force Nx, in the rotated frame; always returns true.
+        /// Moments for a curvature at axial force Nx, in the rotated frame. Where no e0 is found, or
+        /// the strain plane fails (ConvFailure, as FindMaxMinPhi judges it), both are zero and it
+        /// returns false.
         /// </summary>
         bool GetMomentsForPhi(double phi, double Nx, double theta, List<CurviLinearPolygon> CLPolygonsList, out double My, out double Mz)
         {
@@ -1341,6 +1343,7 @@ namespace SectionAnalysis
             strresultants.e0 = e0;
             My = 0;
             Mz = 0;
+            if (!bConverged || ConvFailure(CLPolygonsList, e0, phi)) return false;
             foreach (CurviLinearPolygon CLPol in ModifiedCLPols)
             {
                 strresultants.Get_b_values(CLPol);

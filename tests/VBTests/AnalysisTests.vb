@@ -91,6 +91,23 @@ Public Class AnalysisTests
     End Sub
 
     <Fact>
+    Public Sub GeneralInteractionStaysWithinTheCodeBasedOne()
+        Dim s = RectangularSection()
+        For Each cases In {s.ParametersData.LoadCases.LoadCasesInteractionRCcodeBased, s.ParametersData.LoadCases.LoadCasesInteractionGeneral}
+            cases.Add(New LoadCaseInteraction With {.Name = "I1", .AnalysisParamsName = "ULS", .Type = LoadCaseInteraction.InteractionType.NMy})
+        Next
+        Dim runner As New Section.SectionAnalysisRunner(s)
+        Assert.Equal("", runner.RunInteractionRCcodeBased())
+        Assert.Equal("", runner.RunInteractionGeneral())
+
+        ' e0 may solve N on a failed strain plane (concrete past ecu, bars on the steep padding past
+        ' esu); its moment is no capacity, so no general moment lies beyond the code-based maximum.
+        Dim code = s.Results.ResultsInteractionRCcodeBased(0).valuesPMM(0).InteractionSurface.My_values.Max()
+        Dim general = s.Results.ResultsInteractionGeneral(0).valuesPMM(0).InteractionSurface.My_values.Max()
+        Assert.InRange(general, 0.95 * code, 1.03 * code)
+    End Sub
+
+    <Fact>
     Public Sub MomentCurvatureEndsAtFailure()
         Dim s = RectangularSection()
         s.ParametersData.LoadCases.LoadCasesMomentCurvature.Add(New LoadCaseMomentCurvature With {.Name = "MC1", .AnalysisParamsName = ParamsName(s), .Type = LoadCaseMomentCurvature.MomentCurvatureType.AboutY})
