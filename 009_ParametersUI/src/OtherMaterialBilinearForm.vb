@@ -278,8 +278,6 @@ Public Class OtherMaterialBilinearForm
         ' assigned material could not be deleted.
         myOtherMaterial.AssignedToEntity = False
         myOtherMaterial.IsDefault = False
-        Me.OtherMaterialsBilinear.Add(myOtherMaterial)
-        Me.allMaterialsList.Add(myOtherMaterial)
 
         ' Each analysis set gets one entry appended, so the sets stay parallel with each other.
         For Each aps In analysisParameters
@@ -287,6 +285,8 @@ Public Class OtherMaterialBilinearForm
             anpCurMat.MaterialName = myOtherMaterial.NameUI
             aps.AnalysisParams_OtherMaterial.Add(anpCurMat)
         Next
+        Me.OtherMaterialsBilinear.Add(myOtherMaterial)
+        Me.allMaterialsList.Add(myOtherMaterial)
         UpdateListBoxDataBindings()
 
         ' Selected by name because the sort inside UpdateListBoxDataBindings has moved the new

@@ -178,7 +178,7 @@ Public Class OtherMaterialGeneralForm
     ''' into the end of row i-1. An end strain or end stress in row i is copied into the start of
     ''' row i+1. Columns 5 to 8 are not propagated.
     ''' </summary>
-    Private Sub DataGridView1_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.CurrentCellDirtyStateChanged
+    Private Sub DataGridView1_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.CurrentCellDirtyStateChanged, DataGridView1.CellValueChanged
 
         Dim rowIndex As Integer = DataGridView1.CurrentCell.RowIndex
         Dim columnIndex As Integer = DataGridView1.CurrentCell.ColumnIndex
@@ -261,7 +261,7 @@ Public Class OtherMaterialGeneralForm
 
     Private Sub DataGridView1_RowsRemoved(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewRowsRemovedEventArgs) Handles DataGridView1.RowsRemoved
 
-        DrawGraph()
+        If Not Disposing Then DrawGraph()
 
     End Sub
     Private Sub DataGridView1_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles DataGridView1.SelectionChanged
@@ -538,15 +538,6 @@ Public Class OtherMaterialGeneralForm
         otherMat.AssignedToEntity = False
         otherMat.IsDefault = False
 
-        OtherMaterials.Add(otherMat)
-
-        ' This Add raises ItemAdded, which shifts figure indices before UpdateListBoxDataBindings
-        ' snapshots and sorts the list. The snapshot therefore matches the figures' indices.
-        allMaterialsList.Add(otherMat)
-
-        ChangeTypes()
-        EnableDisableButtons()
-
         ' Each AnalysisParameters gets an entry for the new name, appended at the end.
         For Each aP As AnalysisParameters In analysisParameters
             Dim index As Integer = aP.AnalysisParams_OtherMaterial.FindIndex(Function(otherAnP As Parameters.AnalysisParametersOtherMaterial) otherAnP.MaterialName = otherMat.NameUI)
@@ -555,6 +546,15 @@ Public Class OtherMaterialGeneralForm
             aP.AnalysisParams_OtherMaterial.Add(ap_otherMat)
 
         Next
+
+        OtherMaterials.Add(otherMat)
+
+        ' This Add raises ItemAdded, which shifts figure indices before UpdateListBoxDataBindings
+        ' snapshots and sorts the list. The snapshot therefore matches the figures' indices.
+        allMaterialsList.Add(otherMat)
+
+        ChangeTypes()
+        EnableDisableButtons()
 
         UpdateListBoxDataBindings()
 
@@ -1035,7 +1035,6 @@ Public Class OtherMaterialGeneralForm
         DataGridView1.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         DataGridView1.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
         DataGridView1.AutoGenerateColumns = False
-        DataGridView1.AutoSize = True
         DataGridView1.Columns.Clear()
 
         Dim column0 As New DataGridViewComboBoxColumn

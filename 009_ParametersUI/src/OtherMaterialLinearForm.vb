@@ -227,8 +227,6 @@ Public Class OtherMaterialLinearForm
         ap.NameUI = Tools.FindNextAvailableName(materialNames, "Linear Material ")
         ap.AssignedToEntity = False
         ap.IsDefault = False
-        OtherMaterialsLinear.Add(ap)
-        allMaterialsList.Add(ap)
 
         ' Every analysis parameters set gets an entry for the new material so the index lists stay
         ' complete.
@@ -239,6 +237,8 @@ Public Class OtherMaterialLinearForm
             anP.AnalysisParams_OtherMaterial.Add(mat)
 
         Next
+        OtherMaterialsLinear.Add(ap)
+        allMaterialsList.Add(ap)
         UpdateListBoxDataBindings()
         ' Selection is by name because the sort moved the new item.
         ListBox1.SelectedIndex = OtherMaterialsLinear.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(LinearMaterial))("NameUI"), ap.NameUI)

@@ -313,19 +313,17 @@ Public Class OtherMaterialParabolicForm
         newMaterial.NameUI = Tools.FindNextAvailableName(materialNames, "Parabolic Material ")
         newMaterial.AssignedToEntity = False
         newMaterial.IsDefault = False
-        Me.OtherMaterialsParabolic.Add(newMaterial)
-
-        Me.allMaterialsList.Add(newMaterial)
 
         For Each anP As AnalysisParameters In Me.analysisParameters
-            ' These entries are appended after OtherMaterialsParabolic.Add, so the index map
-            ' rebuilt during that Add did not see them yet.
             Dim defaultAnIndex As Integer = anP.AnalysisParams_OtherMaterial.FindIndex(Function(otherAnP As AnalysisParametersOtherMaterial) otherAnP.MaterialName = newMaterial.NameUI)
             Dim newAnP As New AnalysisParametersOtherMaterial
 
             newAnP.MaterialName = newMaterial.NameUI
             anP.AnalysisParams_OtherMaterial.Add(newAnP)
         Next
+        Me.OtherMaterialsParabolic.Add(newMaterial)
+
+        Me.allMaterialsList.Add(newMaterial)
 
         Me.UpdateListBoxDataBindings()
         ' Selected by name because UpdateListBoxDataBindings has just re-sorted the list.

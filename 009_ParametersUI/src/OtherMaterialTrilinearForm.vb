@@ -311,9 +311,6 @@ Public Class OtherMaterialTrilinearForm
         ' A clone would inherit these flags, which would block deleting the copy.
         OtherMat.AssignedToEntity = False
         OtherMat.IsDefault = False
-        Me.OtherMaterialsTrilinear.Add(OtherMat)
-        ' Adding here raises ItemAdded, which shifts the material indices of figures.
-        Me.allMaterialsList.Add(OtherMat)
 
         For Each anP As AnalysisParameters In Me.analysisParameters
             Dim index As Integer = anP.AnalysisParams_OtherMaterial.FindIndex(
@@ -322,6 +319,9 @@ Public Class OtherMaterialTrilinearForm
             otherMatAnP.MaterialName = OtherMat.NameUI
             anP.AnalysisParams_OtherMaterial.Add(otherMatAnP)
         Next
+        Me.OtherMaterialsTrilinear.Add(OtherMat)
+        ' Adding here raises ItemAdded, which shifts the material indices of figures.
+        Me.allMaterialsList.Add(OtherMat)
         ' Re-sorting moves the new item, so it is selected again by name below.
         Call UpdateListBoxDataBindings()
 

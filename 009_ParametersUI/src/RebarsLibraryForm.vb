@@ -114,7 +114,6 @@ Public Class RebarsLibraryForm
         ' Only the two columns below are shown. Their DataPropertyName values must match the
         ' ReinforcementRebar property names Name and Diameter.
         DataGridView1.AutoGenerateColumns = False
-        DataGridView1.AutoSize = True
         Dim column As New DataGridViewTextBoxColumn()
         column.DataPropertyName = "Name"
         column.HeaderText = "Name"

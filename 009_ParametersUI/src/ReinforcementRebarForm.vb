@@ -51,7 +51,6 @@ Public Class ReinforcementRebarForm
         ' Must be off before DataSource is set, or every public rebar property would get its own
         ' column.
         Me.DataGridView1.AutoGenerateColumns = False
-        Me.DataGridView1.AutoSize = True
         Dim c As New DataGridViewTextBoxColumn
         c.DataPropertyName = "Name"
         c.HeaderText = "Name"

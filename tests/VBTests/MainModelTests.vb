@@ -25,4 +25,40 @@ Public Class MainModelTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AddingFirstOtherMaterialOfEachTypeGivesItAnEntryInEveryParameterSet()
+        Using f As New MainProgram.MainForm()
+            For Each kind In {"Linear", "Bilinear", "Trilinear", "Parabolic", "General"}
+                Dim data = f.Section.ParametersData.Clone
+                Using dlg = f.ModelDialog(kind, data, New List(Of IFigure))
+                    dlg.Show()
+                    ' The general dialog's "Add new" is Button5; the others' is Button1.
+                    DirectCast(dlg.Controls.Find(If(kind = "General", "Button5", "Button1"), True)(0), Button).PerformClick()
+                End Using
+                Dim added = data.Materials.GetAllMaterials.OfType(Of Parameters.OtherMaterial).Single
+                Assert.All(data.AnalysisParams, Sub(s) Assert.Equal(added.NameUI, s.AnalysisParams_OtherMaterial.Single.MaterialName))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GeneralMaterialChecksFollowEachCellEditAndTheDialogCloses()
+        Using f As New MainProgram.MainForm()
+            Dim data = f.Section.ParametersData.Clone
+            Using dlg = f.ModelDialog("General", data, New List(Of IFigure))
+                dlg.Show()
+                Dim button = Function(name As String) DirectCast(dlg.Controls.Find(name, True)(0), Button)
+                button("Button5").PerformClick() ' new material
+                button("Button1").PerformClick() ' segment from (0, 0) to (0, 0)
+                Dim grid = DirectCast(dlg.Controls.Find("DataGridView1", True)(0), DataGridView)
+                grid.CurrentCell = grid(3, 0)
+                grid.CurrentCell.Value = 0.002
+                Assert.True(button("Button8").Enabled)
+                grid.CurrentCell = grid(2, 0)
+                grid.CurrentCell.Value = 5.0 ' stress at zero strain
+                Assert.False(button("Button8").Enabled)
+            End Using
+        End Using
+    End Sub
+
 End Class
