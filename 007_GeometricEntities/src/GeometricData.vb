@@ -40,7 +40,7 @@ Public Class GeometricData
     'Geometry
     Public Function HitTestPolygon(ByVal p As Geometry.Point, ByVal excludeLinesOfReinforcementLines As Boolean) As Integer
         ' Returns an index into Figures, or -1. With excludeLinesOfReinforcementLines,
-        ' reinforcement lines and circles are hit only through their circles.
+        ' reinforcement lines, circles and rectangles are hit only through their circles.
         Dim hovering As New List(Of Integer)
         Dim i As Integer = 0
         'In arrayList hovering all figures which have at least one polygon pt inside
@@ -69,6 +69,10 @@ Public Class GeometricData
                         pointIsInside = True
                     End If
                 End If
+            ElseIf excludeLinesOfReinforcementLines AndAlso TypeOf f Is ReinforcementRectangle Then
+                For Each c In DirectCast(f, ReinforcementRectangle).Circles
+                    If c.PointInside(New Point(p.x, p.y)) Then pointIsInside = True
+                Next
             Else
                 pointIsInside = f.PointInside(New Point(p.x, p.y))
             End If

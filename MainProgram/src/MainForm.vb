@@ -91,12 +91,15 @@ Partial Public Class MainForm
         AddItem(edit, "Box select", Sub() StartTool(Sub() f.DrawBoxedSelection = True))
         AddItem(edit, "Select all", Sub() DrawingControl.SelectAll(), Keys.Control Or Keys.A)
         AddItem(edit, "Clear selection", Sub() DrawingControl.ClearSelection())
-        AddItem(edit, "Move", Sub() StartTool(Sub() f.MoveSelectedPols = True))
-        AddItem(edit, "Copy", Sub() StartTool(Sub() f.CopySelectedPols = True))
-        AddItem(edit, "Rotate", Sub() StartTool(Sub() f.RotateSelectedPols = True))
-        AddItem(edit, "Mirror", Sub() StartTool(Sub() f.MirrorSelectedPols = True))
-        AddItem(edit, "Replicate...", Sub() StartTool(Sub() f.ReplicatePolygons = True))
-        AddItem(edit, "Delete", Sub() DrawingControl.DeleteSelected(False))
+        ' Disabled while the model is locked, as in the control's own context menu.
+        Dim lockedItems = {AddItem(edit, "Move", Sub() StartTool(Sub() f.MoveSelectedPols = True)),
+            AddItem(edit, "Copy", Sub() StartTool(Sub() f.CopySelectedPols = True)),
+            AddItem(edit, "Rotate", Sub() StartTool(Sub() f.RotateSelectedPols = True)),
+            AddItem(edit, "Mirror", Sub() StartTool(Sub() f.MirrorSelectedPols = True)),
+            AddItem(edit, "Replicate...", Sub() StartTool(Sub() f.ReplicatePolygons = True)),
+            AddItem(edit, "Delete", Sub() DrawingControl.DeleteSelected(False))}
+        AddHandler edit.DropDownOpening, Sub() Array.ForEach(lockedItems, Sub(item) item.Enabled = Not _Section.modelIsLocked())
+        AddToggle(edit, "Delete source after rotate or mirror", Function() DrawingControl.Parameters.DeletedSourceObjectsAfterMirrorReplicate, Sub(v) DrawingControl.Parameters.DeletedSourceObjectsAfterMirrorReplicate = v)
         AddItem(edit, "Properties", AddressOf ShowProperties)
         AddItem(edit, "Move dimension line", Sub() StartTool(Sub() f.ModifyDimLine = True))
 

@@ -56,4 +56,15 @@ Public Class GeometricEntitiesTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub PointingAtARectangleOfBarsFindsTheBarOrTheConcreteBetween()
+        Dim data As New GeometricData
+        data.Figures.Add(New PointPolygon(New BindingList(Of P) From {New P(0.9, 0.9), New P(1.5, 0.9), New P(1.5, 1.7), New P(0.9, 1.7)}, PointPolygon.PointPolygonType.Rectangle))
+        Dim rect As New ReinforcementRectangle(New P(1, 1), New P(1.4, 1.6), New Parameters.ReinforcementRebar("20", 20), New Parameters.Units)
+        data.Figures.Add(rect)
+        Dim corner = rect.Circles(0).Center, nextBar = rect.Circles(4).Center
+        Assert.Equal(1, data.HitTestPolygon(corner, True))
+        Assert.Equal(0, data.HitTestPolygon(New P((corner.x + nextBar.x) / 2, corner.y), True))
+    End Sub
+
 End Class

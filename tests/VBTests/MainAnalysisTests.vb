@@ -52,4 +52,25 @@ Public Class MainAnalysisTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EditMenuDeletesNothingWhileTheModelIsLocked()
+        Dim b, h As Double
+        Using f = WindowWithRectangle(b, h)
+            f.ShowSectionProperties()
+            Dim edit = f.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "&Edit")
+            Dim delete = edit.DropDownItems.OfType(Of ToolStripMenuItem).First(Function(i) i.Text = "Delete")
+            f.DrawingControl.SelectAll()
+            edit.ShowDropDown()
+            delete.PerformClick()
+            Assert.Single(f.Section.GeometricData.Figures)
+            edit.HideDropDown()
+
+            f.UnlockModel()
+            f.DrawingControl.SelectAll()
+            edit.ShowDropDown()
+            delete.PerformClick()
+            Assert.Empty(f.Section.GeometricData.Figures)
+        End Using
+    End Sub
+
 End Class
