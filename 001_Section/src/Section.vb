@@ -66,7 +66,20 @@ Public Class Section
         Set(value As Units)
             Dim oldUnits As Units = _Units
             _Units = value
+            ' The figures, labels and dimension lines keep their size in the new length unit, and
+            ' so do the view options' lengths. These are converted after the event, since the
+            ' host copies them into the control's view, which the event's handler has converted.
+            Dim factor As Double = If(value Is Nothing, 1, UnitsConverter.ConvertLength(1, oldUnits.Length, value.Length))
+            If factor <> 1 Then
+                For Each f In GeometricData.Figures : f.Scale(factor, value.Length) : Next
+                For Each l In GeometricData.Labels : l.Scale(factor) : Next
+                For Each d In GeometricData.DimensionLines : d.Scale(factor) : Next
+            End If
             RaiseEvent UnitsChanged(oldUnits, value)
+            If factor <> 1 Then
+                UserViewOptions.GridDistance *= factor
+                UserViewOptions.ReinfLinesCover *= factor
+            End If
         End Set
     End Property
 

@@ -263,8 +263,9 @@ Partial Public Class Control
             .scaleNAparameter1 = Global.Parameters.UnitsConverter.ConvertLength(.scaleNAparameter1, oldUnits.Length, newUnits.Length)
             .scaleNAparameter2 = Global.Parameters.UnitsConverter.ConvertLength(.scaleNAparameter2, oldUnits.Length, newUnits.Length)
         End With ' VO
-        ' Intersection points are rebuilt after the unit change so they are expressed in the new
-        ' units.
+        ' Snap and intersection points are rebuilt after the unit change so they are expressed in
+        ' the new units.
+        FillAdditionalSnapPointsAndMidPointsToSnap()
         IntersectionPoints = IntersectionCheckBetweenPolygons(Section.GeometricData.Figures)
         ' Raised last, so handlers see VO with its unit and all its lengths already converted.
         RaiseEvent VOunitsChanged()

@@ -51,26 +51,23 @@ Partial Public Class Control
                        ByVal textPoint As PointF,
                        ByVal angle As Single)
 
-    Dim currentTransform As Drawing2D.Matrix = CType(g.Transform.Clone, Drawing2D.Matrix)
-    Dim newTransform As Drawing2D.Matrix = g.Transform
-
-    newTransform.Translate(textPoint.X, textPoint.Y)
-    newTransform.Rotate(angle)
-    g.Transform = newTransform
-
-    ' This flips y so the text is upright under the model's y-up transform. The flip is undone
-    ' before the saved transform is restored.
-    g.ScaleTransform(1, -1)
-    ' The size goes from pixels to model units so the text keeps its screen size at any zoom.
-    Dim textFont As New Font(family, PixelsToWorldVertical(pixels_size), style)
+    ' The text is measured and drawn in pixels without the world transform, as Label does:
+    ' libgdiplus measures a font sized in model units as at least 1×2 units and misplaces its
+    ' text. Device y points down, so the model's counterclockwise angle is negated.
+    Dim state As Drawing2D.GraphicsState = g.Save
+    Dim at() As PointF = {textPoint}
+    g.Transform.TransformPoints(at)
+    g.ResetTransform()
+    g.TranslateTransform(at(0).X, at(0).Y)
+    g.RotateTransform(-angle)
+    Dim textFont As New Font(family, pixels_size, style)
     Dim textSize As SizeF = g.MeasureString(textValue, textFont)
     ' Drawing at (−width, −height) puts the corner of the text box on textPoint, before the
     ' rotation by angle.
     Dim x As Single = -textSize.Width
     Dim y As Single = -textSize.Height
     g.DrawString(textValue, textFont, New SolidBrush(textColor), x, y)
-    g.ScaleTransform(1, -1)
-    g.Transform = CType(currentTransform.Clone, Drawing2D.Matrix)
+    g.Restore(state)
   End Sub
 
   Private Sub DrawAxes(ByVal g As System.Drawing.Graphics,
@@ -190,6 +187,8 @@ Partial Public Class Control
     ' drawn.
     MaximumWidthVerticalRulerValues = 0
     MaximumHeightHorizontalRulerValues = 0
+    ' A zero step would never move the loops below, as in DrawGrid.
+    If VO.grid_dist_cur = 0.0 Then Return
 
     Dim _rulerSubDivisions As Integer = RulerSubDivisions
     ' This is the pixel spacing of one tick, taken on the smaller of the two scales.
@@ -204,7 +203,25 @@ Partial Public Class Control
     End If
 
     'gonna write some text on the ruler
-    Dim rulerFont As New Font(RulerUnitsFont.FontFamily, PixelsToWorldVertical(RulerUnitsFont.Size), RulerUnitsFont.Style)
+    ' Labels are measured and drawn in pixels without the world transform, as Label does:
+    ' libgdiplus measures a font sized in model units as at least 1×2 units and misplaces its
+    ' text. Sizes are returned in model units and a label is placed at a point in the current
+    ' (model) transform.
+    Dim measure = Function(text As String) As SizeF
+                    Dim state As Drawing2D.GraphicsState = g.Save
+                    g.ResetTransform()
+                    Dim size As SizeF = g.MeasureString(text, RulerUnitsFont)
+                    g.Restore(state)
+                    Return New SizeF(PixelsToWorldHorizontal(size.Width), PixelsToWorldVertical(size.Height))
+                  End Function
+    Dim drawLabel = Sub(text As String, left As Single, top As Single)
+                      Dim at() As PointF = {New PointF(left, top)}
+                      g.Transform.TransformPoints(at)
+                      Dim state As Drawing2D.GraphicsState = g.Save
+                      g.ResetTransform()
+                      g.DrawString(text, RulerUnitsFont, New SolidBrush(RulerUnitsColor), at(0))
+                      g.Restore(state)
+                    End Sub
 
     ' A width this small renders as the thinnest line GDI+ draws, one pixel at any zoom.
     g.DrawLine(New Pen(RulerColor, 1.0E-20F),
@@ -244,15 +261,15 @@ Partial Public Class Control
         g.TranslateTransform(CSng(X), CSng(VO.ymax - PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.ScaleTransform(1, -1)
         Dim sx As String = Number.ConvertToString(X, 3)
-        Dim textSize As SizeF = g.MeasureString(sx, rulerFont)
+        Dim textSize As SizeF = measure(sx)
         MaximumWidthVerticalRulerValues = Max(MaximumWidthVerticalRulerValues, CDbl(textSize.Width))
 
-        ' textSize is in model units because rulerFont is, so labels are compared in model x. A
+        ' textSize is in model units, as measure returns it, so labels are compared in model x. A
         ' label is skipped when its left edge would overlap the right edge of the last label
         ' written.
         Dim drawValue As Boolean = (X - textSize.Width / 2) > lastWrittenValue
         If drawValue Then
-          g.DrawString(sx, rulerFont, New SolidBrush(RulerUnitsColor), -textSize.Width / 2, 0)
+          drawLabel(sx, -textSize.Width / 2, 0)
           lastWrittenValue = X + textSize.Width / 2
         End If
 
@@ -265,13 +282,13 @@ Partial Public Class Control
         g.TranslateTransform(CSng(X), CSng(VO.ymin + PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.ScaleTransform(1, -1)
         sx = Number.ConvertToString(X, 3)
-        textSize = g.MeasureString(sx, rulerFont)
+        textSize = measure(sx)
         MaximumWidthVerticalRulerValues = Max(MaximumWidthVerticalRulerValues, CDbl(textSize.Width))
 
         ' The drawValue found for the top ruler is reused, so the bottom ruler shows the same
         ' labels.
         If drawValue Then
-          g.DrawString(sx, rulerFont, New SolidBrush(RulerUnitsColor), -textSize.Width / 2, -textSize.Height)
+          drawLabel(sx, -textSize.Width / 2, -textSize.Height)
         End If
 
         g.ScaleTransform(1, -1)
@@ -301,12 +318,12 @@ Partial Public Class Control
         g.TranslateTransform(CSng(X), CSng(VO.ymax - PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.ScaleTransform(1, -1)
         Dim sx As String = Number.ConvertToString(X, 3)
-        Dim textSize As SizeF = g.MeasureString(sx, rulerFont)
+        Dim textSize As SizeF = measure(sx)
         MaximumWidthVerticalRulerValues = Max(MaximumWidthVerticalRulerValues, CDbl(textSize.Width))
 
         Dim drawValue As Boolean = (X + textSize.Width / 2) < lastWrittenValue
         If drawValue Then
-          g.DrawString(sx, rulerFont, New SolidBrush(RulerUnitsColor), -textSize.Width / 2, 0)
+          drawLabel(sx, -textSize.Width / 2, 0)
           lastWrittenValue = X - textSize.Width / 2
         End If
 
@@ -319,11 +336,11 @@ Partial Public Class Control
         g.TranslateTransform(CSng(X), CSng(VO.ymin + PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.ScaleTransform(1, -1)
         sx = Number.ConvertToString(X, 3)
-        textSize = g.MeasureString(sx, rulerFont)
+        textSize = measure(sx)
         MaximumWidthVerticalRulerValues = Max(MaximumWidthVerticalRulerValues, CDbl(textSize.Width))
 
         If drawValue Then
-          g.DrawString(sx, rulerFont, New SolidBrush(RulerUnitsColor), -textSize.Width / 2, -textSize.Height)
+          drawLabel(sx, -textSize.Width / 2, -textSize.Height)
         End If
 
         g.ScaleTransform(1, -1)
@@ -350,7 +367,7 @@ Partial Public Class Control
         g.TranslateTransform(CSng(VO.xmax - PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.ScaleTransform(1, -1)
         Dim sy As String = Number.ConvertToString(X, 3)
-        Dim textSize As SizeF = g.MeasureString(sy, rulerFont)
+        Dim textSize As SizeF = measure(sy)
         MaximumHeightHorizontalRulerValues = Max(MaximumHeightHorizontalRulerValues, CDbl(textSize.Height))
 
         ' This also skips labels within VO.grid_dist of the top ruler line, where they would run
@@ -359,7 +376,7 @@ Partial Public Class Control
         If drawValue Then
           ' On the right ruler the label ends at the tick, and on the left ruler it starts
           ' there. Both are centred on the tick vertically.
-          g.DrawString(sy, rulerFont, New SolidBrush(RulerUnitsColor), -textSize.Width, -textSize.Height / 2)
+          drawLabel(sy, -textSize.Width, -textSize.Height / 2)
           lastWrittenValue = X + textSize.Height / 2
         End If
 
@@ -372,11 +389,11 @@ Partial Public Class Control
         g.TranslateTransform(CSng(VO.xmin + PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.ScaleTransform(1, -1)
         sy = Number.ConvertToString(X, 3)
-        textSize = g.MeasureString(sy, rulerFont)
+        textSize = measure(sy)
         MaximumHeightHorizontalRulerValues = Max(MaximumHeightHorizontalRulerValues, CDbl(textSize.Height))
 
         If drawValue Then
-          g.DrawString(sy, rulerFont, New SolidBrush(RulerUnitsColor), 0, -textSize.Height / 2)
+          drawLabel(sy, 0, -textSize.Height / 2)
         End If
 
         g.ScaleTransform(1, -1)
@@ -403,13 +420,13 @@ Partial Public Class Control
         g.TranslateTransform(CSng(VO.xmax - PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.ScaleTransform(1, -1)
         Dim sy As String = Number.ConvertToString(X, 3)
-        Dim textSize As SizeF = g.MeasureString(sy, rulerFont)
+        Dim textSize As SizeF = measure(sy)
         MaximumHeightHorizontalRulerValues = Max(MaximumHeightHorizontalRulerValues, CDbl(textSize.Height))
 
         ' This applies the same margin at the bottom end, measured from the lower ruler line.
         Dim drawValue As Boolean = (X + textSize.Height / 2) < lastWrittenValue And X >= VO.ymin + PixelsToWorldVertical(RulerOffsetPixels) + VO.grid_dist
         If drawValue Then
-          g.DrawString(sy, rulerFont, New SolidBrush(RulerUnitsColor), -textSize.Width, -textSize.Height / 2)
+          drawLabel(sy, -textSize.Width, -textSize.Height / 2)
           lastWrittenValue = X - textSize.Height / 2
         End If
 
@@ -422,11 +439,11 @@ Partial Public Class Control
         g.TranslateTransform(CSng(VO.xmin + PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.ScaleTransform(1, -1)
         sy = Number.ConvertToString(X, 3)
-        textSize = g.MeasureString(sy, rulerFont)
+        textSize = measure(sy)
         MaximumHeightHorizontalRulerValues = Max(MaximumHeightHorizontalRulerValues, CDbl(textSize.Height))
 
         If drawValue Then
-          g.DrawString(sy, rulerFont, New SolidBrush(RulerUnitsColor), 0, -textSize.Height / 2)
+          drawLabel(sy, 0, -textSize.Height / 2)
         End If
 
         g.ScaleTransform(1, -1)

@@ -176,6 +176,14 @@ Imports Geometry
         Me.OtherPoint = OtherPoint.TranslateOrigin(-dx, -dy)
         CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        Units.Length = lengthUnit
+        _Center = _Center.Scale(factor)
+        OtherPoint = OtherPoint.Scale(factor)
+        _Diameter *= factor
+        _UnscaledReinforcementDiameter *= factor
+        CreateSegmentsAndPolygons()
+    End Sub
     Public Overrides Sub Rotate(ByVal aboutPoint As Geometry.Point, ByVal angleDegrees As Double)
         ' Degrees to radians, e.g. 90 gives π/2.
         Dim angleRadians As Double = angleDegrees / 180 * Math.PI

@@ -525,6 +525,17 @@ Public Class DimensionLine
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Multiplies every coordinate and length by factor, as when the section's length unit
+    ''' changes; a numeric text, the measured length, is multiplied with them.
+    ''' </summary>
+    Public Sub Scale(factor As Double)
+        xStart *= factor : yStart *= factor : xEnd *= factor : yEnd *= factor
+        Pstart_dimLine = Pstart_dimLine.Scale(factor)
+        Pend_dimLine = Pend_dimLine.Scale(factor)
+        extendDistance *= factor
+        If IsNumeric(DimensionText) Then DimensionText = CStr(CDbl(DimensionText) * factor)
+    End Sub
     '------------------------------------------------------------------------------------
     'CLONE
     Public Function Clone() As Object Implements ICloneable.Clone

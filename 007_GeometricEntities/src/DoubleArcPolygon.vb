@@ -183,6 +183,14 @@ Imports Geometry
         _DoubleArcPointD = _DoubleArcPointD.TranslateOrigin(-dx, -dy)
         CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        _DoubleArcCenter = _DoubleArcCenter.Scale(factor)
+        _DoubleArcPointA = _DoubleArcPointA.Scale(factor)
+        _DoubleArcPointB = _DoubleArcPointB.Scale(factor)
+        _DoubleArcPointC = _DoubleArcPointC.Scale(factor)
+        _DoubleArcPointD = _DoubleArcPointD.Scale(factor)
+        CreateSegmentsAndPolygons()
+    End Sub
     Public Overrides Sub Rotate(ByVal aboutPoint As Geometry.Point, ByVal angleDegrees As Double)
         Dim angleRadians As Double = angleDegrees / 180 * Math.PI
         _DoubleArcCenter = _DoubleArcCenter.TranslateOrigin(aboutPoint.x, aboutPoint.y).RotateSystem(-angleRadians).TranslateOrigin(-aboutPoint.x, -aboutPoint.y)

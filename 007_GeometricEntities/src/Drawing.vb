@@ -196,6 +196,12 @@ Public Class ArcPolygon
         _Point2 = _Point2.TranslateOrigin(-dx, -dy)
         CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        _PointCenter = _PointCenter.Scale(factor)
+        _Point1 = _Point1.Scale(factor)
+        _Point2 = _Point2.Scale(factor)
+        CreateSegmentsAndPolygons()
+    End Sub
     Public Overrides Sub Rotate(ByVal aboutPoint As Geometry.Point, ByVal angleDegrees As Double)
         ' For example, 90 degrees gives π/2, about 1.5708 radians.
         Dim angleRadians As Double = angleDegrees / 180 * Math.PI
@@ -422,6 +428,14 @@ Public Class CHSPolygon
     Public Overrides Sub Translate(ByVal dx As Double, ByVal dy As Double)
         For i = 1 To Points.Count
             Points(i - 1) = Points(i - 1).TranslateOrigin(-dx, -dy)
+        Next
+        CreateSegmentsAndPolygons()
+    End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        _D *= factor : _t *= factor
+        GlobalCardinalPoint = GlobalCardinalPoint.Scale(factor)
+        For i = 1 To Points.Count
+            Points(i - 1) = Points(i - 1).Scale(factor)
         Next
         CreateSegmentsAndPolygons()
     End Sub

@@ -158,6 +158,14 @@ Imports Drawing2D = System.Drawing.Drawing2D
         Next
         CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        _h *= factor : _b *= factor : _tf *= factor : _tw *= factor : _r *= factor
+        GlobalCardinalPoint = GlobalCardinalPoint.Scale(factor)
+        For i As Integer = 1 To Points.Count
+            Points(i - 1) = Points(i - 1).Scale(factor)
+        Next
+        CreateSegmentsAndPolygons()
+    End Sub
     Public Overrides Sub Rotate(ByVal aboutPoint As Point, angleDegrees As Double)
         ' Degrees to radians, so 90 becomes π/2. It is passed negated to RotateSystem, as in
         ' FillPoints.

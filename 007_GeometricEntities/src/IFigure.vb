@@ -60,6 +60,13 @@ Imports Geometry
 
     Public MustOverride Sub Mirror(ByVal aboutAxis As SingleSegment)
 
+    ''' <summary>
+    ''' Multiplies every coordinate and length of the figure by factor, as when the section's
+    ''' length unit changes to lengthUnit. Bars take lengthUnit, so their diameters, kept in the
+    ''' rebar-diameter unit, keep their size.
+    ''' </summary>
+    Public MustOverride Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+
     Public MustOverride Function Clone() As Object Implements ICloneable.Clone
 
 #End Region

@@ -169,6 +169,12 @@ Public Class InvertedArcPolygon
 
     End Sub
 
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        _InvertedArcCenter = _InvertedArcCenter.Scale(factor)
+        _InvertedArcPointA = _InvertedArcPointA.Scale(factor)
+        CreateSegmentsAndPolygons()
+    End Sub
+
     ''' <summary>
     ''' Rotating the axes by -angle about aboutPoint turns each point by +angle.
     ''' </summary>

@@ -285,6 +285,14 @@ Public Class LPolygon
         Next
         CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        _h *= factor : _b *= factor : _t *= factor : _r *= factor
+        GlobalCardinalPoint = GlobalCardinalPoint.Scale(factor)
+        For i As Integer = 1 To Points.Count
+            Points(i - 1) = Points(i - 1).Scale(factor)
+        Next
+        CreateSegmentsAndPolygons()
+    End Sub
 
     Public Overrides Sub Rotate(ByVal aboutPoint As Geometry.Point, ByVal angleDegrees As Double)
         Dim angleRad As Double = angleDegrees / 180 * PI

@@ -185,6 +185,13 @@ Public Class Label
         Catch
         End Try
     End Sub
+    ''' <summary>
+    ''' Multiplies both points by factor, as when the section's length unit changes.
+    ''' </summary>
+    Public Sub Scale(factor As Double)
+        ArrowPoint = ArrowPoint.Scale(factor)
+        LabelCenterPoint = LabelCenterPoint.Scale(factor)
+    End Sub
     '------------------------------------------------------------------------------------
     'CLONE
     Public Function Clone() As Object Implements ICloneable.Clone

@@ -98,6 +98,17 @@
         CenterPoint = CenterPoint.TranslateOrigin(-dx, -dy)
         CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        For i As Integer = 1 To Pts.Count
+            Pts(i - 1) = Pts(i - 1).Scale(factor)
+        Next
+        FirstPoint = FirstPoint.Scale(factor)
+        SecondPoint = SecondPoint.Scale(factor)
+        OtherPoint = OtherPoint.Scale(factor)
+        CenterPoint = CenterPoint.Scale(factor)
+        length *= factor : width *= factor
+        CreateSegmentsAndPolygons()
+    End Sub
     Public Overrides Sub Rotate(ByVal aboutPoint As Geometry.Point, ByVal angleDegrees As Double)
         ' For example, 90 degrees gives Math.PI / 2.
         Dim angleRadians As Double = angleDegrees / 180 * Math.PI

@@ -247,6 +247,13 @@ Public Class ReinforcementCircle
         PointOther = PointOther.TranslateOrigin(-dx, -dy)
         Me.CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        Units.Length = lengthUnit
+        _PointCenter = _PointCenter.Scale(factor)
+        _PointOther = _PointOther.Scale(factor)
+        _OffsetToRebarCenter *= factor : _UnscaledReinforcementDiameter *= factor
+        Me.CreateSegmentsAndPolygons()
+    End Sub
     ''' <summary>
     ''' Bar positions are derived from the direction of PointOther, so rotating both points
     ''' turns the whole ring by any angle.

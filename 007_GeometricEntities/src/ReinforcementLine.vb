@@ -304,6 +304,14 @@ Public Class ReinforcementLine
         Point2 = Point2.TranslateOrigin(-dx, -dy)
         CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        Units.Length = lengthUnit
+        _Point1 = _Point1.Scale(factor)
+        _Point2 = _Point2.Scale(factor)
+        _s1Distance *= factor : _s2Distance *= factor : _RebarDistance *= factor
+        _OffsetToRebarCenter *= factor : _UnscaledReinforcementDiameter *= factor
+        CreateSegmentsAndPolygons()
+    End Sub
 
     Public Overrides Sub Rotate(aboutPoint As Point, angleDegrees As Double)
         ' Degrees to radians: 90 gives PI / 2.

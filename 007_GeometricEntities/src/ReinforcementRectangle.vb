@@ -411,6 +411,13 @@ Public Class ReinforcementRectangle
         Point2 = Point2.TranslateOrigin(-dx, -dy)
         Me.CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        Units.Length = lengthUnit
+        _Point1 = _Point1.Scale(factor)
+        _Point2 = _Point2.Scale(factor)
+        _OffsetToRebarCenter *= factor : _UnscaledReinforcementDiameter *= factor
+        Me.CreateSegmentsAndPolygons()
+    End Sub
     ''' <summary>
     ''' Only the two corners are rotated, and CreateCircles rebuilds an axis-aligned rectangle
     ''' from their min/max. Only quarter turns therefore reproduce the rotated outline. Example:

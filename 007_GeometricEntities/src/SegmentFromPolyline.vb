@@ -208,6 +208,13 @@ Public Class SegmentFromPolyline
         Next
         CreateSegmentsAndPolygons()
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        For i As Integer = 1 To Pts.Count
+            Pts(i - 1) = Pts(i - 1).Scale(factor)
+        Next
+        Thickness *= factor
+        CreateSegmentsAndPolygons()
+    End Sub
 
     Public Overrides Sub Rotate(aboutPoint As Point, angleDegrees As Double)
         Dim a As Double = angleDegrees / 180.0# * Math.PI

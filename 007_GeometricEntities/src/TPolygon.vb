@@ -397,6 +397,14 @@ Public Class TPolygon
         CreateSegmentsAndPolygons()
 
     End Sub
+    Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
+        _h *= factor : _b *= factor : _tf *= factor : _tw *= factor : _r *= factor
+        GlobalCardinalPoint = GlobalCardinalPoint.Scale(factor)
+        For i As Integer = 1 To Points.Count
+            Points(i - 1) = Points(i - 1).Scale(factor)
+        Next
+        CreateSegmentsAndPolygons()
+    End Sub
 
     ''' <summary>
     ''' Rotating the axes by -angle about aboutPoint turns each point by +angle.

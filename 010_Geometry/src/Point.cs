@@ -66,6 +66,14 @@ namespace Geometry
             return new Point(x - _x, y - _y);
         }
 
+        /// <summary>
+        /// Both coordinates multiplied by factor, as for a change of length unit: (0.3, 0.5) by
+        /// 100 gives (30, 50).
+        /// </summary>
+        public Point Scale(double factor) {
+            return new Point(x * factor, y * factor);
+        }
+
 
         public override bool Equals(object obj) {
             if (obj == null) return false;

@@ -47,6 +47,22 @@ Public Class DrawControlTests
     End Sub
 
     <Fact>
+    Public Sub FullZoomLeavesRoomForTheRulerLabelsOnly()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            ctl.Section.GeometricData.Figures.Add(New PointPolygon(New BindingList(Of P) From {New P(0, 0), New P(0.3, 0), New P(0.3, 0.5), New P(0, 0.5)}, PointPolygon.PointPolygonType.Rectangle))
+
+            ' The ruler is painted at 400 px per unit, as the start view paints it, then measured.
+            ctl.VO.xmin = -0.5 : ctl.VO.xmax = 0.5 : ctl.VO.ymin = -0.5 : ctl.VO.ymax = 0.5
+            ctl.Refresh()
+            ctl.FullZoom(False)
+
+            Assert.InRange(ctl.VO.xmin, -0.2, 0)
+            Assert.InRange(ctl.VO.ymax, 0.5, 0.7)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RebarSpacingDefaultIsTheSameLengthInEveryUnit()
         Dim units As New Parameters.Units
         units.Length = Parameters.UnitsEnums.Length.mm

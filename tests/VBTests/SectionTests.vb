@@ -56,6 +56,26 @@ Public Class SectionTests
     End Sub
 
     <Fact>
+    Public Sub LengthUnitChangeKeepsTheSizeOfEverythingDrawn()
+        Dim s = SectionWithContent()
+        s.GeometricData.Labels.Add(New Label("C1", Color.Blue, Color.Blue, Color.Red, Color.Red, SystemFonts.DefaultFont) With {.ArrowPoint = New P(0.15, 0.25), .LabelCenterPoint = New P(-0.2, 0.35)})
+        s.GeometricData.DimensionLines.Add(New DimensionLine(0.3, 0, 0.3, 0.5, "0.5", Color.Green, Color.Green, Color.Red, Color.Red, 1, SystemFonts.DefaultFont, 4, DimensionLine.DimensionLineType.Linear))
+        Dim units = s.Units.Clone
+        units.Length = Parameters.UnitsEnums.Length.cm
+        s.Units = units
+
+        Assert.Equal(30 * 50, s.GeometricData.Figures(0).Area, 6)
+        Dim bars = CType(s.GeometricData.Figures(1), ReinforcementLine).Circles
+        Assert.Equal(4, bars.Count)
+        Assert.Equal(5, bars(0).Center.x, 6)
+        Assert.Equal(4 * Math.PI * 1 ^ 2, s.GeometricData.Figures(1).Area, 6)
+        Assert.Equal(15, s.GeometricData.Labels(0).ArrowPoint.x, 6)
+        Assert.Equal(50, s.GeometricData.DimensionLines(0).Distance, 6)
+        Assert.Equal("50", s.GeometricData.DimensionLines(0).DimensionText)
+        Assert.Equal(5, s.UserViewOptions.GridDistance, 6)
+    End Sub
+
+    <Fact>
     Public Sub ModelIsLockedOnlyWhileResultsExist()
         Dim s As New Section.Section
         Assert.False(s.modelIsLocked())
