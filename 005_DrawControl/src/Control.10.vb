@@ -444,9 +444,18 @@ Partial Public Class Control
     End Function
     Private Sub FormatDoubleValue(sender As Object, cevent As ConvertEventArgs)
         ' Only conversions to String are formatted, and other target types pass through unchanged.
-        ' CDbl throws if the value cannot be read as a number.
+        ' CDbl throws if the value cannot be read as a number. A box whose text already reads as
+        ' the value keeps that text, so Mono's binding, which formats the value back into the box
+        ' at each keystroke, leaves the number being typed as it is. So does a box of a closed
+        ' dialog, whose binding Mono keeps on the shared point and would write back rounded.
         If cevent.DesiredType Is GetType(System.String) Then
-            cevent.Value = NumberFormatter.Number.ConvertToString(CDbl(cevent.Value))
+            Dim typed As Double
+            Dim box = CType(sender, Binding).Control
+            If box.IsDisposed OrElse (Double.TryParse(box.Text, typed) AndAlso typed = CDbl(cevent.Value)) Then
+                cevent.Value = box.Text
+            Else
+                cevent.Value = NumberFormatter.Number.ConvertToString(CDbl(cevent.Value))
+            End If
         End If
     End Sub
     Private Sub ForceRepaint()

@@ -211,33 +211,15 @@ Partial Public Class Control
     End Sub
 
     Private Sub ToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem1.Click
+        ' The polygon is stored as a click on its first point stores it, with the dialog's
+        ' material or as a hole.
         If Me.Flags.InsertPolygon Then
-            Dim PolygonPoint As PointPolygon = CType(PolygonBeingInserted, PointPolygon)
-            Me.Section.GeometricData.Figures.Add(PolygonPoint)
-            SortFigures(Me.Section.GeometricData.Figures)
-            PolygonBeingInserted = Nothing
-            Me.Flags.InsertPolygon = False
-            ' PolygonBeingInserted is cleared before Close, so the FormClosing handler sees no
-            ' polygon and skips its validation and insertion; closing first would add the polygon
-            ' a second time.
-            InputFormPointPolygonForm.Close()
-            Me.IntersectionPoints = IntersectionCheckBetweenPolygons(Me.Section.GeometricData.Figures)
-            Me.Refresh()
-            RaiseEvent PossibleModelChange()
+            AddPointPolygon(CType(PolygonBeingInserted, PointPolygon))
         ElseIf Me.Flags.InsertSegmentFromPolyline Then
             Dim segmentPolygon As SegmentFromPolyline = CType(PolygonBeingInserted, SegmentFromPolyline)
             ' Appending the first point again closes the polyline before it is stored.
             AddPoint_SegmentFromPolylinePolygon(segmentPolygon, segmentPolygon.Pts(0))
-            Me.Section.GeometricData.Figures.Add(segmentPolygon)
-            SortFigures(Me.Section.GeometricData.Figures)
-            PolygonBeingInserted = Nothing
-            Me.Flags.InsertSegmentFromPolyline = False
-            ' PolygonBeingInserted is already Nothing here, so closing the form does not run any
-            ' polygon handling again.
-            InputFormSegmentFromPolylineForm.Close()
-            Me.IntersectionPoints = IntersectionCheckBetweenPolygons(Me.Section.GeometricData.Figures)
-            Me.Refresh()
-            RaiseEvent PossibleModelChange()
+            AddSegmentFromPolylinePolygon(segmentPolygon)
         End If
     End Sub
 

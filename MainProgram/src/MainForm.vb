@@ -303,7 +303,7 @@ Partial Public Class MainForm
     End Sub
 
     Private Sub DrawingControl_InvalidPolygonInserted() Handles DrawingControl.InvalidPolygonInserted
-        InfoLabel.Text = "The figure intersects another figure and was not inserted."
+        InfoLabel.Text = "The figure was inserted, but figures of the section overlap."
     End Sub
 
 #End Region

@@ -12,11 +12,12 @@ Module Program
     End Sub
 
     ''' <summary>
-    ''' A bound text box holding a half-typed number throws on Mono, where the Framework's binding
-    ''' keeps the old value; that one is passed over. Anything else is shown and the program goes on.
+    ''' A bound text box holding a half-typed or empty number throws on Mono from the binding, where
+    ''' the Framework's binding keeps the old value; that one is passed over. Anything else is shown
+    ''' and the program goes on.
     ''' </summary>
     Private Sub OnThreadException(sender As Object, e As Threading.ThreadExceptionEventArgs)
-        If TypeOf e.Exception.InnerException Is FormatException Then Return
+        If TypeOf e.Exception Is ArgumentException AndAlso e.Exception.TargetSite?.DeclaringType Is GetType(Binding) Then Return
         MessageBox.Show(e.Exception.Message, "Section Designer", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 

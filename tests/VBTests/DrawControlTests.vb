@@ -33,6 +33,41 @@ Public Class DrawControlTests
     End Sub
 
     <Fact>
+    Public Sub TypedCentreKeepsEachKeystrokeAfterAnotherDialogOnThePointClosed()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            ctl.Flags.InsertInscribedPolygon = True
+            ctl.CancelAction()
+            ctl.Flags.InsertRectangle2 = True
+            Dim box = Application.OpenForms.OfType(Of DrawControl.Rectangle2Form)().Single().Controls.Find("TextBox2", True)(0)
+            For i = 1 To 8
+                box.Text = "1.234567".Substring(0, i)
+                Assert.Equal("1.234567".Substring(0, i), box.Text)
+            Next
+            ctl.CancelAction()
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosePolygonFromTheMenuMakesAHoleWhenTicked()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            Dim closeItem = CType(GetType(DrawControl.Control).GetProperty("ToolStripMenuItem1", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ctl), ToolStripMenuItem)
+            ctl.Flags.InsertPolygon = True
+            CType(Application.OpenForms.OfType(Of DrawControl.PointPolygonForm)().Single().Controls.Find("CheckBoxHole", True)(0), CheckBox).Checked = True
+            ctl.ClickAt(-100, -100) : ctl.ClickAt(-20, -100) : ctl.ClickAt(-20, -20)
+            closeItem.PerformClick()
+            ctl.Flags.InsertSegmentFromPolyline = True
+            CType(Application.OpenForms.OfType(Of DrawControl.SegmentFromPolylineForm)().Single().Controls.Find("CheckBoxHole", True)(0), CheckBox).Checked = True
+            ctl.ClickAt(20, 20) : ctl.ClickAt(100, 20) : ctl.ClickAt(100, 100)
+            closeItem.PerformClick()
+
+            Assert.Equal(2, ctl.Section.GeometricData.Figures.Count)
+            Assert.All(ctl.Section.GeometricData.Figures, Sub(f) Assert.Equal(-1, f.MaterialIndexProperty))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FullZoomWithoutResultsFramesTheFigures()
         Using host As New Form With {.ClientSize = New Size(400, 400)}
             Dim ctl = ShownControl(host)
