@@ -433,10 +433,7 @@ Public Class CHSPolygon
     End Sub
     Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
         _D *= factor : _t *= factor
-        GlobalCardinalPoint = GlobalCardinalPoint.Scale(factor)
-        For i = 1 To Points.Count
-            Points(i - 1) = Points(i - 1).Scale(factor)
-        Next
+        ScalePoints(Points, factor)
         CreateSegmentsAndPolygons()
     End Sub
     Public Overrides Sub Rotate(ByVal aboutPoint As Geometry.Point, ByVal angleDegrees As Double)

@@ -67,6 +67,16 @@ Imports Geometry
     ''' </summary>
     Public MustOverride Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
 
+    ''' <summary>
+    ''' Scales the cardinal point and the points of a profile figure, for Scale.
+    ''' </summary>
+    Protected Sub ScalePoints(ByVal pts As List(Of Geometry.Point), ByVal factor As Double)
+        GlobalCardinalPoint = GlobalCardinalPoint.Scale(factor)
+        For i As Integer = 0 To pts.Count - 1
+            pts(i) = pts(i).Scale(factor)
+        Next
+    End Sub
+
     Public MustOverride Function Clone() As Object Implements ICloneable.Clone
 
 #End Region

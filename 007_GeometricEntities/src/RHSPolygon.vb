@@ -513,10 +513,7 @@ Partial Public Class RHSPolygon
     End Sub
     Public Overrides Sub Scale(ByVal factor As Double, ByVal lengthUnit As Parameters.UnitsEnums.Length)
         _h *= factor : _b *= factor : _t *= factor : _r1 *= factor : _r2 *= factor
-        GlobalCardinalPoint = GlobalCardinalPoint.Scale(factor)
-        For i As Integer = 1 To Points.Count
-            Points(i - 1) = Points(i - 1).Scale(factor)
-        Next
+        ScalePoints(Points, factor)
         CreateSegmentsAndPolygons()
     End Sub
 
