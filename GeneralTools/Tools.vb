@@ -85,6 +85,20 @@ Namespace Tools
         End Sub
 
         ''' <summary>
+        ''' Sets a grid cell from text, converted to the type of the property the cell is bound to,
+        ''' as the grid does with typed text (Mono's grid neither converts a value set in code nor
+        ''' gives bound cells their property's type). Text that does not convert leaves the cell
+        ''' as it was.
+        ''' </summary>
+        Public Sub SetCellText(cell As DataGridViewCell, text As String)
+            Dim prop = ComponentModel.TypeDescriptor.GetProperties(cell.OwningRow.DataBoundItem).Find(cell.OwningColumn.DataPropertyName, True)
+            Try
+                cell.Value = If(prop Is Nothing, text, Convert.ChangeType(text, prop.PropertyType))
+            Catch ex As FormatException
+            End Try
+        End Sub
+
+        ''' <summary>
         ''' Moves the two buttons so that together, in their present order and with the gap they
         ''' have now, they sit centred across the width of ctrl.
         ''' </summary>
@@ -95,6 +109,27 @@ Namespace Tools
             If gap < 0 Then gap = 6
             leftButton.Left = (ctrl.ClientSize.Width - (leftButton.Width + gap + rightButton.Width)) \ 2
             rightButton.Left = leftButton.Right + gap
+        End Sub
+
+        ''' <summary>
+        ''' Mono's binding stays hooked to its control after DataBindings.Clear or Remove, and goes
+        ''' on writing the control's text into the object it was bound to. For ctrl and every
+        ''' control in it, a binding is stopped both ways as it leaves the collection.
+        ''' </summary>
+        Public Sub StopBindingsWhenRemoved(ctrl As Control)
+            AddHandler ctrl.DataBindings.CollectionChanging,
+                Sub(sender, e)
+                    If e.Action = ComponentModel.CollectionChangeAction.Add Then Return
+                    For Each b As Binding In DirectCast(sender, ControlBindingsCollection)
+                        If e.Element Is Nothing OrElse e.Element Is b Then
+                            b.DataSourceUpdateMode = DataSourceUpdateMode.Never
+                            b.ControlUpdateMode = ControlUpdateMode.Never
+                        End If
+                    Next
+                End Sub
+            For Each c As Control In ctrl.Controls
+                StopBindingsWhenRemoved(c)
+            Next
         End Sub
 
     End Module

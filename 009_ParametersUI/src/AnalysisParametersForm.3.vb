@@ -29,6 +29,12 @@ Partial Public Class AnalysisParametersForm
             Dim oldName As String = Nothing
             namesBeforeEdit.TryGetValue(list_AnalysisParams(e.NewIndex), oldName)
             Dim newName As String = list_AnalysisParams(e.NewIndex).Name
+            ' The name is renamed at each keystroke. A name another set holds, passed through on
+            ' the way, takes no references: they wait under the old name for the next one.
+            If list_AnalysisParams.Where(Function(anp) anp.Name = newName).Count > 1 Then
+                GetErrors()
+                Return
+            End If
             ' Keep the inertia set name in step with the rename. Otherwise the delete guard would
             ' no longer recognise the set.
             If analysisParamsForInertiaCalcName = oldName Then

@@ -369,6 +369,8 @@ Partial Public Class AnalysisParametersForm
 
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
         ApplyDefaultValues()
+        ' Mono's binding does not follow the set's PropertyChanged, so the boxes are bound anew.
+        UpdateControls()
         ' The defaults replace field values, so errors are recomputed to match them.
         GetErrors()
     End Sub

@@ -144,6 +144,8 @@ Partial Public Class AnalysisParametersForm
         ' Set back to False at the end of Load, so RadioPanel4 stops listening for the whole
         ' setup.
         RadioPanel4.stopListening = True
+        ' UpdateControls clears and rebinds the boxes for each set shown.
+        Tools.StopBindingsWhenRemoved(Me)
 
         ' Hides the tab page ( min W ) if the user doesn't work in reinforcement
         If RCCRegulation.Regulation = ReinforcedConcreteCode.NONE Then

@@ -177,6 +177,8 @@ Public Class LoadCasesInteractionForm
             ' The grid reuses one editing combo for both combo columns. Removing first keeps the
             ' handler from stacking or firing for the Analysis Parameters column.
             RemoveHandler combo.SelectedIndexChanged, AddressOf Me.InteractionType_SelectedIndexChanged
+            ' Mono's grid opens the combo on its first item; the cell's value is selected instead.
+            combo.SelectedIndex = combo.FindStringExact(Convert.ToString(LoadCasesDataGridView.CurrentCell.FormattedValue))
             If Me.LoadCasesDataGridView.CurrentCell.ColumnIndex = 1 Then ' Target column: 1
                 ' Add an event handler to handle the SelectedIndexChanged event.
                 AddHandler combo.SelectedIndexChanged, AddressOf Me.InteractionType_SelectedIndexChanged
@@ -492,7 +494,7 @@ Public Class LoadCasesInteractionForm
                 LoadCases(cell.RowIndex).AnalysisParamsName = val
             End If
         Else
-            cell.Value = val
+            Tools.SetCellText(cell, val)
         End If
     End Sub
 

@@ -228,6 +228,8 @@ Public Class LoadCasesMomentCurvatureForm
             ' is removed first so it never stacks and never fires for the analysis parameters
             ' column. It is re-added only for column 1.
             RemoveHandler DirectCast(e.Control, ComboBox).SelectedIndexChanged, AddressOf MomentCurvatureType_SelectedIndexChanged
+            ' Mono's grid opens the combo on its first item; the cell's value is selected instead.
+            DirectCast(e.Control, ComboBox).SelectedIndex = DirectCast(e.Control, ComboBox).FindStringExact(Convert.ToString(LoadCasesDataGridView.CurrentCell.FormattedValue))
         End If
         'Referencing the ComboBox Cell
         If LoadCasesDataGridView.CurrentCell.ColumnIndex = 1 Then
@@ -522,9 +524,9 @@ Public Class LoadCasesMomentCurvatureForm
                 CType(LoadCases(cell.RowIndex), Loadcase).AnalysisParamsName = val
             End If
         Else
-            ' Other columns go through the cell, so the binding converts the text to the property
-            ' type. Conversion failures are absorbed by the DataError handler.
-            cell.Value = val
+            ' Other columns go through the cell, converted to the property type. Text that does
+            ' not convert is ignored.
+            Tools.SetCellText(cell, val)
         End If
     End Sub
 

@@ -212,6 +212,12 @@ Public Class LoadCasesNMMForm
         Me.Button4.Enabled = isFine
     End Sub
 
+    Private Sub LoadCasesDataGridView_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles LoadCasesDataGridView.EditingControlShowing
+        ' Mono's grid opens the combo on its first item; the cell's value is selected instead.
+        Dim combo As ComboBox = TryCast(e.Control, ComboBox)
+        If combo IsNot Nothing Then combo.SelectedIndex = combo.FindStringExact(Convert.ToString(Me.LoadCasesDataGridView.CurrentCell.FormattedValue))
+    End Sub
+
     Private Sub LoadCasesDataGridView_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles LoadCasesDataGridView.DataError
         ' Stops the grid from showing its default exception dialog for conversion or combo value
         ' errors.
@@ -435,9 +441,9 @@ Public Class LoadCasesNMMForm
                 Me.LoadCases.Item(cell.RowIndex).AnalysisParamsName = val
             End If
         Else
-            ' Other cells take the raw text and the grid converts it. Conversion failures raise
-            ' DataError, which the handler below suppresses.
-            cell.Value = val
+            ' Other cells take the text converted to the bound property's type; text that does not
+            ' convert is ignored.
+            GeneralTools.Tools.SetCellText(cell, val)
         End If
     End Sub
 

@@ -258,6 +258,12 @@ Public Class LoadCasesStrainPlaneForm
 
     End Sub
 
+    Private Sub LoadCasesDataGridView_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles LoadCasesDataGridView.EditingControlShowing
+        ' Mono's grid opens the combo on its first item; the cell's value is selected instead.
+        Dim combo As ComboBox = TryCast(e.Control, ComboBox)
+        If combo IsNot Nothing Then combo.SelectedIndex = combo.FindStringExact(Convert.ToString(LoadCasesDataGridView.CurrentCell.FormattedValue))
+    End Sub
+
     Private Sub LoadCasesDataGridView_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles LoadCasesDataGridView.DataError
         ' Stops the grid from throwing or showing its default dialog when a value can't be
         ' converted.
@@ -544,7 +550,7 @@ Public Class LoadCasesStrainPlaneForm
 
         Else
             ' Set value
-            cell.Value = val
+            GeneralTools.Tools.SetCellText(cell, val)
         End If
 
     End Sub

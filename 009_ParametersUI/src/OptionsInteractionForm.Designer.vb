@@ -49,6 +49,7 @@ Partial Class OptionsInteractionForm
         '
         Me.TextBox1.Location = New System.Drawing.Point(30, 62)
         Me.TextBox1.Multiline = True
+        Me.TextBox1.AcceptsReturn = True
         Me.TextBox1.Name = "TextBox1"
         Me.TextBox1.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.TextBox1.Size = New System.Drawing.Size(130, 120)
@@ -66,6 +67,7 @@ Partial Class OptionsInteractionForm
         '
         Me.TextBox2.Location = New System.Drawing.Point(198, 62)
         Me.TextBox2.Multiline = True
+        Me.TextBox2.AcceptsReturn = True
         Me.TextBox2.Name = "TextBox2"
         Me.TextBox2.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
         Me.TextBox2.Size = New System.Drawing.Size(130, 120)

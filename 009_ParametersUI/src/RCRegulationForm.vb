@@ -176,9 +176,10 @@ RefreshList:
                 controlHeigth = controlHeigth + Ctrl.Height + Ctrl.Padding.Top
             End If
         Next
-        ' The form grows or shrinks with the visible groups. For example, with the panel at 630
-        ' and visible groups summing to 300, the height becomes 748 - 630 + 300 + 5 = 423.
-        Me.Height = 748 - FlowLayoutPanel1.Height + controlHeigth + 5
+        ' The form grows or shrinks with the visible groups; OK and Cancel sit below them.
+        Button1.Top = FlowLayoutPanel1.Top + controlHeigth + 10
+        Button2.Top = Button1.Top
+        Me.ClientSize = New Size(Me.ClientSize.Width, Button1.Bottom + 10)
 
         Tools.CenterButtonsOnControl(Me, Button1, Button2)
     End Sub

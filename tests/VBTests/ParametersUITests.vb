@@ -120,15 +120,86 @@ Public Class ParametersUITests
         cases.LoadCasesDeformed.Add(New LoadCaseNMM With {.Name = "LC2", .AnalysisParamsName = "Set A"})
         cases.LoadCasesStrainPlane.Add(New LoadCaseStrainPlane With {.Name = "LC3", .AnalysisParamsName = "Set A"})
         cases.LoadCasesMomentCurvature.Add(New LoadCaseMomentCurvature With {.Name = "LC4", .AnalysisParamsName = "ULS"})
+        cases.LoadCasesMomentCurvature.Add(New LoadCaseMomentCurvature With {.Name = "LC5", .AnalysisParamsName = "SLS"})
 
         Using frm As New AnalysisParametersForm With {.list_AnalysisParams = params, .RCCRegulation = code, .Units = New Units, .LoadCases = cases, .anpNameToShow = "Set A"}
             frm.Show()
-            Ctl(Of TextBox)(frm, "TextBox1").Text = "Set B"
+            ' Typed key by key, the name passes through the name of the set "SLS".
+            For Each name In {"S", "SL", "SLS", "SLSx"}
+                Ctl(Of TextBox)(frm, "TextBox1").Text = name
+            Next
         End Using
 
-        Assert.Equal({"Set B", "Set B"}, cases.LoadCasesDeformed.Select(Function(lc) lc.AnalysisParamsName).ToArray())
-        Assert.Equal("Set B", cases.LoadCasesStrainPlane(0).AnalysisParamsName)
-        Assert.Equal("ULS", cases.LoadCasesMomentCurvature(0).AnalysisParamsName)
+        Assert.Equal({"SLSx", "SLSx"}, cases.LoadCasesDeformed.Select(Function(lc) lc.AnalysisParamsName).ToArray())
+        Assert.Equal("SLSx", cases.LoadCasesStrainPlane(0).AnalysisParamsName)
+        Assert.Equal({"ULS", "SLS"}, cases.LoadCasesMomentCurvature.Select(Function(lc) lc.AnalysisParamsName).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SwitchingParameterSetsKeepsEachSetsValues()
+        Dim code As New RCC_EUROCODE_2_2004
+        Dim params As New SortableBindingList(Of AnalysisParameters)
+        For Each name In {"ULS", "SLS", "Set A"}
+            Dim p As New ANP_EUROCODE_2_2004(name, code)
+            p.ApplyDefaultValues(code.Regulation, 30, New Units)
+            params.Add(p)
+        Next
+        Dim gammaC = Function(name As String) DirectCast(params.First(Function(p) p.Name = name), ANP_EUROCODE_2_2004).gama_c
+
+        Using frm As New AnalysisParametersForm With {.list_AnalysisParams = params, .RCCRegulation = code, .Units = New Units, .LoadCases = New LoadCasesCollection}
+            frm.Show()
+            Dim sets = Ctl(Of ComboBox)(frm, "ComboBox1")
+            Dim gammaCBox = Ctl(Of TextBox)(frm, "TextBox19")
+            gammaCBox.Text = "1.7"
+            For Each name In {"SLS", "Set A", "ULS"}
+                sets.SelectedIndex = sets.FindStringExact(name)
+            Next
+            Assert.Equal({1.7, 1.0, 1.5}, {gammaC("ULS"), gammaC("SLS"), gammaC("Set A")})
+
+            Ctl(Of Button)(frm, "Button5").PerformClick() ' Default values
+            Assert.Equal("1.5", gammaCBox.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PastedRowsBecomeLoadCasesWithTheirNumbers()
+        Dim code As New RCC_EUROCODE_2_2004
+        Dim cases As New SortableBindingList(Of LoadCaseStrainPlane)
+        Using frm As New LoadCasesStrainPlaneForm With {.Units = New Units, .LoadCases = cases,
+                .AnalysisParams = New SortableBindingList(Of AnalysisParameters) From {New ANP_EUROCODE_2_2004("ULS", code)}}
+            frm.Show()
+            Clipboard.SetText(String.Join(vbCrLf, {"LC1", "LC2"}.Select(Function(lc, i) String.Join(vbTab, {lc, CStr(0.001 * (i + 1)), "0.5", "0.2", "ULS"}))))
+            Ctl(Of Button)(frm, "Button5").PerformClick() ' Paste
+        End Using
+        Assert.Equal({0.001, 0.002}, cases.Select(Function(lc) lc.e0).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub InteractionTypeComboOpensOnTheCasesType()
+        Dim code As New RCC_EUROCODE_2_2004
+        Dim cases As New SortableBindingList(Of LoadCaseInteraction) From {
+            New LoadCaseInteraction With {.Name = "LC1", .AnalysisParamsName = "ULS", .Type = LoadCaseInteraction.InteractionType.NMz}}
+        Using frm As New LoadCasesInteractionForm With {.Units = New Units, .axesConvention = New GeneralTools.AxesConvention, .LoadCases = cases,
+                .AnalysisParams = New SortableBindingList(Of AnalysisParameters) From {New ANP_EUROCODE_2_2004("ULS", code)}}
+            frm.Show()
+            Dim grid = Ctl(Of DataGridView)(frm, "LoadCasesDataGridView")
+            Dim typeText = grid(1, 0).Value
+            grid.CurrentCell = grid(1, 0)
+            grid.BeginEdit(True)
+            grid.EndEdit()
+            Assert.Equal(typeText, grid(1, 0).Value)
+            Assert.Equal(LoadCaseInteraction.InteractionType.NMz, cases(0).Type)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DesignCodeDialogShowsOkAndCancelBelowItsGroups()
+        Using frm As New RCRegulationForm With {.Regulation = New RCC_EUROCODE_2_2004}
+            frm.Show()
+            Dim ok = Ctl(Of Button)(frm, "Button1")
+            Assert.True(ok.Top >= Ctl(Of Control)(frm, "FlowLayoutPanel1").Top + Ctl(Of Control)(frm, "GroupBox7").Bottom)
+            Assert.True(Ctl(Of Button)(frm, "Button2").Bottom <= frm.ClientSize.Height)
+        End Using
     End Sub
 
     <Fact>
