@@ -106,15 +106,23 @@ Public Class ParametersUITests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub RenamingParameterSetRenamesItInEveryLoadCase()
-        Dim code As New RCC_EUROCODE_2_2004
+    ''' <summary>
+    ''' The sets ULS, SLS and Set A of code, with the code's default values.
+    ''' </summary>
+    Private Shared Function ThreeDefaultSets(code As RCC_EUROCODE_2_2004) As SortableBindingList(Of AnalysisParameters)
         Dim params As New SortableBindingList(Of AnalysisParameters)
         For Each name In {"ULS", "SLS", "Set A"}
             Dim p As New ANP_EUROCODE_2_2004(name, code)
             p.ApplyDefaultValues(code.Regulation, 30, New Units)
             params.Add(p)
         Next
+        Return params
+    End Function
+
+    <Fact>
+    Public Sub RenamingParameterSetRenamesItInEveryLoadCase()
+        Dim code As New RCC_EUROCODE_2_2004
+        Dim params = ThreeDefaultSets(code)
         Dim cases As New LoadCasesCollection
         cases.LoadCasesDeformed.Add(New LoadCaseNMM With {.Name = "LC1", .AnalysisParamsName = "Set A"})
         cases.LoadCasesDeformed.Add(New LoadCaseNMM With {.Name = "LC2", .AnalysisParamsName = "Set A"})
@@ -138,12 +146,7 @@ Public Class ParametersUITests
     <Fact>
     Public Sub SwitchingParameterSetsKeepsEachSetsValues()
         Dim code As New RCC_EUROCODE_2_2004
-        Dim params As New SortableBindingList(Of AnalysisParameters)
-        For Each name In {"ULS", "SLS", "Set A"}
-            Dim p As New ANP_EUROCODE_2_2004(name, code)
-            p.ApplyDefaultValues(code.Regulation, 30, New Units)
-            params.Add(p)
-        Next
+        Dim params = ThreeDefaultSets(code)
         Dim gammaC = Function(name As String) DirectCast(params.First(Function(p) p.Name = name), ANP_EUROCODE_2_2004).gama_c
 
         Using frm As New AnalysisParametersForm With {.list_AnalysisParams = params, .RCCRegulation = code, .Units = New Units, .LoadCases = New LoadCasesCollection}
