@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class OptionsMomentCurvatureForm
+Partial Class OptionsValuesForm
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -100,7 +100,7 @@ Partial Class OptionsMomentCurvatureForm
         Me.Button2.Text = "Cancel"
         Me.Button2.UseVisualStyleBackColor = True
         '
-        'OptionsMomentCurvatureForm
+        'OptionsValuesForm
         '
         Me.AcceptButton = Me.Button1
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
@@ -118,10 +118,9 @@ Partial Class OptionsMomentCurvatureForm
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "OptionsMomentCurvatureForm"
+        Me.Name = "OptionsValuesForm"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Text = "Moment curvature options"
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
