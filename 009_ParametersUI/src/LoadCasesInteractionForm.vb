@@ -160,8 +160,9 @@ Public Class LoadCasesInteractionForm
         End If
     End Sub
 
-    Private Sub LoadCasesDataGridView_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellValidated
-        ' Add and OK stay disabled while column 0 holds duplicate names.
+    Private Sub LoadCasesDataGridView_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellValidated, LoadCasesDataGridView.CellValueChanged
+        ' Add and OK stay disabled while column 0 holds duplicate names. Mono's grid raises
+        ' CellValidated before it writes the cell's value, so the check runs again once it is written.
         Dim namesOK As Boolean = CheckForSameNames(0, LoadCasesDataGridView, GetLoadCaseNames, True)
         Button1.Enabled = namesOK
         Button4.Enabled = namesOK

@@ -209,9 +209,10 @@ Public Class LoadCasesMomentCurvatureForm
         End If
     End Sub
 
-    Private Sub LoadCasesDataGridView_CellValidated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellValidated
+    Private Sub LoadCasesDataGridView_CellValidated(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellValidated, LoadCasesDataGridView.CellValueChanged
         ' With duplicate names in column 0, Add and OK stay disabled until the names are unique
-        ' again.
+        ' again. Mono's grid raises CellValidated before it writes the cell's value, so the check
+        ' runs again once the value is written.
         Dim formIsValid = DataGridTools.CheckForSameNames(0, LoadCasesDataGridView, GetLoadCaseNames, True)
         Button1.Enabled = formIsValid
         Button4.Enabled = formIsValid

@@ -189,6 +189,9 @@ Public Class LoadCasesNMMForm
                 Me.Label1.Text = "Loads are applied to the plastic center of the cross section." & vbCrLf & "Use Analysis -> Calculation parameters menu to change."
         End Select
 
+        'the designer's title is the deformed configuration's; the other two kinds get their own, chosen as the help topic is
+        If Not isDeformed Then Me.Text = If(isReinfCheck, "Load cases for reinforcement check", "Load cases for reinforcement design")
+
     End Sub
 
     Private Sub LoadCasesDataGridView_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles LoadCasesDataGridView.CellFormatting
@@ -204,9 +207,10 @@ Public Class LoadCasesNMMForm
         End If
     End Sub
 
-    Private Sub LoadCasesDataGridView_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellValidated
+    Private Sub LoadCasesDataGridView_CellValidated(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellValidated, LoadCasesDataGridView.CellValueChanged
         ' The result for column 0 enables or disables both Add and OK. Pasted or typed names are
-        ' therefore checked before the dialog can be accepted.
+        ' therefore checked before the dialog can be accepted. Mono's grid raises CellValidated
+        ' before it writes the cell's value, so the check runs again once the value is written.
         Dim isFine As Boolean = Parameters.DataGridTools.CheckForSameNames(0, Me.LoadCasesDataGridView, Me.GetLoadCaseNames, True)
         Me.Button1.Enabled = isFine
         Me.Button4.Enabled = isFine

@@ -243,9 +243,10 @@ Public Class LoadCasesStrainPlaneForm
     End Sub
 
     ''' <summary>
-    ''' Add and OK follow the result of the duplicate name check on column 0.
+    ''' Add and OK follow the result of the duplicate name check on column 0. Mono's grid raises
+    ''' CellValidated before it writes the cell's value, so the check runs again once it is written.
     ''' </summary>
-    Private Sub LoadCasesDataGridView_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellValidated
+    Private Sub LoadCasesDataGridView_CellValidated(sender As Object, e As DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellValidated, LoadCasesDataGridView.CellValueChanged
 
         ' Check for same names
         If CheckForSameNames(0, Me.LoadCasesDataGridView, Me.GetLoadCaseNames, True) = True Then

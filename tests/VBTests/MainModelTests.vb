@@ -61,4 +61,38 @@ Public Class MainModelTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LoadCaseDialogsCheckNamesOnceTheNameIsWritten()
+        Using f As New MainProgram.MainForm()
+            For Each kind In {"Reinforcement check", "Interaction (general)", "Moment-curvature", "Strain plane"}
+                Using dlg = f.ModelDialog(kind, f.Section.ParametersData.Clone, New List(Of IFigure))
+                    dlg.Show()
+                    Dim button = Function(name As String) DirectCast(dlg.Controls.Find(name, True)(0), Button)
+                    button("Button1").PerformClick()
+                    button("Button1").PerformClick()
+                    Dim grid = DirectCast(dlg.Controls.Find("LoadCasesDataGridView", True)(0), DataGridView)
+                    ' Written as Mono's grid commits a typed name: after CellValidated, no cell left.
+                    grid(0, 1).Value = grid(0, 0).Value
+                    Assert.False(button("Button4").Enabled, kind)
+                    grid(0, 1).Value = "renamed"
+                    Assert.True(button("Button4").Enabled, kind)
+                End Using
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NMMLoadCaseDialogIsTitledByItsKind()
+        Using f As New MainProgram.MainForm()
+            Dim titles As New List(Of String)
+            For Each kind In {"Deformed state", "Reinforcement check", "Reinforcement design"}
+                Using dlg = f.ModelDialog(kind, f.Section.ParametersData.Clone, New List(Of IFigure))
+                    dlg.Show()
+                    titles.Add(dlg.Text)
+                End Using
+            Next
+            Assert.Equal({"Load cases for deformed configuration", "Load cases for reinforcement check", "Load cases for reinforcement design"}, titles)
+        End Using
+    End Sub
+
 End Class
