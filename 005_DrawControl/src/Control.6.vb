@@ -342,9 +342,8 @@ Partial Public Class Control
                 g.DrawLine(penCross, CurrentPoint.X, VO.ymin, CurrentPoint.X, VO.ymax)
             End If
 
-            ' The font size is given in world units via PixelsToWorldVertical, because it is used
-            ' under the world transform.
-            f = New Drawing.Font("Tahoma", PixelsToWorldVertical(9))
+            ' The texts in this font are measured and drawn in pixels (MeasureText, DrawText).
+            f = New Drawing.Font("Tahoma", 9)
 
             ' drawing line perpendicular to selected line
             '''''''''''''''''''''''''''''''''''''''''''
@@ -378,62 +377,41 @@ Partial Public Class Control
                 Dim strainAtPoint As Double = deformedRes.NeutralAxisInfo.e0 + curvature * locPt_y_drawing
 
                 'We estimate that max_xNA corresponds to the length of the x axis moment diagram
-                g.TranslateTransform(-(-(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * strainAtPoint)), locPt_y)
-
-                ' The translation above places the text at x = max_xNA + c1 + c2 + gap + scaleNA *
-                ' strain; the double negation makes it positive. The y flip stops the text from
-                ' being drawn mirrored under the y-up world transform.
-                g.ScaleTransform(1, -1)
+                ' The text sits above the diagram at x = max_xNA + c1 + c2 + gap + scaleNA * strain.
                 message = NumberFormatter.Number.ConvertToString(strainAtPoint)
 
-                sizef_s = g.MeasureString(message, f)
+                sizef_s = MeasureText(g, message, f)
 
-                'TEXT IS UPSIDE DOWN... so it is inverted
-
-                If strainAtPoint > 0 Then
-                    ' Positive strain is written to the right of the anchor. Otherwise the text
-                    ' ends at the anchor, so it extends to the left.
-                    g.DrawString(message, f, New SolidBrush(StrainDiagramColor1), 0, -sizef_s.Height)
-                Else
-                    g.DrawString(message, f, New SolidBrush(StrainDiagramColor1), -sizef_s.Width, -sizef_s.Height)
-                End If
-
-                ' This undoes the flip and then the translation, in reverse order. The saved
-                ' matrix is still restored afterwards.
-                g.ScaleTransform(1, -1)
-                g.TranslateTransform(-(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * strainAtPoint), -locPt_y)
+                ' Positive strain is written to the right of the anchor. Otherwise the text ends at
+                ' the anchor, so it extends to the left.
+                DrawText(g, message, f.FontFamily, f.Style, f.Size, StrainDiagramColor1,
+                         New PointF(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * strainAtPoint + If(strainAtPoint > 0, sizef_s.Width, 0), locPt_y),
+                         deformedRes.NeutralAxisInfo.theta / Math.PI * 180)
 
                 g.Transform = oldMatTransform.Clone() 'Go back to previous transformation matrix
             End If
 
             If Parameters.ShowCurrentStrainStress Then
 
-                ' No matrix is saved here. The inverse steps at the end of this block must mirror
-                ' these two calls exactly, or every later overlay is drawn offset.
-                g.TranslateTransform(CurrentPoint.X, CurrentPoint.Y)
-                g.ScaleTransform(1, -1)
-
                 Dim strain, stress As Double
 
                 ' The readouts and the event happen only when the calculation reports success. The
-                ' strain line sits above the pointer and the stress line just below it.
+                ' strain line sits above the pointer and the stress line just below it, both
+                ' starting at the pointer.
                 If CalculateStressStrainAtPoint(CurrentPoint.X, CurrentPoint.Y, strain, stress, Nothing) Then
 
                     message = "Strain: " & NumberFormatter.Number.ConvertToString(strain)
-                    sizef_s = g.MeasureString(message, f)
-                    g.DrawString(message, f, New SolidBrush(CurrentStressStrainColor), 0, -sizef_s.Height)
+                    sizef_s = MeasureText(g, message, f)
+                    DrawText(g, message, f.FontFamily, f.Style, f.Size, CurrentStressStrainColor, New PointF(CurrentPoint.X + sizef_s.Width, CurrentPoint.Y), 0)
 
                     message = "Stress: " & NumberFormatter.Number.ConvertToString(stress) & " " _
                     & Section.Units.Stress_string
-                    sizef_s = g.MeasureString(message, f)
-                    g.DrawString(message, f, New SolidBrush(CurrentStressStrainColor), 0, 0)
+                    sizef_s = MeasureText(g, message, f)
+                    DrawText(g, message, f.FontFamily, f.Style, f.Size, CurrentStressStrainColor, New PointF(CurrentPoint.X + sizef_s.Width, CurrentPoint.Y - sizef_s.Height), 0)
 
                     RaiseEvent CurrentPointStressStrain(stress, strain)
 
                 End If
-
-                g.ScaleTransform(1, -1)
-                g.TranslateTransform(-CurrentPoint.X, -CurrentPoint.Y)
 
             End If
 

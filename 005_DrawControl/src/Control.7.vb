@@ -70,6 +70,18 @@ Partial Public Class Control
     g.Restore(state)
   End Sub
 
+  ''' <summary>
+  ''' The size in model units of text as DrawText draws it: measured in pixels without the world
+  ''' transform, for the reason given there.
+  ''' </summary>
+  Private Function MeasureText(ByVal g As Graphics, ByVal textValue As String, ByVal textFont As Font) As SizeF
+    Dim state As Drawing2D.GraphicsState = g.Save
+    g.ResetTransform()
+    Dim size As SizeF = g.MeasureString(textValue, textFont)
+    g.Restore(state)
+    Return New SizeF(PixelsToWorldHorizontal(size.Width), PixelsToWorldVertical(size.Height))
+  End Function
+
   Private Sub DrawAxes(ByVal g As System.Drawing.Graphics,
                        ByVal AtPoint As PointF,
                        ByVal angle As Double,
@@ -207,13 +219,7 @@ Partial Public Class Control
     ' libgdiplus measures a font sized in model units as at least 1×2 units and misplaces its
     ' text. Sizes are returned in model units and a label is placed at a point in the current
     ' (model) transform.
-    Dim measure = Function(text As String) As SizeF
-                    Dim state As Drawing2D.GraphicsState = g.Save
-                    g.ResetTransform()
-                    Dim size As SizeF = g.MeasureString(text, RulerUnitsFont)
-                    g.Restore(state)
-                    Return New SizeF(PixelsToWorldHorizontal(size.Width), PixelsToWorldVertical(size.Height))
-                  End Function
+    Dim measure = Function(text As String) MeasureText(g, text, RulerUnitsFont)
     Dim drawLabel = Sub(text As String, left As Single, top As Single)
                       Dim at() As PointF = {New PointF(left, top)}
                       g.Transform.TransformPoints(at)

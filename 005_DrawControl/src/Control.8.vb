@@ -401,19 +401,13 @@ Partial Public Class Control
                     g.DrawLine(mypen, CSng(Xsca + dx - dx / 8), ys, CSng(Xsca + dx), ys)
 
                     Dim str As String = Number.ConvertToString((ys - Ysca) / dy * (maxStress - minStress) + minStress)
-                    Dim fnt As New Font("Arial", PixelsToWorldVertical(8))
-                    Dim sz As SizeF = g.MeasureString(str, fnt)
+                    Dim fnt As New Font("Arial", 8)
+                    Dim sz As SizeF = MeasureText(g, str, fnt)
                     ' Holds the widest label of this paint, since it is reset to 0 above.
                     Me.maximumContourScaleValueWidth = Math.Max(Me.maximumContourScaleValueWidth, sz.Width)
-                    ' World y points up, so the text is flipped around its anchor to read upright.
-                    ' The transforms are undone in reverse order to restore g.
-                    g.TranslateTransform(Xsca, ys)
-                    g.ScaleTransform(1, -1)
-                    ' The negative offsets right-align the label to the left of the bar and centre
-                    ' it on the tick.
-                    g.DrawString(str, fnt, Brushes.Black, -sz.Width, -sz.Height / 2)
-                    g.ScaleTransform(1, -1)
-                    g.TranslateTransform(-Xsca, -ys)
+                    ' The label's lower right corner is placed so that it ends at the bar and is
+                    ' centred on the tick.
+                    DrawText(g, str, fnt.FontFamily, fnt.Style, fnt.Size, Color.Black, New PointF(Xsca, ys - sz.Height / 2), 0)
                     ys += dy / 8
 
                 Next

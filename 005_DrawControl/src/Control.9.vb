@@ -183,9 +183,9 @@ Partial Public Class Control
 
         '============================ text of curvatures draw ======================================
         Dim fontCurvature As New Font("Tahoma", 8)
-        ' This font is sized in world units so the strain labels stay about 8 pixels high at any
-        ' zoom. fontCurvature keeps a fixed 8 point size for the dimension lines.
-        Dim stringFontCurvature As New Font("Tahoma", Me.PixelsToWorldVertical(8))   'Convert pixel size to current "world" coordinates
+        ' The strain labels are measured and drawn in pixels (MeasureText, DrawText), so they keep
+        ' their 8 point size at any zoom, as fontCurvature does for the dimension lines.
+        Dim stringFontCurvature As New Font("Tahoma", 8)
 
         Dim stringTop, stringBot As String
         Dim max_y, min_y As Double
@@ -274,45 +274,28 @@ Partial Public Class Control
             End If
 
             '--------------------------print strains values and tension or compression text -----------------------------
-            g.TranslateTransform(-CType(-(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * BotStrain / 2), Single), CType(min_yNA, Single))
-            ' Together with the translate above, this puts the origin at the middle of the bottom
-            ' stroke and flips y so the text reads upright. The scale and translate after the text
-            ' undo them in reverse order and must stay paired with these.
-            g.ScaleTransform(1, -1)
+            ' Each label is centred on the middle of its stroke, turned with the neutral axis: the
+            ' bottom label hangs below the bottom stroke and the top label sits above the top
+            ' stroke. DrawText places the label's lower right corner.
             stringBot = NumberFormatter.Number.ConvertToString(BotStrain)
             If BotStrain > 0 Then
                 stringBot = stringBot & " (tension)"
             ElseIf BotStrain < 0 Then
                 stringBot = stringBot & " (compression)"
             End If
-            stringSizeBot = g.MeasureString(stringBot, stringFontCurvature)
-            If BotStrain > 0 Then
-                g.DrawString(stringBot, stringFontCurvature, New SolidBrush(Me.StrainDiagramColor1), (-stringSizeBot.Width / 2), 0)
-            Else
-                g.DrawString(stringBot, stringFontCurvature, New SolidBrush(Me.StrainDiagramColor1), -(stringSizeBot.Width / 2), 0)
-            End If
-            g.ScaleTransform(1, -1)
-            g.TranslateTransform(-CType(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * BotStrain / 2, Single), -CType(min_yNA, Single))
+            stringSizeBot = MeasureText(g, stringBot, stringFontCurvature)
+            DrawText(g, stringBot, stringFontCurvature.FontFamily, stringFontCurvature.Style, stringFontCurvature.Size, Me.StrainDiagramColor1,
+                     New PointF(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * BotStrain / 2 + stringSizeBot.Width / 2, min_yNA - stringSizeBot.Height), R.NeutralAxisInfo.theta / PI * 180.0#)
             '-----------------------------------------------------------------------
-            g.TranslateTransform(-CType(-(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * topStrain / 2), Single), CType(max_yNA, Single))
-            g.ScaleTransform(1, -1)
             stringTop = NumberFormatter.Number.ConvertToString(topStrain)
             If topStrain > 0 Then
                 stringTop = stringTop & " (tension)"
             ElseIf topStrain < 0 Then
                 stringTop = stringTop & " (compression)"
             End If
-            stringSizeTop = g.MeasureString(stringTop, stringFontCurvature)
-            If topStrain > 0 Then
-                ' In the flipped frame y grows downward. An offset of minus the text height puts
-                ' the top label above the top stroke, while the bottom label drawn at 0 hangs
-                ' below the bottom stroke.
-                g.DrawString(stringTop, stringFontCurvature, New SolidBrush(Me.StrainDiagramColor1), -stringSizeTop.Width / 2, -stringSizeTop.Height)
-            Else
-                g.DrawString(stringTop, stringFontCurvature, New SolidBrush(Me.StrainDiagramColor1), -(stringSizeTop.Width / 2), -(stringSizeTop.Height))
-            End If
-            g.ScaleTransform(1, -1)
-            g.TranslateTransform(-CType(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * topStrain / 2, Single), -CType(max_yNA, Single))
+            stringSizeTop = MeasureText(g, stringTop, stringFontCurvature)
+            DrawText(g, stringTop, stringFontCurvature.FontFamily, stringFontCurvature.Style, stringFontCurvature.Size, Me.StrainDiagramColor1,
+                     New PointF(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * topStrain / 2 + stringSizeTop.Width / 2, max_yNA), R.NeutralAxisInfo.theta / PI * 180.0#)
             '----------------------found max strain witdh-------------------------------
             't0 do not translate StrainDiagramColor witth use length(+) and gap
             If BotStrain > topStrain Then
@@ -479,27 +462,23 @@ Partial Public Class Control
         'vvvvvvvvvvvvv_________---DrawYellowLineNA_--------vvvvvvvvvvvv
         If Parameters.DrawNeutralAxis Then
 
-            Dim newFontDimensionsText As New Font("Tahoma", Me.PixelsToWorldVertical(7))
+            Dim newFontDimensionsText As New Font("Tahoma", 7)
 
             ' Label the NA line as NA
             'Show NA if inside section
             If NA_OutsideOfSection = False Then
                 '---------------------draw NA value
-                g.TranslateTransform(CType((max_xNA + VO.c1), Single), CType(Me.yna, Single))
-                g.ScaleTransform(CType(1, Single), CType(-1, Single))
                 'determine width of headline and y'value
                 Dim headstr As String = "NA"
                 Dim ynaStr As String = "y'=" & NumberFormatter.Number.ConvertToString(Me.yna)
-                Dim head_width As SizeF = g.MeasureString(headstr, newFontDimensionsText)
-                Dim ynaWidth As SizeF = g.MeasureString(ynaStr, newFontDimensionsText)
+                Dim head_width As SizeF = MeasureText(g, headstr, newFontDimensionsText)
+                Dim ynaWidth As SizeF = MeasureText(g, ynaStr, newFontDimensionsText)
                 ' The line is extended by the wider of the two strings, which leaves room for the
                 ' y' value even though only "NA" is drawn.
                 TextExtend_NA = Max(head_width.Width, ynaWidth.Width)
-                ' Measured back from the translated origin, the label ends at min_xNA - c1 -
-                ' TextExtend_NA / 2. Because of the flip, it sits just above the line.
-                g.DrawString(headstr, newFontDimensionsText, New SolidBrush(Me.NAColor), (-max_xNA - VO.c1 + min_xNA - VO.c1 - TextExtend_NA / 2 - head_width.Width), -head_width.Height)
-                g.ScaleTransform(1, -1)
-                g.TranslateTransform(-CType(max_xNA + VO.c1, Single), -CType(Me.yna, Single))
+                ' The label ends at min_xNA - c1 - TextExtend_NA / 2 and sits just above the line.
+                DrawText(g, headstr, newFontDimensionsText.FontFamily, newFontDimensionsText.Style, newFontDimensionsText.Size, Me.NAColor,
+                         New PointF(min_xNA - VO.c1 - TextExtend_NA / 2, Me.yna), R.NeutralAxisInfo.theta / PI * 180.0#)
                 g.DrawLine(New Pen(Me.NAColor, Me.PixelsToWorldVertical(2)), _
                             CType(min_xNA - VO.c1 - TextExtend_NA, Single), CType(Me.yna, Single), _
                             CType(max_xNA + VO.c1 + VO.c2 / 2, Single), CType(yna, Single))

@@ -289,7 +289,8 @@ namespace Geometry
                         }
                         else
                         {
-                            if (s.Radius != rono)
+                            // Arcs split from one circle differ in radius by rounding only.
+                            if (Math.Abs(s.Radius - rono) > GeometricParameters.ZeroDist)
                             {
                                 different = true;
                             }

@@ -126,8 +126,8 @@ namespace Geometry
         }
 
         /// <summary>
-        /// True when p lies strictly inside the region between the arc and its chord; for a full
-        /// circle, inside the disc.
+        /// True when p lies strictly inside the circle, on the arc's side of its chord or on the
+        /// chord; for a full circle, inside the disc.
         /// </summary>
         public static bool PointInsideArcSegment(Segment arc, Point p)
         {
@@ -140,7 +140,7 @@ namespace Geometry
                 return true;
             }
             Point mid = arc.GetPointRelativeToLength(0.5);
-            return Side(arc.P1, arc.P2, p) * Side(arc.P1, arc.P2, mid) > 0;
+            return Side(arc.P1, arc.P2, p) * Side(arc.P1, arc.P2, mid) >= 0;
         }
 
         /// <summary>

@@ -119,7 +119,8 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Shows a strain state on the drawing: the section cut into cells for the stress contour
     ''' (before the results, whose setter colours the cells), the strain diagram and the readout of
-    ''' strain and stress under the pointer.
+    ''' strain and stress under the pointer. The view is zoomed after a paint, as the report images
+    ''' are, since FullZoom takes the strain diagram's extent from the last paint.
     ''' </summary>
     Private Sub ShowOnDrawing(res As Global.Results.DeformedResults)
         _Section.DividedPolgygons = DivideSection()
@@ -129,6 +130,7 @@ Partial Public Class MainForm
             .ShowCurrentStrainStress = True
             .DeformedResultsToDraw = res
         End With
+        DrawingControl.Refresh()
         DrawingControl.FullZoom()
     End Sub
 
@@ -207,12 +209,13 @@ Partial Public Class MainForm
 
     ''' <summary>
     ''' Takes results off the drawing: the deformed state, the section properties and the cells of
-    ''' the contour.
+    ''' the contour with its scale.
     ''' </summary>
     Private Sub ClearResultsView()
         _Section.DividedPolgygons = New List(Of Geometry.Polygon)
         DrawingControl.Parameters.DeformedResultsToDraw = Nothing
         DrawingControl.Parameters.DrawInertiaResults = False
+        DrawingControl.Parameters.ShowStressStrainContour = False
         InfoLabel.Text = ""
         StressStrainLabel.Text = ""
         DrawingControl.Refresh()

@@ -292,7 +292,12 @@ Partial Public Class MainForm
 
 #Region "Status bar"
 
+    ''' <summary>
+    ''' The stress under the pointer comes with the paint, and only over a figure (the control's
+    ''' own test), so it is cleared here where the pointer is off the section.
+    ''' </summary>
     Private Sub DrawingControl_MouseCoordinates(x As Double, y As Double) Handles DrawingControl.MouseCoordinates
+        If _Section.GeometricData.HitTestPolygon(New Geometry.Point(x, y), True) < 0 Then StressStrainLabel.Text = ""
         CoordinatesLabel.Text = String.Format("{0} = {1}   {2} = {3} [{4}]", _Section.UserViewOptions.AxesConvention.getHorAxisName(), NumberFormatter.Number.ConvertToString(x, 4),
                                               _Section.UserViewOptions.AxesConvention.getVerAxisName(), NumberFormatter.Number.ConvertToString(y, 4), _Section.Units.Length_string)
     End Sub

@@ -49,6 +49,59 @@ Public Class MainAnalysisTests
             Assert.False(f.Section.modelIsLocked())
             Assert.Null(f.DrawingControl.Parameters.DeformedResultsToDraw)
             Assert.Empty(f.Section.DividedPolgygons)
+            ' The contour's scale, which moves the camera icon, goes with it.
+            Assert.False(f.DrawingControl.Parameters.ShowStressStrainContour)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The drawn rectangle with one 20 mm bar of the second material (the steel) at (0.1, 0.2), and
+    ''' its deformed state under an axial force shown.
+    ''' </summary>
+    Private Shared Function WindowWithDeformedBar() As MainProgram.MainForm
+        Dim b, h As Double
+        Dim f = WindowWithRectangle(b, h)
+        Dim s = f.Section
+        s.GeometricData.Figures.Add(New GeometricEntities.Circle(New Geometry.Point(0.1, 0.2), 0.02, s.Units) With {.Rebar = New Parameters.ReinforcementRebar("20", 20), .IsReinforcement = True, .MaterialIndexProperty = 1, .GrowFactor = 1})
+        s.ParametersData.LoadCases.LoadCasesDeformed.Add(New Parameters.LoadCaseNMM With {.Name = "D1", .AnalysisParamsName = s.ParametersData.AnalysisParams(0).Name, .N = -100})
+        f.ShowDeformed()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub ContourCellsInsideABarHaveTheBarsMaterial()
+        Using f = WindowWithDeformedBar()
+            ' A cell lies in the bar when the average of its vertices does.
+            Dim inBar = f.Section.DividedPolgygons.Where(Function(c) Math.Sqrt((c.GetPoints.Average(Function(p) p.x) - 0.1) ^ 2 + (c.GetPoints.Average(Function(p) p.y) - 0.2) ^ 2) < 0.0095).ToList
+            Assert.NotEmpty(inBar)
+            Assert.All(inBar, Sub(c) Assert.Equal(1, c.MaterialIndexProperty))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeformedStateOpensOnItsZoomExtents()
+        Using f = WindowWithDeformedBar()
+            Dim vo = f.DrawingControl.VO
+            Dim xmin = vo.xmin, xmax = vo.xmax
+            ' Section, strain diagram, resultants and the contour's scale; a text measured in
+            ' drawing units would add a metre.
+            Assert.True(xmax - xmin < 2, (xmax - xmin).ToString)
+            ' Zoom extents again, now that the results were painted at this zoom, frames the same
+            ' (the texts' widths in drawing units follow the zoom).
+            f.DrawingControl.FullZoom()
+            Assert.InRange(vo.xmin, xmin - 0.05, xmin + 0.05)
+            Assert.InRange(vo.xmax, xmax - 0.05, xmax + 0.05)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StatusBarShowsTheStressOnlyOverTheSection()
+        Using f = WindowWithDeformedBar()
+            Dim stress = f.Controls.OfType(Of StatusStrip).First.Items(2)
+            f.DrawingControl.MoveCursorTo(0.1, 0.1)
+            Assert.StartsWith("stress = ", stress.Text)
+            f.DrawingControl.MoveCursorTo(0.4, -0.1)
+            Assert.Equal("", stress.Text)
         End Using
     End Sub
 
