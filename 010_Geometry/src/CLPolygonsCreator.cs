@@ -264,7 +264,6 @@ namespace Geometry
             // same order.
             int counter1 = 0;
             int tempIndex = 0;
-            int tempCounter = 0;
             // The arc is removed from the polygon and its pieces are appended at the end. This
             // changes rotated.Segments, which is a rotated copy built by RotateSystem for this
             // call.
@@ -273,13 +272,12 @@ namespace Geometry
                 int segIndex = rotated.Segments.IndexOf(seg);
                 if (segIndex >= 0)
                 {
-                    rotated.Segments.RemoveAt(segIndex + tempCounter);
+                    rotated.Segments.RemoveAt(segIndex);
                     for (int j = 1; j <= totalPartsOfEachSplitted[tempIndex]; j++)
                     {
                         rotated.Segments.Add(splittedSegments[counter1]);
                         counter1++;
                     }
-                    tempCounter += totalPartsOfEachSplitted[tempIndex] - counter1;
                 }
                 tempIndex++;
             }
