@@ -183,9 +183,9 @@ namespace Geometry
                         }
                     }
                 }
+                // count is the running position in NewPolSegs, shared across all replacements.
                 int count = 0;
                 int countout = 0;
-                int removeDex = 0;
                 foreach (var item in ToBeRemoved)
                 {
                     int ind = pol.Segments.IndexOf(item);
@@ -194,17 +194,12 @@ namespace Geometry
                         // Split pieces are appended at the end rather than inserted in place, so
                         // segment order in the polygon no longer follows the outline after a
                         // split.
-                        pol.Segments.RemoveAt(ind + removeDex);
+                        pol.Segments.RemoveAt(ind);
                         for (int i = 1; i <= toBeAddedNum[countout]; i++)
                         {
                             pol.Segments.Add(NewPolSegs[count]);
                             count++;
                         }
-                        // The running offset compensates for segments already removed and appended
-                        // in this polygon, so later indices found by IndexOf still address the
-                        // intended entry; count is the running position in NewPolSegs, shared
-                        // across all replacements.
-                        removeDex += toBeAddedNum[countout] - count;
                     }
                     countout++;
                 }

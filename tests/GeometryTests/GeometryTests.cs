@@ -184,5 +184,23 @@ namespace GeometryTests
             var hole = new Polygon(disc, -1, PolygonType.DoubleArc) { BackgroundMaterialIndexProperty = 0 };
             Assert.Equal(-Math.PI * 4, CreatedArea(hole, 0.3), 4);
         }
+
+        [Fact]
+        public void ThreeArcsCutAtTheirTopsKeepTheArea()
+        {
+            // A 3 x 1 rectangle whose top is three quarter-circle bumps, each cut at its top.
+            var segs = new List<Segment> { Line(0, 0, 3, 0), Line(3, 0, 3, 1) };
+            for (int i = 3; i > 0; i--)
+            {
+                segs.Add(Arc(P(i, 1), P(i - 1, 1), P(i - 0.5, 0.5)));
+            }
+            segs.Add(Line(0, 1, 0, 0));
+            double area = 3 + 3 * 0.25 * (Math.PI / 2 - 1);
+            Assert.Equal(area, CreatedArea(new Polygon(segs, 0, PolygonType.Normal), 0), 4);
+            var holes = new CLPolygonsCreatorHoles();
+            holes.Polygons.Add(new Polygon(segs, 0, PolygonType.Normal));
+            holes.Create(0);
+            Assert.Equal(area, StripArea(holes.CLPolygons), 4);
+        }
     }
 }
