@@ -116,8 +116,10 @@ namespace GiftWrapping
             // строим верхнюю оболочку
             BuildHalfHull(_upper, out halfhull, -1);
             // The upper half runs left to right, so it is reversed to continue the outline from
-            // _right back toward _left.
+            // _right back toward _left. Its first point, _right, already ends the lower half; its
+            // last, _left, closes the outline, which the interaction charts draw as it is.
             halfhull.Reverse();
+            halfhull.RemoveAt(0);
             // объединяем
             convexhull.AddRange(halfhull);
             return convexhull;
