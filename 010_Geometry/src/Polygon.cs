@@ -508,25 +508,34 @@ namespace Geometry
         }
 
         /// <summary>
-        /// Shifts in place by subtracting the offset. Points shared with other segments or polygons
-        /// are shifted once per reference, so a shared endpoint moves twice.
+        /// Shifts in place by subtracting the offset. Each distinct point object is shifted once,
+        /// even when several segments of this polygon share it.
         /// </summary>
         public void TranslateOrigin2(double _x, double _y)
         {
+            List<Point> Moved = new List<Point>();
             foreach (Segment SegmentInPolygon in Segments)
             {
-                SegmentInPolygon.P1.x -= _x;
-                SegmentInPolygon.P1.y -= _y;
+                ShiftOnce(SegmentInPolygon.P1, _x, _y, Moved);
 
-                SegmentInPolygon.P2.x -= _x;
-                SegmentInPolygon.P2.y -= _y;
+                ShiftOnce(SegmentInPolygon.P2, _x, _y, Moved);
 
                 if(SegmentInPolygon.Type == SegmentType.CircleArc)
                 {
-                    SegmentInPolygon.ArcCenter.x -= _x;
-                    SegmentInPolygon.ArcCenter.y -= _y;
+                    ShiftOnce(SegmentInPolygon.ArcCenter, _x, _y, Moved);
                 }
             }
+        }
+
+        private static void ShiftOnce(Point p, double _x, double _y, List<Point> Moved)
+        {
+            if (Moved.Any(q => ReferenceEquals(q, p)))
+            {
+                return;
+            }
+            Moved.Add(p);
+            p.x -= _x;
+            p.y -= _y;
         }
 
         /// <summary>
