@@ -443,6 +443,16 @@ namespace SectionAnalysis
                 I[0, 2] = CLPol.Integrations[0, 2];
                 I[0, 3] = CLPol.Integrations[0, 3];
             }
+            if (!OnlyAxialForce && CLPol.IntegrCalculatedForAll)
+            {
+                // The moment integrals were skipped as well, so they are copied back from the
+                // cache.
+                I[0, 4] = CLPol.Integrations[0, 4];
+                I[1, 0] = CLPol.Integrations[1, 0];
+                I[1, 1] = CLPol.Integrations[1, 1];
+                I[1, 2] = CLPol.Integrations[1, 2];
+                I[1, 3] = CLPol.Integrations[1, 3];
+            }
             CLPol.IntegrCalculatedForAxial = true;
             // A call made only for the axial force resets the flag for the full set, so the moment
             // terms are computed again on a later full request.
