@@ -61,6 +61,7 @@ namespace SectionAnalysis
             // them.
             if (Math.Sqrt(Myed * Myed + Mzed * Mzed + Ned * Ned) <= 1e-3)
             {
+                outside_axial_force_limits = false;
                 return 0;//There's no interaction in reality
             }
             My_inter = 0;
