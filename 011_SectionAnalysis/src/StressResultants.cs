@@ -46,11 +46,15 @@ namespace SectionAnalysis
 
             Material mat = Materials[CLPol.MaterialIndex];
 
-            // When the index is -1, b0..b3 are not assigned and still hold the values from the
-            // previous call.
+            // When the index is -1, the strain lies outside every curve segment and b0..b3 are set
+            // to zero.
             if (CLPol.MaterialSegmentIndex > -1)
             {
                 mat.StressStrainCurve[CLPol.MaterialSegmentIndex].Get_b_coefficients(e0, phi, out b0, out b1, out b2, out b3);
+            }
+            else
+            {
+                b0 = 0; b1 = 0; b2 = 0; b3 = 0;
             }
         }
 
@@ -121,15 +125,15 @@ namespace SectionAnalysis
         }
 
         /// <summary>
-        /// Moment about z, taken from the x-weighted integrals in row 1. The negative sign puts
-        /// positive x on the side of negative moment.
+        /// Moment about z, taken from the x-weighted integrals in row 1; callers negate it, so
+        /// positive x lies on the side of negative moment.
         /// </summary>
         public double Mz_j(CurviLinearPolygon CLPol)
         {
             if (CLPol.IsReinforcementAndHandleAsConcLoad)
             {
                double e = e0 + phi * CLPol.RightArcCenter.y;
-                return -Materials[CLPol.MaterialIndex].FindStressAtStrain(e) * System.Math.PI * CLPol.RightSegment.Radius * CLPol.RightSegment.Radius * CLPol.RightArcCenter.x;
+                return Materials[CLPol.MaterialIndex].FindStressAtStrain(e) * System.Math.PI * CLPol.RightSegment.Radius * CLPol.RightSegment.Radius * CLPol.RightArcCenter.x;
             }
             else
                 return b0 * CLPol.Integrations[1, 0] + b1 * CLPol.Integrations[1, 1] + b2 * CLPol.Integrations[1, 2] + b3 * CLPol.Integrations[1, 3];
