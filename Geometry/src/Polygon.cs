@@ -126,12 +126,12 @@ namespace Geometry
             List<Point> PointsOfIntersection = new List<Point>();
             bool coincide;
             Point pIntersect = null;
-            Point pSmth = null;
+            Point pIntersect2 = null;
             foreach (var polySeg in Segments)
             {
 
                 bool PointOnItsStrEdge;
-                if (Tools.SegmentLineIntersection(polySeg, StraightLine, out pIntersect, out pSmth, out coincide, true, true, false, out PointOnItsStrEdge))
+                if (Tools.SegmentLineIntersection(polySeg, StraightLine, out pIntersect, out pIntersect2, out coincide, true, true, false, out PointOnItsStrEdge))
                 {
                     if (!coincide)
                     {
@@ -140,9 +140,9 @@ namespace Geometry
                             PointsOfIntersection.Add(pIntersect);
                             IntersectedSegments.Add(polySeg);
                         }
-                        if (pSmth != null)
+                        if (pIntersect2 != null)
                         {
-                            PointsOfIntersection.Add(pSmth);
+                            PointsOfIntersection.Add(pIntersect2);
                             IntersectedSegments.Add(polySeg);
                         }
                     }
@@ -214,10 +214,10 @@ namespace Geometry
                             Segment LAST = new Segment(PolyPoints[PolyPoints.Count - 1], PolyPoints[0], SegmentType.Straight, null);
                             S.Add(LAST);
 
-                            Polygon ppp = new Polygon(S, 0, PolygonType.Normal);
-                            bool inside = ppp.PointOnPolygonEdges(p);
+                            Polygon chordPolygon = new Polygon(S, 0, PolygonType.Normal);
+                            bool inside = chordPolygon.PointOnPolygonEdges(p);
 
-                            if (ppp.PointOnPolygonEdges(p))
+                            if (chordPolygon.PointOnPolygonEdges(p))
                             {
                                 return true;
                             }
@@ -235,11 +235,11 @@ namespace Geometry
             {
                 // Inverted arcs cut into the shape, so a point inside any arc region is outside
                 // the polygon.
-                foreach(var what in Segments)
+                foreach(var seg in Segments)
                 {
-                    if(what.Type == SegmentType.CircleArc)
+                    if(seg.Type == SegmentType.CircleArc)
                     {
-                        if(Tools.PointInsideArcSegment(what, p))
+                        if(Tools.PointInsideArcSegment(seg, p))
                         {
                             return false;
                         }
@@ -258,11 +258,11 @@ namespace Geometry
                 Segment LAST = new Segment(PolyPoints[PolyPoints.Count - 1], PolyPoints[0], SegmentType.Straight, null);
                 S.Add(LAST);
 
-                Polygon ppp = new Polygon(S, 0, PolygonType.Normal);
+                Polygon chordPolygon = new Polygon(S, 0, PolygonType.Normal);
 
                 // The rebuilt polygon is Normal with only straight edges, so this recursion takes
                 // the ray-cast branch and terminates.
-                if (ppp.PointInside(p))
+                if (chordPolygon.PointInside(p))
                 {
                     return true;
                 }
@@ -273,7 +273,7 @@ namespace Geometry
             {
                 //verify that its not just one arc - in that case there are no straight segments
                 double MinRadius = double.MaxValue; double MaxRadius = double.MinValue;
-                bool orambodo = false; double rono = 0.0;
+                bool firstArcFound = false; double firstArcRadius = 0.0;
                 bool different = false;
 
                 foreach (Segment s in this.Segments)
@@ -283,14 +283,14 @@ namespace Geometry
                         MinRadius = Math.Min(MinRadius, s.Radius);
                         MaxRadius = Math.Max(MaxRadius, s.Radius);
 
-                        if (!orambodo)
+                        if (!firstArcFound)
                         {
-                            orambodo = true; rono = s.Radius;
+                            firstArcFound = true; firstArcRadius = s.Radius;
                         }
                         else
                         {
                             // Arcs split from one circle differ in radius by rounding only.
-                            if (Math.Abs(s.Radius - rono) > GeometricParameters.ZeroDist)
+                            if (Math.Abs(s.Radius - firstArcRadius) > GeometricParameters.ZeroDist)
                             {
                                 different = true;
                             }
@@ -410,11 +410,11 @@ namespace Geometry
             List<Point> Coordinates = this.GetPoints;
 
             // we also need to check the middle of the arcs
-            foreach (Segment XX in this.Segments)
+            foreach (Segment seg in this.Segments)
             {
-                if (XX.Type == SegmentType.CircleArc)
+                if (seg.Type == SegmentType.CircleArc)
                 {
-                    Point middle = XX.GetPointRelativeToLength(0.5);
+                    Point middle = seg.GetPointRelativeToLength(0.5);
 
                     // Contains compares coordinates within ZeroDist, so a midpoint equal to a
                     // vertex is not added twice.
@@ -487,9 +487,9 @@ namespace Geometry
                 ListSegments.Add(RotatedSegments);
             }
 
-            var q = new Polygon(ListSegments, this.MaterialIndexProperty, this.Type);
-            q.BackgroundMaterialIndexProperty = this.BackgroundMaterialIndexProperty;
-            return q;
+            var poly = new Polygon(ListSegments, this.MaterialIndexProperty, this.Type);
+            poly.BackgroundMaterialIndexProperty = this.BackgroundMaterialIndexProperty;
+            return poly;
         }
 
         public Polygon TranslateOrigin(double _x, double _y)
@@ -502,9 +502,9 @@ namespace Geometry
                 ListSegments.Add(TranslatedSegment);
             }
 
-            var q = new Polygon(ListSegments, this.MaterialIndexProperty, this.Type);
-            q.BackgroundMaterialIndexProperty = this.BackgroundMaterialIndexProperty;
-            return q;
+            var poly = new Polygon(ListSegments, this.MaterialIndexProperty, this.Type);
+            poly.BackgroundMaterialIndexProperty = this.BackgroundMaterialIndexProperty;
+            return poly;
         }
 
         /// <summary>
