@@ -215,7 +215,6 @@ namespace Geometry
                             S.Add(LAST);
 
                             Polygon chordPolygon = new Polygon(S, 0, PolygonType.Normal);
-                            bool inside = chordPolygon.PointOnPolygonEdges(p);
 
                             if (chordPolygon.PointOnPolygonEdges(p))
                             {
