@@ -43,9 +43,9 @@ namespace Geometry
                         R = Math.Max(R, item.Radius);
                     }
                 }
-                var temp = entry.RotateSystem(NeutralAxisAngle);
-                PolygonRotatedSystem.Add(temp);
-                foreach (var p in temp.GetPoints)
+                var rotated = entry.RotateSystem(NeutralAxisAngle);
+                PolygonRotatedSystem.Add(rotated);
+                foreach (var p in rotated.GetPoints)
                 {
                     // The box is widened by the point's distance from the origin plus five times
                     // the largest arc radius, so the horizontal cut lines built from minx and maxx
@@ -252,13 +252,12 @@ namespace Geometry
         {
             double y_higher = PointsY[j - 2].y;
             double y_lower = PointsY[j - 1].y;
-            // Despite the names, extendLeft is the lower cut line and extendRight the upper one;
-            // both overshoot the bounding box by 100 ZeroDist so edges touching its extent still
-            // intersect.
-            Segment extendLeft = new Segment(new Point(minx - 100 * GeometricParameters.ZeroDist, y_lower),
+            // Both cut lines overshoot the bounding box by 100 ZeroDist so edges touching its
+            // extent still intersect.
+            Segment lowerLine = new Segment(new Point(minx - 100 * GeometricParameters.ZeroDist, y_lower),
                                         new Point(maxx + 100 * GeometricParameters.ZeroDist, y_lower),
                                         SegmentType.Straight, null);
-            Segment extendRight = new Segment(new Point(minx - 100 * GeometricParameters.ZeroDist, y_higher),
+            Segment upperLine = new Segment(new Point(minx - 100 * GeometricParameters.ZeroDist, y_higher),
                                             new Point(maxx + 100 * GeometricParameters.ZeroDist, y_higher),
                                             SegmentType.Straight, null);
 
@@ -370,19 +369,19 @@ namespace Geometry
                         bool para, border;
 
                         bool BorderPolygonFlag = true;
-                        Point pleft = null;
+                        Point lowerLeft = null;
 
                         // Finds where the left edge meets the lower line; of two candidate points
                         // the one inside the edge's extent wins, and if both or neither are, the
                         // one nearer its limits is kept.
-                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1], extendLeft, out pp11, out pp12, out para, false, false, true, out border);
+                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1], lowerLine, out pp11, out pp12, out para, false, false, true, out border);
                         if (pp11 != null && pp12 == null)
                         {
-                            pleft = pp11;
+                            lowerLeft = pp11;
                         }
                         else if (pp11 == null && pp12 != null)
                         {
-                            pleft = pp12;
+                            lowerLeft = pp12;
                         }
                         else if (pp11 != null && pp12 != null)
                         {
@@ -390,39 +389,39 @@ namespace Geometry
                             var c12 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp12);
 
                             if (c11 && !c12)
-                                pleft = pp11;
+                                lowerLeft = pp11;
                             else if (c12 && !c11)
-                                pleft = pp12;
+                                lowerLeft = pp12;
                             else
                             {
                                 var ss0 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
                                 var ss1 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
                                 if (ssa < ssb)
-                                    pleft = pp11;
+                                    lowerLeft = pp11;
                                 else
-                                    pleft = pp12;
+                                    lowerLeft = pp12;
                             }
                         }                            
 
-                        if (pleft == null)
+                        if (lowerLeft == null)
                         {
                             BorderPolygonFlag = false;
                         }
                         else
                         {
-                            ClPol.Point1 = pleft.Clone();
+                            ClPol.Point1 = lowerLeft.Clone();
                         }
 
-                        Point pright = null;
+                        Point lowerRight = null;
                         // The right edge is the next crossing, at index counter.
-                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1 + 1], extendLeft, out pp11, out pp12, out para, false, false, true, out border);
+                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1 + 1], lowerLine, out pp11, out pp12, out para, false, false, true, out border);
                         if (pp11 != null && pp12 == null)
                         {
-                            pright = pp11;
+                            lowerRight = pp11;
                         }
                         else if (pp11 == null && pp12 != null)
                         {
-                            pright = pp12;
+                            lowerRight = pp12;
                         }
                         else if (pp11 != null && pp12 != null)
                         {
@@ -430,38 +429,38 @@ namespace Geometry
                             var c12 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp12);
 
                             if (c11 && !c12)
-                                pright = pp11;
+                                lowerRight = pp11;
                             else if (c12 && !c11)
-                                pright = pp12;
+                                lowerRight = pp12;
                             else
                             {
                                 var ss0 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
                                 var ss1 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
                                 if (ssa < ssb)
-                                    pright = pp11;
+                                    lowerRight = pp11;
                                 else
-                                    pright = pp12;
+                                    lowerRight = pp12;
                             }
                         }
 
-                        if (pright == null)
+                        if (lowerRight == null)
                         {
                             BorderPolygonFlag = false;
                         }
                         else
                         {
-                            ClPol.Point2 = pright.Clone();
+                            ClPol.Point2 = lowerRight.Clone();
                         }
 
-                        Point left2 = null;
-                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1 + 1], extendRight, out pp11, out pp12, out para, false, false, true, out border);
+                        Point upperRight = null;
+                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1 + 1], upperLine, out pp11, out pp12, out para, false, false, true, out border);
                         if (pp11 != null && pp12 == null)
                         {
-                            left2 = pp11;
+                            upperRight = pp11;
                         }
                         else if (pp11 == null && pp12 != null)
                         {
-                            left2 = pp12;
+                            upperRight = pp12;
                         }
                         else if (pp11 != null && pp12 != null)
                         {
@@ -469,38 +468,38 @@ namespace Geometry
                             var c12 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp12);
 
                             if (c11 && !c12)
-                                left2 = pp11;
+                                upperRight = pp11;
                             else if (c12 && !c11)
-                                left2 = pp12;
+                                upperRight = pp12;
                             else
                             {
                                 var ss0 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
                                 var ss1 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
                                 if (ssa < ssb)
-                                    left2 = pp11;
+                                    upperRight = pp11;
                                 else
-                                    left2 = pp12;
+                                    upperRight = pp12;
                             }
                         }
 
-                        if (left2 == null)
+                        if (upperRight == null)
                         {
                             BorderPolygonFlag = false;
                         }
                         else
                         {
-                            ClPol.Point3 = left2.Clone();
+                            ClPol.Point3 = upperRight.Clone();
                         }
 
-                        Point right2 = null;
-                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1], extendRight, out pp11, out pp12, out para, false, false, true, out border);
+                        Point upperLeft = null;
+                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1], upperLine, out pp11, out pp12, out para, false, false, true, out border);
                         if (pp11 != null && pp12 == null)
                         {
-                            right2 = pp11;
+                            upperLeft = pp11;
                         }
                         else if (pp11 == null && pp12 != null)
                         {
-                            right2 = pp12;
+                            upperLeft = pp12;
                         }
                         else if (pp11 != null && pp12 != null)
                         {
@@ -508,51 +507,51 @@ namespace Geometry
                             var c12 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp12);
 
                             if (c11 && !c12)
-                                right2 = pp11;
+                                upperLeft = pp11;
                             else if (c12 && !c11)
-                                right2 = pp12;
+                                upperLeft = pp12;
                             else
                             {
                                 var ss0 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
                                 var ss1 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
                                 if (ssa < ssb)
-                                    right2 = pp11;
+                                    upperLeft = pp11;
                                 else
-                                    right2 = pp12;
+                                    upperLeft = pp12;
                             }
                         }
-                        if (right2 == null)
+                        if (upperLeft == null)
                         {
                             BorderPolygonFlag = false;
                         }
                         else
                         {
-                            ClPol.Point4 = right2.Clone();
+                            ClPol.Point4 = upperLeft.Clone();
                         }
 
-                        double right = 1;
-                        double left = 0;
-                        if (((pleft == null && pright == null) || (left2 == null && right2 == null)))
+                        double upperY = 1;
+                        double lowerY = 0;
+                        if (((lowerLeft == null && lowerRight == null) || (upperRight == null && upperLeft == null)))
                         {
                             BorderPolygonFlag = false;
                         }
                         else
                         {
-                            if (pleft == null)
+                            if (lowerLeft == null)
                             {
-                                left = pright.y;
+                                lowerY = lowerRight.y;
                             }
                             else
                             {
-                                left = pleft.y;
+                                lowerY = lowerLeft.y;
                             }
-                            if (left2 == null)
+                            if (upperRight == null)
                             {
-                                right = right2.y;
+                                upperY = upperLeft.y;
                             }
                             else
                             {
-                                right = left2.y;
+                                upperY = upperRight.y;
                             }
                         }
 
@@ -561,7 +560,7 @@ namespace Geometry
                         {
                             // Rounds to the decimal places of ZeroDist, which is 6 places for
                             // 0.000001.
-                            ExceptionFlag = (Math.Round(Math.Abs(extendRight.P1.y - extendLeft.P1.y), -(int)Math.Log10(GeometricParameters.ZeroDist)) > GeometricParameters.ZeroDist);
+                            ExceptionFlag = (Math.Round(Math.Abs(upperLine.P1.y - lowerLine.P1.y), -(int)Math.Log10(GeometricParameters.ZeroDist)) > GeometricParameters.ZeroDist);
                         }
                         else
                         {
@@ -570,9 +569,9 @@ namespace Geometry
 
                         // A band of zero height is skipped, as is a plain rectangle whose two
                         // straight sides are both vertical.
-                        if (BorderPolygonFlag && right != left)
+                        if (BorderPolygonFlag && upperY != lowerY)
                         {
-                            if (!(pleft.x == pright.x && left2.x == right2.x &&
+                            if (!(lowerLeft.x == lowerRight.x && upperRight.x == upperLeft.x &&
                                 SegIntersectlist[counter - 1].Type == SegmentType.Straight &&
                                 SegIntersectlist[counter].Type == SegmentType.Straight
                                 ))
