@@ -394,8 +394,8 @@ namespace Geometry
                                 lowerLeft = pp12;
                             else
                             {
-                                var ss0 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
-                                var ss1 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
+                                SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
+                                SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
                                 if (ssa < ssb)
                                     lowerLeft = pp11;
                                 else
@@ -414,7 +414,7 @@ namespace Geometry
 
                         Point lowerRight = null;
                         // The right edge is the next crossing, at index counter.
-                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1 + 1], lowerLine, out pp11, out pp12, out para, false, false, true, out border);
+                        Tools.SegmentLineIntersection(SegIntersectlist[counter], lowerLine, out pp11, out pp12, out para, false, false, true, out border);
                         if (pp11 != null && pp12 == null)
                         {
                             lowerRight = pp11;
@@ -425,8 +425,8 @@ namespace Geometry
                         }
                         else if (pp11 != null && pp12 != null)
                         {
-                            var c11 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp11);
-                            var c12 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp12);
+                            var c11 = SegIntersectlist[counter].PointInSegmentCoordinateLimits(pp11);
+                            var c12 = SegIntersectlist[counter].PointInSegmentCoordinateLimits(pp12);
 
                             if (c11 && !c12)
                                 lowerRight = pp11;
@@ -434,8 +434,8 @@ namespace Geometry
                                 lowerRight = pp12;
                             else
                             {
-                                var ss0 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
-                                var ss1 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
+                                SegIntersectlist[counter].PointInSegmentCoordinateLimits(pp11, out double ssa);
+                                SegIntersectlist[counter].PointInSegmentCoordinateLimits(pp12, out double ssb);
                                 if (ssa < ssb)
                                     lowerRight = pp11;
                                 else
@@ -453,7 +453,7 @@ namespace Geometry
                         }
 
                         Point upperRight = null;
-                        Tools.SegmentLineIntersection(SegIntersectlist[counter - 1 + 1], upperLine, out pp11, out pp12, out para, false, false, true, out border);
+                        Tools.SegmentLineIntersection(SegIntersectlist[counter], upperLine, out pp11, out pp12, out para, false, false, true, out border);
                         if (pp11 != null && pp12 == null)
                         {
                             upperRight = pp11;
@@ -464,8 +464,8 @@ namespace Geometry
                         }
                         else if (pp11 != null && pp12 != null)
                         {
-                            var c11 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp11);
-                            var c12 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp12);
+                            var c11 = SegIntersectlist[counter].PointInSegmentCoordinateLimits(pp11);
+                            var c12 = SegIntersectlist[counter].PointInSegmentCoordinateLimits(pp12);
 
                             if (c11 && !c12)
                                 upperRight = pp11;
@@ -473,8 +473,8 @@ namespace Geometry
                                 upperRight = pp12;
                             else
                             {
-                                var ss0 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
-                                var ss1 = SegIntersectlist[counter - 1 + 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
+                                SegIntersectlist[counter].PointInSegmentCoordinateLimits(pp11, out double ssa);
+                                SegIntersectlist[counter].PointInSegmentCoordinateLimits(pp12, out double ssb);
                                 if (ssa < ssb)
                                     upperRight = pp11;
                                 else
@@ -512,8 +512,8 @@ namespace Geometry
                                 upperLeft = pp12;
                             else
                             {
-                                var ss0 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
-                                var ss1 = SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
+                                SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp11, out double ssa);
+                                SegIntersectlist[counter - 1].PointInSegmentCoordinateLimits(pp12, out double ssb);
                                 if (ssa < ssb)
                                     upperLeft = pp11;
                                 else
@@ -1025,9 +1025,7 @@ namespace Geometry
                 double dist = Tools.DistanceBetweenPoints(ArcCenter, p);
                 double c = (p.x - ArcCenter.x) / dist;
                 double s = (p.y - ArcCenter.y) / dist;
-                double sprime = (p.y - ArcCenter.y - GeometricParameters.ZeroDist) / dist;
                 double theta = Tools.GetAngleInDegrees(s, c);
-                var m = Tools.GetAngleInDegrees(sprime, c);                
                 double error = GeometricParameters.ZeroAngle;
                 if (error > 180) {
                     error = 360 - error;
