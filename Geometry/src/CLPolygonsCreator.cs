@@ -259,11 +259,11 @@ namespace Geometry
                 }
             }
 
-            // splittedSegments is a flat list. counter1 walks through it, and
+            // splittedSegments is a flat list. pieceIndex walks through it, and
             // totalPartsOfEachSplitted says how many pieces belong to each replaced arc, in the
             // same order.
-            int counter1 = 0;
-            int tempIndex = 0;
+            int pieceIndex = 0;
+            int splitIndex = 0;
             // The arc is removed from the polygon and its pieces are appended at the end. This
             // changes rotated.Segments, which is a rotated copy built by RotateSystem for this
             // call.
@@ -273,13 +273,13 @@ namespace Geometry
                 if (segIndex >= 0)
                 {
                     rotated.Segments.RemoveAt(segIndex);
-                    for (int j = 1; j <= totalPartsOfEachSplitted[tempIndex]; j++)
+                    for (int j = 1; j <= totalPartsOfEachSplitted[splitIndex]; j++)
                     {
-                        rotated.Segments.Add(splittedSegments[counter1]);
-                        counter1++;
+                        rotated.Segments.Add(splittedSegments[pieceIndex]);
+                        pieceIndex++;
                     }
                 }
-                tempIndex++;
+                splitIndex++;
             }
 
             // Sorted by y and then reversed, so neighbouring entries bound one strip, with the
@@ -367,20 +367,20 @@ namespace Geometry
                 {
                     // The smallest and largest arc radii give the inner and outer circle. A single
                     // circle is a full disc, so its inner radius is zero.
-                    double circleArcRadius1 = double.MaxValue;
-                    double circleArcRadius = double.MinValue;
+                    double innerRadius = double.MaxValue;
+                    double outerRadius = double.MinValue;
                     Point circleArcCenter = null;
 
                     foreach (Segment seg in rotated.Segments)
                     {
                         if (seg.Type == SegmentType.CircleArc)
                         {
-                            circleArcRadius1 = Math.Min(circleArcRadius1, seg.Radius);
-                            circleArcRadius = Math.Max(circleArcRadius, seg.Radius);
+                            innerRadius = Math.Min(innerRadius, seg.Radius);
+                            outerRadius = Math.Max(outerRadius, seg.Radius);
                             circleArcCenter = seg.ArcCenter;
                         }
                     }
-                    if (circleArcRadius1 == circleArcRadius) circleArcRadius1 = 0;
+                    if (innerRadius == outerRadius) innerRadius = 0;
 
                     CurviLinearPolygon cL = new CurviLinearPolygon();
                     cL.MaterialIndex = rotated.MaterialIndexProperty;
@@ -390,10 +390,10 @@ namespace Geometry
                     cL.RightArcCenter = circleArcCenter;
                     // All four corners collapse to the bottom and top points of the circle. The
                     // whole disc is one strip whose sides are both arcs about the same center.
-                    cL.Point1 = new Point(circleArcCenter.x, circleArcCenter.y - circleArcRadius);
-                    cL.Point2 = new Point(circleArcCenter.x, circleArcCenter.y - circleArcRadius);
-                    cL.Point3 = new Point(circleArcCenter.x, circleArcCenter.y + circleArcRadius);
-                    cL.Point4 = new Point(circleArcCenter.x, circleArcCenter.y + circleArcRadius);
+                    cL.Point1 = new Point(circleArcCenter.x, circleArcCenter.y - outerRadius);
+                    cL.Point2 = new Point(circleArcCenter.x, circleArcCenter.y - outerRadius);
+                    cL.Point3 = new Point(circleArcCenter.x, circleArcCenter.y + outerRadius);
+                    cL.Point4 = new Point(circleArcCenter.x, circleArcCenter.y + outerRadius);
                     cL.CalculateD5D6();
 
                     // Same strip for the smaller radius. It goes in flagged as background, beside
@@ -404,10 +404,10 @@ namespace Geometry
                     cL2.LeftArcCenter = circleArcCenter;
                     cL2.RightSideCurved = true;
                     cL2.RightArcCenter = circleArcCenter;
-                    cL2.Point1 = new Point(circleArcCenter.x, circleArcCenter.y - circleArcRadius1);
-                    cL2.Point2 = new Point(circleArcCenter.x, circleArcCenter.y - circleArcRadius1);
-                    cL2.Point3 = new Point(circleArcCenter.x, circleArcCenter.y + circleArcRadius1);
-                    cL2.Point4 = new Point(circleArcCenter.x, circleArcCenter.y + circleArcRadius1);
+                    cL2.Point1 = new Point(circleArcCenter.x, circleArcCenter.y - innerRadius);
+                    cL2.Point2 = new Point(circleArcCenter.x, circleArcCenter.y - innerRadius);
+                    cL2.Point3 = new Point(circleArcCenter.x, circleArcCenter.y + innerRadius);
+                    cL2.Point4 = new Point(circleArcCenter.x, circleArcCenter.y + innerRadius);
                     cL2.CalculateD5D6();
 
                     // A negative material index adds no material strips. The background copies
@@ -460,23 +460,23 @@ namespace Geometry
 
                     // The extents are padded to five radii around the center. The levels recorded
                     // below are the padded bottom and top, not the circle's own tangent heights.
-                    double maxY1 = circleArcCenter.x + 5*circleArcRadius;
-                    double minY1 = circleArcCenter.x - 5*circleArcRadius;
+                    double circleMaxx = circleArcCenter.x + 5*outerRadius;
+                    double circleMinx = circleArcCenter.x - 5*outerRadius;
 
-                    double maxY2 = circleArcCenter.y + 5*circleArcRadius;
-                    double minY2 = circleArcCenter.y - 5*circleArcRadius;
+                    double circleMaxy = circleArcCenter.y + 5*outerRadius;
+                    double circleMiny = circleArcCenter.y - 5*outerRadius;
 
-                    TempPointsY[i - 1].Add( new Point(0, minY2));
-                    TempPointsY[i - 1].Add( new Point(0, maxY2));
+                    TempPointsY[i - 1].Add( new Point(0, circleMiny));
+                    TempPointsY[i - 1].Add( new Point(0, circleMaxy));
 
                     // Shared extents are read, compared and written as one step. Without the lock,
                     // concurrent workers could overwrite each other's values.
                     lock (boundsLock)
                     {
-                        minx = Math.Min(minx, minY1);
-                        maxx = Math.Max(maxx, maxY1);
-                        miny = Math.Min(miny, minY2);
-                        maxy = Math.Max(maxy, maxY2);
+                        minx = Math.Min(minx, circleMinx);
+                        maxx = Math.Max(maxx, circleMaxx);
+                        miny = Math.Min(miny, circleMiny);
+                        maxy = Math.Max(maxy, circleMaxy);
                     }
                     return;
                 }
@@ -485,55 +485,55 @@ namespace Geometry
 
             // This also splits the arcs of rotated in place before the strips are cut.
             List<Point> YPointsTemp = CalculateYPoints(rotated,
-                        out double minZ, out double maxZ, out double minW, out double maxW);
+                        out double polyMinx, out double polyMaxx, out double polyMiny, out double polyMaxy);
 
             TempPointsY[i - 1] = YPointsTemp;
             lock (boundsLock)
             {
-                minx = Math.Min(minx, minZ);
-                maxx = Math.Max(maxx, maxZ);
-                miny = Math.Min(miny, minW);
-                maxy = Math.Max(maxy, maxW);
+                minx = Math.Min(minx, polyMinx);
+                maxx = Math.Max(maxx, polyMaxx);
+                miny = Math.Min(miny, polyMiny);
+                maxy = Math.Max(maxy, polyMaxy);
             }
 
             // Each pair of neighbouring levels, higher first, bounds one band. Fewer than two
             // levels produce no strips.
             for (int j = 2; j < YPointsTemp.Count + 1; j++)
             {
-                double _y = YPointsTemp[j-2].y;
-                double y = YPointsTemp[j-1].y;
+                double yHigher = YPointsTemp[j-2].y;
+                double yLower = YPointsTemp[j-1].y;
                 TempCLPolygons[i - 1].AddRange(CreateBetween2YPoints(
-                    _y, y, rotated, minZ, maxZ, minW, maxW));
+                    yHigher, yLower, rotated, polyMinx, polyMaxx, polyMiny, polyMaxy));
             }
             
         }
 
         /// <summary>
-        /// Builds the strips in the band between levels _y and y. The band is cut where the
-        /// polygon's edges cross its mid-height line.
+        /// Builds the strips in the band between levels yHigher and yLower. The band is cut where
+        /// the polygon's edges cross its mid-height line.
         /// </summary>
         private List<CurviLinearPolygon> CreateBetween2YPoints(
-            double _y, double y, Polygon rotated, double minx, double maxx, 
+            double yHigher, double yLower, Polygon rotated, double minx, double maxx, 
             double miny, double maxy)
         {
             List<CurviLinearPolygon> ListOfCur = new List<CurviLinearPolygon>();
 
             // Horizontal lines at the two band levels reach 100*ZeroDist past the extents. This
             // ensures they cross every edge within the padded box.
-            Segment Line1 = new Segment(
-                new Point(minx - 100 * GeometricParameters.ZeroDist, y), 
-                new Point(maxx + 100 * GeometricParameters.ZeroDist, y), SegmentType.Straight, null);
+            Segment lowerLine = new Segment(
+                new Point(minx - 100 * GeometricParameters.ZeroDist, yLower), 
+                new Point(maxx + 100 * GeometricParameters.ZeroDist, yLower), SegmentType.Straight, null);
             
-            Segment Line2 = new Segment(
-                new Point(minx - 100 * GeometricParameters.ZeroDist, _y),
-                new Point(maxx + 100 * GeometricParameters.ZeroDist, _y), SegmentType.Straight, null);
+            Segment upperLine = new Segment(
+                new Point(minx - 100 * GeometricParameters.ZeroDist, yHigher),
+                new Point(maxx + 100 * GeometricParameters.ZeroDist, yHigher), SegmentType.Straight, null);
 
             List<Segment> intLines = new List<Segment>();
             List<Segment> intLinesNew = new List<Segment>();
 
             // Crossings are taken at mid-height, not at the band levels, so a vertex exactly on a
             // level does not produce doubled or missing crossings.
-            double middle = (y + _y) / 2;
+            double middle = (yLower + yHigher) / 2;
 
             Segment centerline = new Segment(
                 new Point(minx - 100 * GeometricParameters.ZeroDist, middle),
@@ -575,15 +575,15 @@ namespace Geometry
                 if (counter > 0)
                 {
                     Polygon pol = null;
-                    Point middlex = new Point((PointOfEach[counter].x + pprev.x) / 2, (y + _y) / 2);
+                    Point middlex = new Point((PointOfEach[counter].x + pprev.x) / 2, (yLower + yHigher) / 2);
                     List<Polygon> polygoninside = new List<Polygon>();
                     if (rotated.PointInside(middlex))
                     {
                         polygoninside.Add(rotated);
                     }
 
-                    int counter1 = 0;
-                    int counter2 = 0;
+                    int polygIndex = 0;
+                    int polyg2Index = 0;
 
                     // Among the containing polygons, any that lies inside another is marked. Only
                     // an outermost one is kept. Here the list holds at most rotated itself.
@@ -591,21 +591,21 @@ namespace Geometry
 
                     foreach (Polygon polyg in polygoninside)
                     {
-                        counter2 = 0;
+                        polyg2Index = 0;
                         foreach (Polygon polyg2 in polygoninside)
                         {
-                            if (counter1 == counter2)
+                            if (polygIndex == polyg2Index)
                             {
-                                counter2 += 1;
+                                polyg2Index += 1;
                                 continue;
                             }
                             if (polyg.PolygonInsidePolygon(polyg2))
                             {
-                                flag_Polygon_In_Other[counter2] = true;
+                                flag_Polygon_In_Other[polyg2Index] = true;
                             }
-                            counter2 += 1;
+                            polyg2Index += 1;
                         }
-                        counter1 += 1;
+                        polygIndex += 1;
                     }
 
                     for (int m = 1; m <= polygoninside.Count; m++)
@@ -624,7 +624,7 @@ namespace Geometry
 
                         //if rounding errors exist
                         bool extra = false;
-                        bool intersectFlag1, intersectFlag2;
+                        bool parallel, pointAtEnd;
 
                         // The left side of the strip is the edge of the left crossing, and the
                         // right side is the edge of the right crossing.
@@ -635,8 +635,8 @@ namespace Geometry
                         // An arc edge can meet a level line twice. The point inside the edge's
                         // coordinate limits wins, and if both or neither are inside, the nearer
                         // one is used.
-                        Tools.SegmentLineIntersection(leftSeg, Line1, out p1_1, out p1_2,
-                            out intersectFlag1, false, false, false, out intersectFlag2);
+                        Tools.SegmentLineIntersection(leftSeg, lowerLine, out p1_1, out p1_2,
+                            out parallel, false, false, false, out pointAtEnd);
 
                         Point p1 = null;
 
@@ -680,8 +680,8 @@ namespace Geometry
                         }
 
                         Point p2_1, p2_2;
-                        Tools.SegmentLineIntersection(rightSeg, Line1, out p2_1, out p2_2,
-                            out intersectFlag1, false, false, false, out intersectFlag2);
+                        Tools.SegmentLineIntersection(rightSeg, lowerLine, out p2_1, out p2_2,
+                            out parallel, false, false, false, out pointAtEnd);
 
                         Point p2 = null;
 
@@ -722,11 +722,11 @@ namespace Geometry
                             cL.Point2 = p2.Clone();
                         }
 
-                        // Corners go clockwise from the upper level: 1 upper-left, 2 upper-right,
-                        // 3 lower-right, 4 lower-left.
+                        // Corners go counter-clockwise from the lower level: 1 lower-left, 2
+                        // lower-right, 3 upper-right, 4 upper-left.
                         Point p3_1, p3_2;
-                        Tools.SegmentLineIntersection(rightSeg, Line2, out p3_1, out p3_2,
-                            out intersectFlag1, false, false, false, out intersectFlag2);
+                        Tools.SegmentLineIntersection(rightSeg, upperLine, out p3_1, out p3_2,
+                            out parallel, false, false, false, out pointAtEnd);
 
                         Point p3 = null;
 
@@ -768,8 +768,8 @@ namespace Geometry
                         }
 
                         Point p4_1, p4_2;
-                        Tools.SegmentLineIntersection(leftSeg, Line2, out p4_1, out p4_2,
-                            out intersectFlag1, false, false, false, out intersectFlag2);
+                        Tools.SegmentLineIntersection(leftSeg, upperLine, out p4_1, out p4_2,
+                            out parallel, false, false, false, out pointAtEnd);
 
                         Point p4 = null;
 
