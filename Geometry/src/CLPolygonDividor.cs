@@ -309,12 +309,12 @@ namespace Geometry
                                 }
                             }
 
-                            // pts1, pts2 and pts3 are parallel lists and must stay the same
-                            // length. pts2 marks corners found inside, and pts3 marks crossing
-                            // points.
-                            List<Point> pts1 = new List<Point>();
-                            List<bool> pts2 = new List<bool>();
-                            List<bool> pts3 = new List<bool>();
+                            // cellPoints, insideFlags and crossingFlags are parallel lists and
+                            // must stay the same length. insideFlags marks corners found inside,
+                            // and crossingFlags marks crossing points.
+                            List<Point> cellPoints = new List<Point>();
+                            List<bool> insideFlags = new List<bool>();
+                            List<bool> crossingFlags = new List<bool>();
 
                             // A crossing that coincides with a cell corner is dropped so the
                             // corner is not listed twice in the outline.
@@ -384,55 +384,55 @@ namespace Geometry
 
                             // Vertices are collected counter-clockwise: each corner is followed by
                             // the crossings on the edge that leaves it.
-                            pts1.Add(p00);
-                            pts3.Add(false);
+                            cellPoints.Add(p00);
+                            crossingFlags.Add(false);
                             if (pt00)
                             {
-                                pts2.Add(true);
+                                insideFlags.Add(true);
                             }
                             else
                             {
-                                pts2.Add(false);
+                                insideFlags.Add(false);
                             }
 
                             if (ipsb1 != null)
                             {
-                                pts1.Add(ipsb1);
-                                pts2.Add(false);
-                                pts3.Add(true);
+                                cellPoints.Add(ipsb1);
+                                insideFlags.Add(false);
+                                crossingFlags.Add(true);
                             }
                             if (ipsb2 != null)
                             {
-                                pts1.Add(ipsb2);
-                                pts2.Add(false);
-                                pts3.Add(true);
+                                cellPoints.Add(ipsb2);
+                                insideFlags.Add(false);
+                                crossingFlags.Add(true);
                             }
 
 
 
 
-                            pts1.Add(p01);
-                            pts3.Add(false);
+                            cellPoints.Add(p01);
+                            crossingFlags.Add(false);
                             if (pt01)
                             {
-                                pts2.Add(true);
+                                insideFlags.Add(true);
                             }
                             else
                             {
-                                pts2.Add(false);
+                                insideFlags.Add(false);
                             }
 
                             if (ipsr1 != null)
                             {
-                                pts1.Add(ipsr1);
-                                pts2.Add(false);
-                                pts3.Add(true);
+                                cellPoints.Add(ipsr1);
+                                insideFlags.Add(false);
+                                crossingFlags.Add(true);
                             }
                             if (ipsr2 != null)
                             {
-                                pts1.Add(ipsr2);
-                                pts2.Add(false);
-                                pts3.Add(true);
+                                cellPoints.Add(ipsr2);
+                                insideFlags.Add(false);
+                                crossingFlags.Add(true);
                             }
 
 
@@ -441,56 +441,56 @@ namespace Geometry
 
 
 
-                            pts1.Add(p11);
-                            pts3.Add(false);
+                            cellPoints.Add(p11);
+                            crossingFlags.Add(false);
                             if (pt11)
                             {
-                                pts2.Add(true);
+                                insideFlags.Add(true);
                             }
                             else
                             {
-                                pts2.Add(false);
+                                insideFlags.Add(false);
                             }
 
                             if (ipst1 != null)
                             {
-                                pts1.Add(ipst1);
-                                pts2.Add(false);
-                                pts3.Add(true);
+                                cellPoints.Add(ipst1);
+                                insideFlags.Add(false);
+                                crossingFlags.Add(true);
                             }
                             if (ipst2 != null)
                             {
-                                pts1.Add(ipst2);
-                                pts2.Add(false);
-                                pts3.Add(true);
+                                cellPoints.Add(ipst2);
+                                insideFlags.Add(false);
+                                crossingFlags.Add(true);
                             }
 
 
-                            pts1.Add(p10);
-                            pts3.Add(false);
+                            cellPoints.Add(p10);
+                            crossingFlags.Add(false);
                             if (pt10)
                             {
-                                pts2.Add(true);
+                                insideFlags.Add(true);
                             }
                             else
                             {
-                                pts2.Add(false);
+                                insideFlags.Add(false);
                             }
 
                             if (ipsl1 != null)
                             {
-                                pts1.Add(ipsl1);
-                                pts2.Add(false);
-                                pts3.Add(true);
+                                cellPoints.Add(ipsl1);
+                                insideFlags.Add(false);
+                                crossingFlags.Add(true);
                             }
                             if (ipsl2 != null)
                             {
-                                pts1.Add(ipsl2);
-                                pts2.Add(false);
-                                pts3.Add(true);
+                                cellPoints.Add(ipsl2);
+                                insideFlags.Add(false);
+                                crossingFlags.Add(true);
                             }
 
-                            int n = pts1.Count;
+                            int n = cellPoints.Count;
 
 
 
@@ -502,19 +502,19 @@ namespace Geometry
                             List<PointLocation> res = new List<PointLocation>();
                             for (int k = 1; k <= n; k++)
                             {
-                                if (PointOnSegment(CLPol, pts1[k - 1]).Count > 0)
+                                if (PointOnSegment(CLPol, cellPoints[k - 1]).Count > 0)
                                 {
                                     res.Add(PointLocation.onside);
                                 }
                                 else
                                 {
-                                    if (pts2[k - 1])
+                                    if (insideFlags[k - 1])
                                     {
                                         res.Add(PointLocation.inside);
                                     }
                                     else
                                     {
-                                        if (pts3[k - 1])
+                                        if (crossingFlags[k - 1])
                                         {
                                             res.Add(PointLocation.intersection);
                                         }
@@ -555,11 +555,11 @@ namespace Geometry
                             int kl = 0;
                             for (int k = 1; k <= todelete.Count; k++)
                             {
-                                pts1.RemoveAt(todelete[k - 1] - kl);
+                                cellPoints.RemoveAt(todelete[k - 1] - kl);
                                 res.RemoveAt(todelete[k - 1] - kl);
                                 kl += 1;
                             }
-                            n = pts1.Count;
+                            n = cellPoints.Count;
 
 
                             List<Segment> fin = new List<Segment>();
@@ -576,12 +576,12 @@ namespace Geometry
                                 {
                                     if (k == n + 1)
                                     {
-                                        st = pts1[n - 1].Clone();
-                                        ex = pts1[0].Clone();
+                                        st = cellPoints[n - 1].Clone();
+                                        ex = cellPoints[0].Clone();
                                     }
                                     else
                                     {
-                                        ex = pts1[k - 1].Clone();
+                                        ex = cellPoints[k - 1].Clone();
                                     }
                                     if (k > 1)
                                     {
@@ -615,13 +615,13 @@ namespace Geometry
                                             List<Segment> withsegments, withsegments2;
                                             if (k == n + 1)
                                             {
-                                                withsegments = PointOnSegment(CLPol, pts1[n - 1]);
-                                                withsegments2 = PointOnSegment(CLPol, pts1[0]);
+                                                withsegments = PointOnSegment(CLPol, cellPoints[n - 1]);
+                                                withsegments2 = PointOnSegment(CLPol, cellPoints[0]);
                                             }
                                             else
                                             {
-                                                withsegments = PointOnSegment(CLPol, pts1[k - 2]);
-                                                withsegments2 = PointOnSegment(CLPol, pts1[k - 1]);
+                                                withsegments = PointOnSegment(CLPol, cellPoints[k - 2]);
+                                                withsegments2 = PointOnSegment(CLPol, cellPoints[k - 1]);
                                             }
 
                                             foreach (Segment seg1 in withsegments)
@@ -910,10 +910,10 @@ namespace Geometry
             withSegments = new List<Segment>();
             Point t1;
             Point t2;
-            bool tangents, isArcs;
+            bool tangents, coincident;
 
             Segment segbottom = new Segment(CLPol.Point1, CLPol.Point2, SegmentType.Straight, null);
-            if (Tools.GeneralSegmentIntersection(segbottom, seg, out t1, out t2, out tangents, out isArcs))
+            if (Tools.GeneralSegmentIntersection(segbottom, seg, out t1, out t2, out tangents, out coincident))
             {
                 // Excluding seg's end points keeps cell corners from being reported as crossings.
                 if (t1 != null && !tangents && (!t1.Equals(seg.P1) && !t1.Equals(seg.P2)))
@@ -943,7 +943,7 @@ namespace Geometry
             }
 
             Segment segtop = new Segment(CLPol.Point4, CLPol.Point3, SegmentType.Straight, null);
-            if (Tools.GeneralSegmentIntersection(segtop, seg, out t1, out t2, out tangents, out isArcs))
+            if (Tools.GeneralSegmentIntersection(segtop, seg, out t1, out t2, out tangents, out coincident))
             {
                 if (t1 != null && !tangents && (!t1.Equals(seg.P1) && !t1.Equals(seg.P2)))
                 {
@@ -971,7 +971,7 @@ namespace Geometry
                 }
             }
 
-            if (Tools.GeneralSegmentIntersection(CLPol.LeftSegment, seg, out t1, out t2, out tangents, out isArcs))
+            if (Tools.GeneralSegmentIntersection(CLPol.LeftSegment, seg, out t1, out t2, out tangents, out coincident))
             {
                 if (t1 != null && !tangents && (!t1.Equals(seg.P1) && !t1.Equals(seg.P2)))
                 {
@@ -999,7 +999,7 @@ namespace Geometry
                 }
             }
 
-            if (Tools.GeneralSegmentIntersection(CLPol.RightSegment, seg, out t1, out t2, out tangents, out isArcs))
+            if (Tools.GeneralSegmentIntersection(CLPol.RightSegment, seg, out t1, out t2, out tangents, out coincident))
             {
                 if (t1 != null && !tangents && (!t1.Equals(seg.P1) && !t1.Equals(seg.P2)))
                 {
