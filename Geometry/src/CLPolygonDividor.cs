@@ -332,7 +332,6 @@ namespace Geometry
                                     ipsb2 = null;
                                 }
                             }
-                            bool bbottom = (ipsb1 != null) || (ipsb2 != null);
 
                             if (ipst1 != null)
                             {
@@ -348,7 +347,6 @@ namespace Geometry
                                     ipst2 = null;
                                 }
                             }
-                            bool btop = (ipst1 != null) || (ipst2 != null);
 
                             if (ipsr1 != null)
                             {
@@ -364,7 +362,6 @@ namespace Geometry
                                     ipsr2 = null;
                                 }
                             }
-                            bool bright = (ipsr1 != null) || (ipsr2 != null);
 
                             if (ipsl1 != null)
                             {
@@ -380,7 +377,6 @@ namespace Geometry
                                     ipsl2 = null;
                                 }
                             }
-                            bool bleft = (ipsl1 != null) || (ipsl2 != null);
 
                             // Vertices are collected counter-clockwise: each corner is followed by
                             // the crossings on the edge that leaves it.
