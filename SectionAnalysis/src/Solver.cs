@@ -1168,26 +1168,26 @@ namespace SectionAnalysis
                     // Each strip gets its own cloned material list and its own StressResultants,
                     // so the Parallel.For bodies share no mutable state. Results go into per-index
                     // arrays that are summed after the loop.
-                    List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-                    double[] __phis = new double[ModifiedCLPols.Count];
-                    double[] __e0s = new double[ModifiedCLPols.Count];
+                    List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+                    double[] stripPhis = new double[ModifiedCLPols.Count];
+                    double[] stripE0s = new double[ModifiedCLPols.Count];
                     for (int i = 1; i <= ModifiedCLPols.Count; i++)
                     {
-                        __Materials[i - 1] = new List<Material>();
+                        stripMaterials[i - 1] = new List<Material>();
                         foreach (Material mat in analysisModel.Materials)
                         {
-                            __Materials[i - 1].Add(mat.Clone());
+                            stripMaterials[i - 1].Add(mat.Clone());
                         }
-                        __phis[i - 1] = phi_forChecking;
-                        __e0s[i - 1] = e0;
+                        stripPhis[i - 1] = phi_forChecking;
+                        stripE0s[i - 1] = e0;
                     }
                     
                     Parallel.For(1, ModifiedCLPols.Count + 1, (i) =>
                     {
                         StressResultants strresultants = new StressResultants();
-                        strresultants.Materials = __Materials[i - 1];
-                        strresultants.phi = __phis[i - 1];
-                        strresultants.e0 = __e0s[i - 1];
+                        strresultants.Materials = stripMaterials[i - 1];
+                        strresultants.phi = stripPhis[i - 1];
+                        strresultants.e0 = stripE0s[i - 1];
                         CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                         strresultants.Get_b_values(CLPol);
                         strresultants.Integrations(CLPol, false);
@@ -1277,26 +1277,26 @@ namespace SectionAnalysis
             double[] _SumMyj = new double[ModifiedCLPols.Count];
             double[] _SumMzj = new double[ModifiedCLPols.Count];
 
-            List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-            double[] __phis = new double[ModifiedCLPols.Count];
-            double[] __e0s = new double[ModifiedCLPols.Count];
+            List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+            double[] stripPhis = new double[ModifiedCLPols.Count];
+            double[] stripE0s = new double[ModifiedCLPols.Count];
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
-                __Materials[i - 1] = new List<Material>();
+                stripMaterials[i - 1] = new List<Material>();
                 foreach (Material mat in analysisModel.Materials)
                 {
-                    __Materials[i - 1].Add(mat.Clone());
+                    stripMaterials[i - 1].Add(mat.Clone());
                 }
-                __phis[i - 1] = phi;
-                __e0s[i - 1] = _e0;
+                stripPhis[i - 1] = phi;
+                stripE0s[i - 1] = _e0;
             }
 
             Parallel.For(1, ModifiedCLPols.Count + 1, (i) =>
             {
                 StressResultants strresultants = new StressResultants();
-                strresultants.Materials = __Materials[i - 1];
-                strresultants.phi = __phis[i - 1];
-                strresultants.e0 = __e0s[i - 1];
+                strresultants.Materials = stripMaterials[i - 1];
+                strresultants.phi = stripPhis[i - 1];
+                strresultants.e0 = stripE0s[i - 1];
                 CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                 strresultants.Get_b_values(CLPol);
                 strresultants.Integrations(CLPol, false);
@@ -2567,17 +2567,17 @@ namespace SectionAnalysis
         /// <summary>
         /// Residual for Brent's search over r: the target axial force minus the force at r.
         /// </summary>
-        double diffN(double r, double N_toFind_r, List<CurviLinearPolygon> __CLPols, double __h, double __d, double __yMaxConc, double __yMinConc, double __yMaxReinf, double __yMinReinf, double __YieldStrainLowerReinforcement, double __theta, double __MaxTensileStrainReinf, double __MaxCompressiveStrainConcBending, double __MaxCompressiveStrainConcAxial)
+        double diffN(double r, double N_toFind_r, List<CurviLinearPolygon> CLPols, double h, double d, double yMaxConc, double yMinConc, double yMaxReinf, double yMinReinf, double YieldStrainLowerReinforcement, double theta, double MaxTensileStrainReinf, double MaxCompressiveStrainConcBending, double MaxCompressiveStrainConcAxial)
         {
             double _N, _My, _Mz, _e0, _phi, NconcReinf;
-            NeutralAxisLocations(__CLPols, __h, __d, __yMaxConc, __yMinConc, __yMaxReinf, __yMinReinf, __theta, r, __MaxTensileStrainReinf, __MaxCompressiveStrainConcBending, __MaxCompressiveStrainConcAxial, __YieldStrainLowerReinforcement, true, out _N, out _My, out _Mz, out _e0, out _phi, out NconcReinf);
+            NeutralAxisLocations(CLPols, h, d, yMaxConc, yMinConc, yMaxReinf, yMinReinf, theta, r, MaxTensileStrainReinf, MaxCompressiveStrainConcBending, MaxCompressiveStrainConcAxial, YieldStrainLowerReinforcement, true, out _N, out _My, out _Mz, out _e0, out _phi, out NconcReinf);
             return N_toFind_r - _N;
         }
 
-        double diffN_concReinf(double r, double NConcReinf_toFind_r, List<CurviLinearPolygon> __CLPols, double __h, double __d, double __yMaxConc, double __yMinConc, double __yMaxReinf, double __yMinReinf, double __YieldStrainLowerReinforcement, double __theta, double __MaxTensileStrainReinf, double __MaxCompressiveStrainConcBending, double __MaxCompressiveStrainConcAxial)
+        double diffN_concReinf(double r, double NConcReinf_toFind_r, List<CurviLinearPolygon> CLPols, double h, double d, double yMaxConc, double yMinConc, double yMaxReinf, double yMinReinf, double YieldStrainLowerReinforcement, double theta, double MaxTensileStrainReinf, double MaxCompressiveStrainConcBending, double MaxCompressiveStrainConcAxial)
         {
             double _N, _My, _Mz, _e0, _phi, NconcReinf;
-            NeutralAxisLocations(__CLPols, __h, __d, __yMaxConc, __yMinConc, __yMaxReinf, __yMinReinf, __theta, r, __MaxTensileStrainReinf, __MaxCompressiveStrainConcBending, __MaxCompressiveStrainConcAxial, __YieldStrainLowerReinforcement, true, out _N, out _My, out _Mz, out _e0, out _phi, out NconcReinf);
+            NeutralAxisLocations(CLPols, h, d, yMaxConc, yMinConc, yMaxReinf, yMinReinf, theta, r, MaxTensileStrainReinf, MaxCompressiveStrainConcBending, MaxCompressiveStrainConcAxial, YieldStrainLowerReinforcement, true, out _N, out _My, out _Mz, out _e0, out _phi, out NconcReinf);
             return NConcReinf_toFind_r - NconcReinf;
         }
 
@@ -3208,26 +3208,26 @@ namespace SectionAnalysis
             double[] _SumMyj = new double[ModifiedCLPols.Count];
             double[] _SumMzj = new double[ModifiedCLPols.Count];
 
-            List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-            double[] __phis = new double[ModifiedCLPols.Count];
-            double[] __e0s = new double[ModifiedCLPols.Count];
+            List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+            double[] stripPhis = new double[ModifiedCLPols.Count];
+            double[] stripE0s = new double[ModifiedCLPols.Count];
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
-                __Materials[i - 1] = new List<Material>();
+                stripMaterials[i - 1] = new List<Material>();
                 foreach (Material mat in analysisModel.Materials)
                 {
-                    __Materials[i - 1].Add(mat.Clone());
+                    stripMaterials[i - 1].Add(mat.Clone());
                 }
-                __phis[i - 1] = phi_ref;
-                __e0s[i - 1] = _e0;
+                stripPhis[i - 1] = phi_ref;
+                stripE0s[i - 1] = _e0;
             }
 
             Parallel.For(1, ModifiedCLPols.Count + 1, (i) =>
             {
                 StressResultants strresultants = new StressResultants();
-                strresultants.Materials = __Materials[i - 1];
-                strresultants.phi = __phis[i - 1];
-                strresultants.e0 = __e0s[i - 1];
+                strresultants.Materials = stripMaterials[i - 1];
+                strresultants.phi = stripPhis[i - 1];
+                strresultants.e0 = stripE0s[i - 1];
                 CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                 strresultants.Get_b_values(CLPol);
                 strresultants.Integrations(CLPol, false);
@@ -3629,26 +3629,26 @@ namespace SectionAnalysis
 
             double[] _SumNj = new double[ModifiedCLPols.Count];
 
-            List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-            double[] __phis = new double[ModifiedCLPols.Count];
-            double[] __e0s = new double[ModifiedCLPols.Count];
+            List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+            double[] stripPhis = new double[ModifiedCLPols.Count];
+            double[] stripE0s = new double[ModifiedCLPols.Count];
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
-                __Materials[i - 1] = new List<Material>();
+                stripMaterials[i - 1] = new List<Material>();
                 foreach (Material mat in analysisModel.Materials)
                 {
-                    __Materials[i - 1].Add(mat.Clone());
+                    stripMaterials[i - 1].Add(mat.Clone());
                 }
-                __phis[i - 1] = phi_toFind_e0;
-                __e0s[i - 1] = e0;
+                stripPhis[i - 1] = phi_toFind_e0;
+                stripE0s[i - 1] = e0;
             }
 
             Parallel.For(1, ModifiedCLPols.Count + 1, (i) =>
             {
                 StressResultants strresultants = new StressResultants();
-                strresultants.Materials = __Materials[i - 1];
-                strresultants.phi = __phis[i - 1];
-                strresultants.e0 = __e0s[i - 1];
+                strresultants.Materials = stripMaterials[i - 1];
+                strresultants.phi = stripPhis[i - 1];
+                strresultants.e0 = stripE0s[i - 1];
                 CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                 strresultants.Get_b_values(CLPol);
                 strresultants.Integrations(CLPol, true);
@@ -3684,26 +3684,26 @@ namespace SectionAnalysis
             double[] _SumMyj = new double[ModifiedCLPols.Count];
             double[] _SumMzj = new double[ModifiedCLPols.Count];
 
-            List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-            double[] __phis = new double[ModifiedCLPols.Count];
-            double[] __e0s = new double[ModifiedCLPols.Count];
+            List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+            double[] stripPhis = new double[ModifiedCLPols.Count];
+            double[] stripE0s = new double[ModifiedCLPols.Count];
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
-                __Materials[i - 1] = new List<Material>();
+                stripMaterials[i - 1] = new List<Material>();
                 foreach (Material mat in analysisModel.Materials)
                 {
-                    __Materials[i - 1].Add(mat.Clone());
+                    stripMaterials[i - 1].Add(mat.Clone());
                 }
-                __phis[i - 1] = phi;
-                __e0s[i - 1] = e0;
+                stripPhis[i - 1] = phi;
+                stripE0s[i - 1] = e0;
             }
 
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
                 StressResultants strresultants = new StressResultants();
-                strresultants.Materials = __Materials[i - 1];
-                strresultants.phi = __phis[i - 1];
-                strresultants.e0 = __e0s[i - 1];
+                strresultants.Materials = stripMaterials[i - 1];
+                strresultants.phi = stripPhis[i - 1];
+                strresultants.e0 = stripE0s[i - 1];
                 CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                 strresultants.Get_b_values(CLPol);
                 strresultants.Integrations(CLPol, false);
