@@ -361,7 +361,7 @@ namespace SectionAnalysis
 
                 // Save the reinforcement bars to generate the report
                 double placedReinfArea = 0;
-                int aux = 0;
+                int reinforcementIndex = 0;
                 foreach (var polygon in this.currentAnalysisModel.Polygons)
                 {
                     if (polygon.IsReinforcement)
@@ -371,7 +371,7 @@ namespace SectionAnalysis
                         double correspRebarArea = Math.PI * radius * radius;
                         ans.NeededReinforcementAreas.Add(correspRebarArea);
 
-                        int jj = 0;
+                        int rebarIndex = 0;
                         // This takes the first catalogue bar whose area is at least the required
                         // area, so the catalogue must be sorted by ascending diameter for this to
                         // be the smallest adequate bar.
@@ -385,18 +385,18 @@ namespace SectionAnalysis
                                 placedReinfArea += curRebarArea;
                                 break;
                             }
-                            else if (jj == this.ReinforcementRebars.Count - 1)
+                            else if (rebarIndex == this.ReinforcementRebars.Count - 1)
                             {
                                 // Problem here: there is no bar that is capable of placing the area of reinforcement reported. Report problem
-                                ans.ReinforcementsWithProblem.Add(aux);
+                                ans.ReinforcementsWithProblem.Add(reinforcementIndex);
                                 ans.PlacedReinforcements.Add(rebar.Clone());//Place the biggest bar, as a measure
                                 placedReinfArea += curRebarArea;
                                 ans.adequate = false;// We have a problem - we have a bar that is not reported into the list of available bars
                             }
-                            jj++;
+                            rebarIndex++;
                         }
 
-                        aux++;
+                        reinforcementIndex++;
                         #endregion
                     }
                 }

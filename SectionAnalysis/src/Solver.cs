@@ -1378,12 +1378,12 @@ namespace SectionAnalysis
 
             double dx = 0.3;
             double oldx = 0;
-            bool faiure = false;
+            bool failure = false;
             dx = 0.3;
             oldx = 0;
             double newx = 1;
             // newx starts at 1, so the relative test |dx/newx| does not divide by zero on entry.
-            while ((faiure) || (Math.Abs(dx / newx) > acuraccyRelative))
+            while ((failure) || (Math.Abs(dx / newx) > acuraccyRelative))
             {
                 newx = oldx + dx;
                 double e0;
@@ -1396,9 +1396,9 @@ namespace SectionAnalysis
                     e0 = Find_e0(N, newx, theta, out bConverged, _clPolygons);
                 }
 
-                faiure = !bConverged || ConvFailure(_clPolygons, e0, newx);
+                failure = !bConverged || ConvFailure(_clPolygons, e0, newx);
 
-                if (!faiure)
+                if (!failure)
                 {
                     oldx = newx;
                 }
@@ -1418,9 +1418,9 @@ namespace SectionAnalysis
             counter = 0;
             dx = -0.3;
             oldx = 0;
-            faiure = false;
+            failure = false;
             newx = 1;
-            while ((faiure) || (Math.Abs(dx / newx) > acuraccyRelative))
+            while ((failure) || (Math.Abs(dx / newx) > acuraccyRelative))
             {
                 newx = oldx + dx;
 
@@ -1434,9 +1434,9 @@ namespace SectionAnalysis
                     e0 = Find_e0(N, newx, theta, out bConverged, _clPolygons);
                 }
 
-                faiure = !bConverged || ConvFailure(_clPolygons, e0, newx);
+                failure = !bConverged || ConvFailure(_clPolygons, e0, newx);
 
-                if (!faiure)
+                if (!failure)
                 {
                     oldx = newx;
                 }
@@ -1476,11 +1476,11 @@ namespace SectionAnalysis
 
             double dx = 0.3;
             double oldx = 0;
-            bool faiure = false;
+            bool failure = false;
             dx = 0.3;
             oldx = 0;
             double newx = 1;
-            while ((faiure) || (Math.Abs(dx / newx) > acuraccyRelative))
+            while ((failure) || (Math.Abs(dx / newx) > acuraccyRelative))
             {
                 newx = oldx + dx;
                 double e0;
@@ -1530,9 +1530,9 @@ namespace SectionAnalysis
                     }
                 }
 
-                faiure = !bConverged | exceeding;
+                failure = !bConverged | exceeding;
 
-                if (!faiure)
+                if (!failure)
                 {
                     oldx = newx;
                 }
@@ -1552,9 +1552,9 @@ namespace SectionAnalysis
             counter = 0;
             dx = -0.3;
             oldx = 0;
-            faiure = false;
+            failure = false;
             newx = 1;
-            while ((faiure) || (Math.Abs(dx / newx) > acuraccyRelative))
+            while ((failure) || (Math.Abs(dx / newx) > acuraccyRelative))
             {
                 newx = oldx + dx;
 
@@ -1604,9 +1604,9 @@ namespace SectionAnalysis
                     }
                 }
 
-                faiure = !bConverged | exceeding;
+                failure = !bConverged | exceeding;
 
-                if (!faiure)
+                if (!failure)
                 {
                     oldx = newx;
                 }
@@ -4400,7 +4400,7 @@ namespace SectionAnalysis
             StressResultants strresultants = new StressResultants();
 
 
-            double StratinValue_where_yieldForceIsZero = 0;
+            double y_where_yieldForceIsZero = 0;
 
             foreach (CurviLinearPolygon clp in CLPols_PlasticModuli)
             {
@@ -4409,13 +4409,13 @@ namespace SectionAnalysis
 
             // Bracketed between the top and bottom extremes of the section just preprocessed.
             // CalcAxialForceError reads CLPols_PlasticModuli, so it must be set first.
-            brt1.zbrent(CalcAxialForceError, zUp, zDown, out StratinValue_where_yieldForceIsZero);
+            brt1.zbrent(CalcAxialForceError, zUp, zDown, out y_where_yieldForceIsZero);
             foreach (CurviLinearPolygon clp in CLPols_PlasticModuli)
             {
                 clp.YtoBreak = new List<double>();
-                if (StratinValue_where_yieldForceIsZero > clp.Point2.y && StratinValue_where_yieldForceIsZero < clp.Point3.y)
+                if (y_where_yieldForceIsZero > clp.Point2.y && y_where_yieldForceIsZero < clp.Point3.y)
                 {
-                    clp.YtoBreak.Add(StratinValue_where_yieldForceIsZero);
+                    clp.YtoBreak.Add(y_where_yieldForceIsZero);
                 }
             }
 
@@ -4446,7 +4446,7 @@ namespace SectionAnalysis
                 }
                 if (Area == 0) continue; // zero-height piece left at a bar's centre: 0/0 above
 
-                if (clp.Point1.y > StratinValue_where_yieldForceIsZero || clp.Point3.y > StratinValue_where_yieldForceIsZero)
+                if (clp.Point1.y > y_where_yieldForceIsZero || clp.Point3.y > y_where_yieldForceIsZero)
                 {
                     double yieldStress = Area * analysisModel.Materials[clp.MaterialIndex].FindYieldStress();
                     sum1 += yieldStress * dist_fromZeroToCentroid;
@@ -4469,7 +4469,7 @@ namespace SectionAnalysis
 
 
 
-            double StratinValue_where_yieldForceIsZero_2 = 0;
+            double y_where_yieldForceIsZero_2 = 0;
             double sum11, sum22, sum33, sum44, sum55, sum66, y_cp_Mz11, y_cp_Mz22;
             sum11 = 0;
             sum22 = 0;
@@ -4484,13 +4484,13 @@ namespace SectionAnalysis
                 clp.IsReinforcementAndHandleAsConcLoad = false;
             }
 
-            brt1.zbrent(CalcAxialForceError, zUp, zDown, out StratinValue_where_yieldForceIsZero_2);
+            brt1.zbrent(CalcAxialForceError, zUp, zDown, out y_where_yieldForceIsZero_2);
             foreach (CurviLinearPolygon clp in CLPols_PlasticModuli)
             {
                 clp.YtoBreak = new List<double>();
-                if (StratinValue_where_yieldForceIsZero_2 > clp.Point2.y && StratinValue_where_yieldForceIsZero_2 < clp.Point3.y)
+                if (y_where_yieldForceIsZero_2 > clp.Point2.y && y_where_yieldForceIsZero_2 < clp.Point3.y)
                 {
-                    clp.YtoBreak.Add(StratinValue_where_yieldForceIsZero_2);
+                    clp.YtoBreak.Add(y_where_yieldForceIsZero_2);
                 }
             }
 
@@ -4512,7 +4512,7 @@ namespace SectionAnalysis
                 }
                 if (Area == 0) continue; // zero-height piece left at a bar's centre: 0/0 above
 
-                if (clp.Point1.y > StratinValue_where_yieldForceIsZero_2 || clp.Point3.y > StratinValue_where_yieldForceIsZero_2)
+                if (clp.Point1.y > y_where_yieldForceIsZero_2 || clp.Point3.y > y_where_yieldForceIsZero_2)
                 {
                     double yieldStress = Area * analysisModel.Materials[clp.MaterialIndex].FindYieldStress();
                     sum11 += yieldStress * dist_fromZeroToCentroid;
@@ -4531,7 +4531,7 @@ namespace SectionAnalysis
             y_cp_Mz11 = (sum11) / (sum22);
             y_cp_Mz22 = (sum44) / (sum55);
             Wplz = sum33 * y_cp_Mz11 - sum66 * y_cp_Mz22;
-            return new Point(-StratinValue_where_yieldForceIsZero_2, StratinValue_where_yieldForceIsZero);
+            return new Point(-y_where_yieldForceIsZero_2, y_where_yieldForceIsZero);
         }
 
         /// <summary>
