@@ -604,7 +604,7 @@ namespace SectionAnalysis
             {
                 // Throws on an empty StressStrainCurve only where the list is indexed. With zero
                 // segments the while loop is skipped and the curve stays empty.
-                var segAux = this.StressStrainCurve[(int)i_ini - 1];
+                var segAux = this.StressStrainCurve[i_ini - 1];
                 eStart = segAux.eStart;
                 sStart = segAux.sStart;
                 eEnd = segAux.eEnd;

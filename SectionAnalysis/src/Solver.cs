@@ -2171,23 +2171,23 @@ namespace SectionAnalysis
                 }
                 else if (r >= 1 && r < 2)
                 {
-                    r += 1.0 / (double)steps_tension_region1;
+                    r += 1.0 / steps_tension_region1;
                 }
                 else if (r >= 2 && r < 3)
                 {
-                    r += 1.0 / (double)steps_tension_region2;
+                    r += 1.0 / steps_tension_region2;
                 }
                 else if (r >= 3 && r < 4)
                 {
-                    r += 1.0 / (double)steps_tension_region3;
+                    r += 1.0 / steps_tension_region3;
                 }
                 else if (r >= 4 && r < 5)
                 {
-                    r += 1.0 / (double)steps_compression_4;
+                    r += 1.0 / steps_compression_4;
                 }
                 else if (r >= 5 && r <= 6)
                 {
-                    r += 1.0 / (double)steps_compression_5;
+                    r += 1.0 / steps_compression_5;
                 }
 
                 // Rounding to 7 digits keeps repeated 1/steps additions landing exactly on the
