@@ -97,7 +97,6 @@ namespace SectionAnalysis
         public double FindStressAtStrain(double e, out bool onDummySegment)
         {
             onDummySegment = false;
-            int j = 0;
             foreach (StressStrainSegment segment in this.StressStrainCurve)
             {
                 // Both ends are inclusive, so a strain that sits exactly on a boundary shared by
@@ -142,8 +141,6 @@ namespace SectionAnalysis
                         return aux1 * e * e * e + aux2 * e * e + aux3 * e + aux4;
                     }
                 }
-                // j counts visited segments but does not affect the result.
-                j++;
             }
             // Returns zero both when no segment covers e and when the covering segment has a type
             // none of the branches handle.

@@ -1195,7 +1195,6 @@ namespace SectionAnalysis
                         _SumMyj[i - 1] = strresultants.My_j(CLPol);
                         _SumMzj[i - 1] = -(strresultants.Mz_j(CLPol));
                     });
-                    double _ = _SumNj.Sum();
                     Mzc_cur = _SumMyj.Sum();
                     Myc_cur = _SumMzj.Sum();
 
@@ -1304,7 +1303,6 @@ namespace SectionAnalysis
                 _SumMyj[i - 1] = strresultants.My_j(CLPol);
                 _SumMzj[i - 1] = -(strresultants.Mz_j(CLPol));
             });
-            double _ = _SumNj.Sum();
             Myc_cur = _SumMyj.Sum();
             Mzc_cur = _SumMzj.Sum();
 
@@ -1369,8 +1367,6 @@ namespace SectionAnalysis
                 _clPolygons.Add(clp.Clone());
             }
 
-            int counter = 0;
-
             maxPhi = 0;
             minPhi = 0;
 
@@ -1408,14 +1404,12 @@ namespace SectionAnalysis
                 }
 
                 maxPhi = newx;
-                counter++;
                 if (Math.Abs(dx) <= 0.000000000000000000001)
                 {
                     break;
                 }
             }
 
-            counter = 0;
             dx = -0.3;
             oldx = 0;
             failure = false;
@@ -1446,7 +1440,6 @@ namespace SectionAnalysis
                 }
 
                 minPhi = newx;
-                counter++;
                 if (Math.Abs(dx) <= 0.000000000000000000001)
                 {
                     break;
@@ -1466,8 +1459,6 @@ namespace SectionAnalysis
             {
                 _clPolygons.Add(clp.Clone());
             }
-
-            int counter = 0;
 
             maxPhi = 0;
             minPhi = 0;
@@ -1542,14 +1533,12 @@ namespace SectionAnalysis
                 }
 
                 maxPhi = newx;
-                counter++;
                 if (Math.Abs(dx) <= 0.000000000000000000001)
                 {
                     break;
                 }
             }
 
-            counter = 0;
             dx = -0.3;
             oldx = 0;
             failure = false;
@@ -1616,7 +1605,6 @@ namespace SectionAnalysis
                 }
 
                 minPhi = newx;
-                counter++;
                 if (Math.Abs(dx) <= 0.000000000000000000001)
                 {
                     break;
@@ -3235,7 +3223,6 @@ namespace SectionAnalysis
                 _SumMyj[i - 1] = strresultants.My_j(CLPol);
                 _SumMzj[i - 1] = -(strresultants.Mz_j(CLPol));
             });
-            double _ = _SumNj.Sum();
             Myc_cur = _SumMyj.Sum();
             Mzc_cur = _SumMzj.Sum();
 
