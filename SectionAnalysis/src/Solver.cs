@@ -827,9 +827,8 @@ namespace SectionAnalysis
                     List<double> forces = new List<double>();
                     List<NeutralAxisInformation> NAIs = new List<NeutralAxisInformation>();
 
-                    double dumm1, dumm2;
                     SingleMomentForce_CurvatureStrainCurve curvatureCurveForNegativePhi;
-                    curvatureCurveForNegativePhi = MomentCurvatureCurve(0, thetaRad, -analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                    curvatureCurveForNegativePhi = MomentCurvatureCurve(0, thetaRad, -analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
 
                     curvatureCurveForNegativePhi.e_phi_values.Reverse();
                     curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
@@ -847,7 +846,7 @@ namespace SectionAnalysis
                     }
 
                     SingleMomentForce_CurvatureStrainCurve curvatureCurveForPositivePhi;
-                    curvatureCurveForPositivePhi = MomentCurvatureCurve(0, thetaRad, analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                    curvatureCurveForPositivePhi = MomentCurvatureCurve(0, thetaRad, analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
                     e_phis.AddRange(curvatureCurveForPositivePhi.e_phi_values);
                     forces.AddRange(curvatureCurveForPositivePhi.Force_Moment_values);
                     NAIs.AddRange(curvatureCurveForPositivePhi.NeutralAxisInfo);
@@ -907,9 +906,8 @@ namespace SectionAnalysis
                         List<double> forces = new List<double>();
                         List<NeutralAxisInformation> NAIs = new List<NeutralAxisInformation>();
 
-                        double dumm1, dumm2;
                         SingleMomentForce_CurvatureStrainCurve curvatureCurveForNegativePhi;
-                        curvatureCurveForNegativePhi = MomentCurvatureCurve(NxcT_value, thetaRad, -analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                        curvatureCurveForNegativePhi = MomentCurvatureCurve(NxcT_value, thetaRad, -analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
 
                         curvatureCurveForNegativePhi.e_phi_values.Reverse();
                         curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
@@ -928,7 +926,7 @@ namespace SectionAnalysis
                         }
 
                         SingleMomentForce_CurvatureStrainCurve curvatureCurveForPositivePhi;
-                        curvatureCurveForPositivePhi = MomentCurvatureCurve(NxcT_value, thetaRad, analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                        curvatureCurveForPositivePhi = MomentCurvatureCurve(NxcT_value, thetaRad, analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
                         e_phis.AddRange(curvatureCurveForPositivePhi.e_phi_values);
                         forces.AddRange(curvatureCurveForPositivePhi.Force_Moment_values);
                         NAIs.AddRange(curvatureCurveForPositivePhi.NeutralAxisInfo);
@@ -1005,9 +1003,8 @@ namespace SectionAnalysis
                         List<double> forces = new List<double>();
                         List<NeutralAxisInformation> NAIs = new List<NeutralAxisInformation>();
 
-                        double dumm1, dumm2;
                         SingleMomentForce_CurvatureStrainCurve curvatureCurveForNegativePhi;
-                        curvatureCurveForNegativePhi = MomentCurvatureCurve(0, thetaRad, -analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                        curvatureCurveForNegativePhi = MomentCurvatureCurve(0, thetaRad, -analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
 
                         curvatureCurveForNegativePhi.e_phi_values.Reverse();
                         curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
@@ -1026,7 +1023,7 @@ namespace SectionAnalysis
                         }
 
                         SingleMomentForce_CurvatureStrainCurve curvatureCurveForPositivePhi;
-                        curvatureCurveForPositivePhi = MomentCurvatureCurve(0, thetaRad, analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                        curvatureCurveForPositivePhi = MomentCurvatureCurve(0, thetaRad, analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
                         e_phis.AddRange(curvatureCurveForPositivePhi.e_phi_values);
                         forces.AddRange(curvatureCurveForPositivePhi.Force_Moment_values);
                         NAIs.AddRange(curvatureCurveForPositivePhi.NeutralAxisInfo);
@@ -3113,25 +3110,24 @@ namespace SectionAnalysis
             bool OutSideMaterialCurve;
             double e0;
             bool bConverged1;
-            double dummy_1, dummy_2;
-            List<CurviLinearPolygon> CLPolygons_0 = PreproccessingOfCrossSection(true, 0, out dummy_1, out dummy_2);
+            List<CurviLinearPolygon> CLPolygons_0 = PreproccessingOfCrossSection(true, 0, out _, out _);
 
             e0 = Find_e0_Parallel(NxcT, phi, 0, out bConverged1, CLPolygons_0);
             FindYLocationsToBreak(CLPolygons_0, e0, phi, false);
             List<CurviLinearPolygon> ModifiedCLPols = BreakAtSpecifiedYLocations(CLPolygons_0, e0, phi, out OutSideMaterialCurve);
             FindMaxMinPhi_wholeSScurve_ecxept_hard_segments(false, NxcT, 0, ModifiedCLPols, 0.05, out double a2, out double a3);
 
-            List<CurviLinearPolygon> CLPolygons_1 = PreproccessingOfCrossSection(true, Math.PI / 2, out dummy_1, out dummy_2); //90 Degress rotation
+            List<CurviLinearPolygon> CLPolygons_1 = PreproccessingOfCrossSection(true, Math.PI / 2, out _, out _); //90 Degress rotation
             FindYLocationsToBreak(CLPolygons_1, e0, phi, false);
             List<CurviLinearPolygon> ModifiedCLPols_1 = BreakAtSpecifiedYLocations(CLPolygons_1, e0, phi, out OutSideMaterialCurve);
             FindMaxMinPhi_wholeSScurve_ecxept_hard_segments(false, NxcT, Math.PI / 2, ModifiedCLPols_1, 0.05, out double a2_1, out double a3_1);
 
-            List<CurviLinearPolygon> CLPolygons_2 = PreproccessingOfCrossSection(true, Math.PI, out dummy_1, out dummy_2); //180 Degress rotation
+            List<CurviLinearPolygon> CLPolygons_2 = PreproccessingOfCrossSection(true, Math.PI, out _, out _); //180 Degress rotation
             FindYLocationsToBreak(CLPolygons_2, e0, phi, false);
             List<CurviLinearPolygon> ModifiedCLPols_2 = BreakAtSpecifiedYLocations(CLPolygons_2, e0, phi, out OutSideMaterialCurve);
             FindMaxMinPhi_wholeSScurve_ecxept_hard_segments(false, NxcT, Math.PI, ModifiedCLPols_2, 0.05, out double a2_2, out double a3_2);
 
-            List<CurviLinearPolygon> CLPolygons_3 = PreproccessingOfCrossSection(true, Math.PI, out dummy_1, out dummy_2);
+            List<CurviLinearPolygon> CLPolygons_3 = PreproccessingOfCrossSection(true, Math.PI, out _, out _);
             FindYLocationsToBreak(CLPolygons_3, e0, phi, false);
             List<CurviLinearPolygon> ModifiedCLPols_3 = BreakAtSpecifiedYLocations(CLPolygons_3, e0, phi, out OutSideMaterialCurve);
             FindMaxMinPhi_wholeSScurve_ecxept_hard_segments(false, NxcT, Math.PI, ModifiedCLPols_3, 0.05, out double a2_3, out double a3_3);
@@ -3847,8 +3843,7 @@ namespace SectionAnalysis
                 anotherSolver.analysisModel.CalculationParams = analysisModel.CalculationParams;
                 anotherSolver.setAnalysisModel();
 
-                double dummy1, dummy2;
-                List<CurviLinearPolygon> CLPolygons = anotherSolver.PreproccessingOfCrossSection(true, thetaRad, out dummy1, out dummy2);
+                List<CurviLinearPolygon> CLPolygons = anotherSolver.PreproccessingOfCrossSection(true, thetaRad, out _, out _);
                 anotherSolver.FindYLocationsToBreak(CLPolygons, e0, phiRad, false);
                 bool OutSideMaterialCurve;
                 List<CurviLinearPolygon> ModifiedCLPols = anotherSolver.BreakAtSpecifiedYLocations(CLPolygons, e0, phiRad, out OutSideMaterialCurve);
@@ -4306,9 +4301,8 @@ namespace SectionAnalysis
             res.Wply = wply;
             res.Wplz = wplz;
             res.PlasticCenter = new Point(PMC.x, PMC.y);
-            double dum1, dum2;
-            List<CurviLinearPolygon> CLPols = PreproccessingOfCrossSection(true, Math.PI / 2, out dum1, out dum2);
-            List<CurviLinearPolygon> CLPols_2 = PreproccessingOfCrossSection(true, 0, out dum1, out dum2);
+            List<CurviLinearPolygon> CLPols = PreproccessingOfCrossSection(true, Math.PI / 2, out _, out _);
+            List<CurviLinearPolygon> CLPols_2 = PreproccessingOfCrossSection(true, 0, out _, out _);
 
 
             double E_diff;
@@ -4381,7 +4375,7 @@ namespace SectionAnalysis
         /// </summary>
         Point PlasticModuliAndPlasticCenter(out double Wply, out double Wplz)
         {
-            CLPols_PlasticModuli = PreproccessingOfCrossSection(true, 0, out double dummy_1, out double dummy_2);
+            CLPols_PlasticModuli = PreproccessingOfCrossSection(true, 0, out _, out _);
 
             BrentRootFinder brt1 = new BrentRootFinder();
             StressResultants strresultants = new StressResultants();
@@ -4465,7 +4459,7 @@ namespace SectionAnalysis
             sum55 = 0;
             sum66 = 0;
 
-            CLPols_PlasticModuli = PreproccessingOfCrossSection(true, Math.PI / 2, out dummy_1, out dummy_2);
+            CLPols_PlasticModuli = PreproccessingOfCrossSection(true, Math.PI / 2, out _, out _);
             foreach (CurviLinearPolygon clp in CLPols_PlasticModuli)
             {
                 clp.IsReinforcementAndHandleAsConcLoad = false;
