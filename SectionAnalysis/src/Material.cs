@@ -190,14 +190,14 @@ namespace SectionAnalysis
                 }
                 if (s.Type == StressStrainSegmentType.Quadratic)
                 {
-                    double a0, a1, a2;
-                    Tools.FitToQuadraticCurve(s.eStart, s.sStart, s.eEnd, s.sEnd, s.e3, s.s3, out a0, out a1, out a2);
-                    // Vertex of a0·e² + a1·e + a2, where a0 is the e² coefficient. If a0 is 0 the
-                    // division yields ±Infinity or NaN, and the range test below then rejects it.
-                    double straintWhereExtremeOccurs = (-a1) / (2 * a0);
+                    double a2, a1, a0;
+                    Tools.FitToQuadraticCurve(s.eStart, s.sStart, s.eEnd, s.sEnd, s.e3, s.s3, out a2, out a1, out a0);
+                    // Vertex of a2·e² + a1·e + a0. If a2 is 0 the division yields ±Infinity or
+                    // NaN, and the range test below then rejects it.
+                    double straintWhereExtremeOccurs = (-a1) / (2 * a2);
                     if ((straintWhereExtremeOccurs >= s.eStart) && (straintWhereExtremeOccurs <= s.eEnd))
                     {
-                        double curStress = a0 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a2;
+                        double curStress = a2 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a0;
                         if (curStress > MaxStress)
                         {
                             MaxStress = curStress;
@@ -212,19 +212,19 @@ namespace SectionAnalysis
                 }
                 else if (s.Type == StressStrainSegmentType.Cubic)
                 {
-                    double a0, a1, a2, a3;
-                    Tools.FitToCubicCurve(s.eStart, s.sStart, s.eEnd, s.sEnd, s.e3, s.s3, s.e4, s.s4, out a0, out a1, out a2, out a3);
+                    double a3, a2, a1, a0;
+                    Tools.FitToCubicCurve(s.eStart, s.sStart, s.eEnd, s.sEnd, s.e3, s.s3, s.e4, s.s4, out a3, out a2, out a1, out a0);
 
                     // Find the strain s where the minimum or maximum streses occur, solving:
                     // 3*A^3 e^2 + 2*B*e + C = 0
-                    double delta = 4 * a1 * a1 - 12 * a0 * a2;//b^{2}-4ac
+                    double delta = 4 * a2 * a2 - 12 * a3 * a1;//b^{2}-4ac
                     // Exact floating-point equality, so a nearly repeated root usually ends up in
                     // the delta > 0 branch. When delta < 0 the slope never changes sign, and the
                     // segment ends already checked above hold the extremes.
                     if (delta == 0)
                     {
-                        double straintWhereExtremeOccurs = -a1 / (3 * a0);
-                        double curStress = a0 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs + a3;
+                        double straintWhereExtremeOccurs = -a2 / (3 * a3);
+                        double curStress = a3 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a0;
                         if ((straintWhereExtremeOccurs >= s.eStart) && (straintWhereExtremeOccurs <= s.eEnd))
                         {
                             if (curStress > MaxStress)
@@ -241,10 +241,10 @@ namespace SectionAnalysis
                     }
                     else if (delta > 0)
                     {
-                        // First of the two derivative roots, (−2·a1 ± √delta) / (6·a0). Each root
+                        // First of the two derivative roots, (−2·a2 ± √delta) / (6·a3). Each root
                         // is kept only if it lies inside [eStart, eEnd].
-                        double straintWhereExtremeOccurs = (-2 * a1 + Math.Sqrt(delta)) / (6 * a0);
-                        double curStress = a0 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs + a3;
+                        double straintWhereExtremeOccurs = (-2 * a2 + Math.Sqrt(delta)) / (6 * a3);
+                        double curStress = a3 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a0;
                         if ((straintWhereExtremeOccurs >= s.eStart) && (straintWhereExtremeOccurs <= s.eEnd))
                         {
                             if (curStress > MaxStress)
@@ -259,8 +259,8 @@ namespace SectionAnalysis
                             }
                         }
 
-                        straintWhereExtremeOccurs = (-2 * a1 - Math.Sqrt(delta)) / (6 * a0);
-                        curStress = a0 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs + a3;
+                        straintWhereExtremeOccurs = (-2 * a2 - Math.Sqrt(delta)) / (6 * a3);
+                        curStress = a3 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a0;
                         if ((straintWhereExtremeOccurs >= s.eStart) && (straintWhereExtremeOccurs <= s.eEnd))
                         {
                             if (curStress > MaxStress)
@@ -324,12 +324,12 @@ namespace SectionAnalysis
                 }
                 if (s.Type == StressStrainSegmentType.Quadratic)
                 {
-                    double a0, a1, a2;
-                    Tools.FitToQuadraticCurve(s.eStart, s.sStart, s.eEnd, s.sEnd, s.e3, s.s3, out a0, out a1, out a2);
-                    double straintWhereExtremeOccurs = (-a1) / (2 * a0);
+                    double a2, a1, a0;
+                    Tools.FitToQuadraticCurve(s.eStart, s.sStart, s.eEnd, s.sEnd, s.e3, s.s3, out a2, out a1, out a0);
+                    double straintWhereExtremeOccurs = (-a1) / (2 * a2);
                     if ((straintWhereExtremeOccurs >= s.eStart) && (straintWhereExtremeOccurs <= s.eEnd))
                     {
-                        double curStress = a0 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a2;
+                        double curStress = a2 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a0;
                         if (curStress > _MaxStress)
                         {
                             _MaxStress = curStress;
@@ -344,16 +344,16 @@ namespace SectionAnalysis
                 }
                 else if (s.Type == StressStrainSegmentType.Cubic)
                 {
-                    double a0, a1, a2, a3;
-                    Tools.FitToCubicCurve(s.eStart, s.sStart, s.eEnd, s.sEnd, s.e3, s.s3, s.e4, s.s4, out a0, out a1, out a2, out a3);
+                    double a3, a2, a1, a0;
+                    Tools.FitToCubicCurve(s.eStart, s.sStart, s.eEnd, s.sEnd, s.e3, s.s3, s.e4, s.s4, out a3, out a2, out a1, out a0);
 
                     // Find the strain s where the minimum or maximum streses occur, solving:
                     // 3*A^3 e^2 + 2*B*e + C = 0
-                    double delta = 4 * a1 * a1 - 12 * a0 * a2;//b^{2}-4ac
+                    double delta = 4 * a2 * a2 - 12 * a3 * a1;//b^{2}-4ac
                     if (delta == 0)
                     {
-                        double straintWhereExtremeOccurs = -a1 / (3 * a0);
-                        double curStress = a0 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs + a3;
+                        double straintWhereExtremeOccurs = -a2 / (3 * a3);
+                        double curStress = a3 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a0;
                         if ((straintWhereExtremeOccurs >= s.eStart) && (straintWhereExtremeOccurs <= s.eEnd))
                         {
                             if (curStress > _MaxStress)
@@ -370,8 +370,8 @@ namespace SectionAnalysis
                     }
                     else if (delta > 0)
                     {
-                        double straintWhereExtremeOccurs = (-2 * a1 + Math.Sqrt(delta)) / (6 * a0);
-                        double curStress = a0 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs + a3;
+                        double straintWhereExtremeOccurs = (-2 * a2 + Math.Sqrt(delta)) / (6 * a3);
+                        double curStress = a3 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a0;
                         if ((straintWhereExtremeOccurs >= s.eStart) && (straintWhereExtremeOccurs <= s.eEnd))
                         {
                             if (curStress > _MaxStress)
@@ -386,8 +386,8 @@ namespace SectionAnalysis
                             }
                         }
 
-                        straintWhereExtremeOccurs = (-2 * a1 - Math.Sqrt(delta)) / (6 * a0);
-                        curStress = a0 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs + a3;
+                        straintWhereExtremeOccurs = (-2 * a2 - Math.Sqrt(delta)) / (6 * a3);
+                        curStress = a3 * straintWhereExtremeOccurs * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a2 * straintWhereExtremeOccurs * straintWhereExtremeOccurs + a1 * straintWhereExtremeOccurs + a0;
                         if ((straintWhereExtremeOccurs >= s.eStart) && (straintWhereExtremeOccurs <= s.eEnd))
                         {
                             if (curStress > _MaxStress)
