@@ -585,9 +585,9 @@ namespace Geometry
                     int polygIndex = 0;
                     int polyg2Index = 0;
 
-                    // Among the containing polygons, any that lies inside another is marked. Only
-                    // an outermost one is kept. Here the list holds at most rotated itself.
-                    bool[] flag_Polygon_In_Other = new bool[polygoninside.Count];
+                    // Among the containing polygons, any that contains another is marked, so the
+                    // innermost one is kept. Here the list holds at most rotated itself.
+                    bool[] containsAnother = new bool[polygoninside.Count];
 
                     foreach (Polygon polyg in polygoninside)
                     {
@@ -601,7 +601,7 @@ namespace Geometry
                             }
                             if (polyg.PolygonInsidePolygon(polyg2))
                             {
-                                flag_Polygon_In_Other[polyg2Index] = true;
+                                containsAnother[polyg2Index] = true;
                             }
                             polyg2Index += 1;
                         }
@@ -610,7 +610,7 @@ namespace Geometry
 
                     for (int m = 1; m <= polygoninside.Count; m++)
                     {
-                        if (!flag_Polygon_In_Other[m - 1])
+                        if (!containsAnother[m - 1])
                         {
                             pol = polygoninside[m - 1];
                             break;

@@ -322,7 +322,7 @@ namespace Geometry
                     }
                     int k = 0;
                     int k1 = 0;
-                    var booleans = new bool[includingPols.Count];
+                    var containsAnother = new bool[includingPols.Count];
                     // A polygon that contains another including polygon is flagged; the first
                     // unflagged one is the innermost, so a hole or inner part beats its outer
                     // shape.
@@ -338,7 +338,7 @@ namespace Geometry
                             }
                             if (pol1.PolygonInsidePolygon(pol2))
                             {
-                                booleans[k1] = true;
+                                containsAnother[k1] = true;
                             }
                             k1++;
                         }
@@ -346,7 +346,7 @@ namespace Geometry
                     }
                     for (int i = 1; i <= includingPols.Count; i++)
                     {
-                        if (!booleans[i - 1])
+                        if (!containsAnother[i - 1])
                         {
                             locatedIn = includingPols[i - 1];
                             break;
