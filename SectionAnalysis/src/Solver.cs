@@ -827,9 +827,8 @@ namespace SectionAnalysis
                     List<double> forces = new List<double>();
                     List<NeutralAxisInformation> NAIs = new List<NeutralAxisInformation>();
 
-                    double dumm1, dumm2;
                     SingleMomentForce_CurvatureStrainCurve curvatureCurveForNegativePhi;
-                    curvatureCurveForNegativePhi = MomentCurvatureCurve(0, thetaRad, -analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                    curvatureCurveForNegativePhi = MomentCurvatureCurve(0, thetaRad, -analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
 
                     curvatureCurveForNegativePhi.e_phi_values.Reverse();
                     curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
@@ -847,7 +846,7 @@ namespace SectionAnalysis
                     }
 
                     SingleMomentForce_CurvatureStrainCurve curvatureCurveForPositivePhi;
-                    curvatureCurveForPositivePhi = MomentCurvatureCurve(0, thetaRad, analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                    curvatureCurveForPositivePhi = MomentCurvatureCurve(0, thetaRad, analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
                     e_phis.AddRange(curvatureCurveForPositivePhi.e_phi_values);
                     forces.AddRange(curvatureCurveForPositivePhi.Force_Moment_values);
                     NAIs.AddRange(curvatureCurveForPositivePhi.NeutralAxisInfo);
@@ -907,9 +906,8 @@ namespace SectionAnalysis
                         List<double> forces = new List<double>();
                         List<NeutralAxisInformation> NAIs = new List<NeutralAxisInformation>();
 
-                        double dumm1, dumm2;
                         SingleMomentForce_CurvatureStrainCurve curvatureCurveForNegativePhi;
-                        curvatureCurveForNegativePhi = MomentCurvatureCurve(NxcT_value, thetaRad, -analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                        curvatureCurveForNegativePhi = MomentCurvatureCurve(NxcT_value, thetaRad, -analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
 
                         curvatureCurveForNegativePhi.e_phi_values.Reverse();
                         curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
@@ -928,7 +926,7 @@ namespace SectionAnalysis
                         }
 
                         SingleMomentForce_CurvatureStrainCurve curvatureCurveForPositivePhi;
-                        curvatureCurveForPositivePhi = MomentCurvatureCurve(NxcT_value, thetaRad, analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                        curvatureCurveForPositivePhi = MomentCurvatureCurve(NxcT_value, thetaRad, analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
                         e_phis.AddRange(curvatureCurveForPositivePhi.e_phi_values);
                         forces.AddRange(curvatureCurveForPositivePhi.Force_Moment_values);
                         NAIs.AddRange(curvatureCurveForPositivePhi.NeutralAxisInfo);
@@ -1005,9 +1003,8 @@ namespace SectionAnalysis
                         List<double> forces = new List<double>();
                         List<NeutralAxisInformation> NAIs = new List<NeutralAxisInformation>();
 
-                        double dumm1, dumm2;
                         SingleMomentForce_CurvatureStrainCurve curvatureCurveForNegativePhi;
-                        curvatureCurveForNegativePhi = MomentCurvatureCurve(0, thetaRad, -analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                        curvatureCurveForNegativePhi = MomentCurvatureCurve(0, thetaRad, -analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
 
                         curvatureCurveForNegativePhi.e_phi_values.Reverse();
                         curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
@@ -1026,7 +1023,7 @@ namespace SectionAnalysis
                         }
 
                         SingleMomentForce_CurvatureStrainCurve curvatureCurveForPositivePhi;
-                        curvatureCurveForPositivePhi = MomentCurvatureCurve(0, thetaRad, analysisModel.CalculationParams.dphi, out dumm1, out dumm2, Preproccessing(true, thetaRad));
+                        curvatureCurveForPositivePhi = MomentCurvatureCurve(0, thetaRad, analysisModel.CalculationParams.dphi, out _, out _, Preproccessing(true, thetaRad));
                         e_phis.AddRange(curvatureCurveForPositivePhi.e_phi_values);
                         forces.AddRange(curvatureCurveForPositivePhi.Force_Moment_values);
                         NAIs.AddRange(curvatureCurveForPositivePhi.NeutralAxisInfo);
@@ -1168,26 +1165,26 @@ namespace SectionAnalysis
                     // Each strip gets its own cloned material list and its own StressResultants,
                     // so the Parallel.For bodies share no mutable state. Results go into per-index
                     // arrays that are summed after the loop.
-                    List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-                    double[] __phis = new double[ModifiedCLPols.Count];
-                    double[] __e0s = new double[ModifiedCLPols.Count];
+                    List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+                    double[] stripPhis = new double[ModifiedCLPols.Count];
+                    double[] stripE0s = new double[ModifiedCLPols.Count];
                     for (int i = 1; i <= ModifiedCLPols.Count; i++)
                     {
-                        __Materials[i - 1] = new List<Material>();
+                        stripMaterials[i - 1] = new List<Material>();
                         foreach (Material mat in analysisModel.Materials)
                         {
-                            __Materials[i - 1].Add(mat.Clone());
+                            stripMaterials[i - 1].Add(mat.Clone());
                         }
-                        __phis[i - 1] = phi_forChecking;
-                        __e0s[i - 1] = e0;
+                        stripPhis[i - 1] = phi_forChecking;
+                        stripE0s[i - 1] = e0;
                     }
                     
                     Parallel.For(1, ModifiedCLPols.Count + 1, (i) =>
                     {
                         StressResultants strresultants = new StressResultants();
-                        strresultants.Materials = __Materials[i - 1];
-                        strresultants.phi = __phis[i - 1];
-                        strresultants.e0 = __e0s[i - 1];
+                        strresultants.Materials = stripMaterials[i - 1];
+                        strresultants.phi = stripPhis[i - 1];
+                        strresultants.e0 = stripE0s[i - 1];
                         CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                         strresultants.Get_b_values(CLPol);
                         strresultants.Integrations(CLPol, false);
@@ -1195,7 +1192,6 @@ namespace SectionAnalysis
                         _SumMyj[i - 1] = strresultants.My_j(CLPol);
                         _SumMzj[i - 1] = -(strresultants.Mz_j(CLPol));
                     });
-                    double _ = _SumNj.Sum();
                     Mzc_cur = _SumMyj.Sum();
                     Myc_cur = _SumMzj.Sum();
 
@@ -1277,26 +1273,26 @@ namespace SectionAnalysis
             double[] _SumMyj = new double[ModifiedCLPols.Count];
             double[] _SumMzj = new double[ModifiedCLPols.Count];
 
-            List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-            double[] __phis = new double[ModifiedCLPols.Count];
-            double[] __e0s = new double[ModifiedCLPols.Count];
+            List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+            double[] stripPhis = new double[ModifiedCLPols.Count];
+            double[] stripE0s = new double[ModifiedCLPols.Count];
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
-                __Materials[i - 1] = new List<Material>();
+                stripMaterials[i - 1] = new List<Material>();
                 foreach (Material mat in analysisModel.Materials)
                 {
-                    __Materials[i - 1].Add(mat.Clone());
+                    stripMaterials[i - 1].Add(mat.Clone());
                 }
-                __phis[i - 1] = phi;
-                __e0s[i - 1] = _e0;
+                stripPhis[i - 1] = phi;
+                stripE0s[i - 1] = _e0;
             }
 
             Parallel.For(1, ModifiedCLPols.Count + 1, (i) =>
             {
                 StressResultants strresultants = new StressResultants();
-                strresultants.Materials = __Materials[i - 1];
-                strresultants.phi = __phis[i - 1];
-                strresultants.e0 = __e0s[i - 1];
+                strresultants.Materials = stripMaterials[i - 1];
+                strresultants.phi = stripPhis[i - 1];
+                strresultants.e0 = stripE0s[i - 1];
                 CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                 strresultants.Get_b_values(CLPol);
                 strresultants.Integrations(CLPol, false);
@@ -1304,7 +1300,6 @@ namespace SectionAnalysis
                 _SumMyj[i - 1] = strresultants.My_j(CLPol);
                 _SumMzj[i - 1] = -(strresultants.Mz_j(CLPol));
             });
-            double _ = _SumNj.Sum();
             Myc_cur = _SumMyj.Sum();
             Mzc_cur = _SumMzj.Sum();
 
@@ -1369,8 +1364,6 @@ namespace SectionAnalysis
                 _clPolygons.Add(clp.Clone());
             }
 
-            int counter = 0;
-
             maxPhi = 0;
             minPhi = 0;
 
@@ -1378,12 +1371,12 @@ namespace SectionAnalysis
 
             double dx = 0.3;
             double oldx = 0;
-            bool faiure = false;
+            bool failure = false;
             dx = 0.3;
             oldx = 0;
             double newx = 1;
             // newx starts at 1, so the relative test |dx/newx| does not divide by zero on entry.
-            while ((faiure) || (Math.Abs(dx / newx) > acuraccyRelative))
+            while ((failure) || (Math.Abs(dx / newx) > acuraccyRelative))
             {
                 newx = oldx + dx;
                 double e0;
@@ -1396,9 +1389,9 @@ namespace SectionAnalysis
                     e0 = Find_e0(N, newx, theta, out bConverged, _clPolygons);
                 }
 
-                faiure = !bConverged || ConvFailure(_clPolygons, e0, newx);
+                failure = !bConverged || ConvFailure(_clPolygons, e0, newx);
 
-                if (!faiure)
+                if (!failure)
                 {
                     oldx = newx;
                 }
@@ -1408,19 +1401,17 @@ namespace SectionAnalysis
                 }
 
                 maxPhi = newx;
-                counter++;
                 if (Math.Abs(dx) <= 0.000000000000000000001)
                 {
                     break;
                 }
             }
 
-            counter = 0;
             dx = -0.3;
             oldx = 0;
-            faiure = false;
+            failure = false;
             newx = 1;
-            while ((faiure) || (Math.Abs(dx / newx) > acuraccyRelative))
+            while ((failure) || (Math.Abs(dx / newx) > acuraccyRelative))
             {
                 newx = oldx + dx;
 
@@ -1434,9 +1425,9 @@ namespace SectionAnalysis
                     e0 = Find_e0(N, newx, theta, out bConverged, _clPolygons);
                 }
 
-                faiure = !bConverged || ConvFailure(_clPolygons, e0, newx);
+                failure = !bConverged || ConvFailure(_clPolygons, e0, newx);
 
-                if (!faiure)
+                if (!failure)
                 {
                     oldx = newx;
                 }
@@ -1446,7 +1437,6 @@ namespace SectionAnalysis
                 }
 
                 minPhi = newx;
-                counter++;
                 if (Math.Abs(dx) <= 0.000000000000000000001)
                 {
                     break;
@@ -1467,8 +1457,6 @@ namespace SectionAnalysis
                 _clPolygons.Add(clp.Clone());
             }
 
-            int counter = 0;
-
             maxPhi = 0;
             minPhi = 0;
 
@@ -1476,11 +1464,11 @@ namespace SectionAnalysis
 
             double dx = 0.3;
             double oldx = 0;
-            bool faiure = false;
+            bool failure = false;
             dx = 0.3;
             oldx = 0;
             double newx = 1;
-            while ((faiure) || (Math.Abs(dx / newx) > acuraccyRelative))
+            while ((failure) || (Math.Abs(dx / newx) > acuraccyRelative))
             {
                 newx = oldx + dx;
                 double e0;
@@ -1530,9 +1518,9 @@ namespace SectionAnalysis
                     }
                 }
 
-                faiure = !bConverged | exceeding;
+                failure = !bConverged | exceeding;
 
-                if (!faiure)
+                if (!failure)
                 {
                     oldx = newx;
                 }
@@ -1542,19 +1530,17 @@ namespace SectionAnalysis
                 }
 
                 maxPhi = newx;
-                counter++;
                 if (Math.Abs(dx) <= 0.000000000000000000001)
                 {
                     break;
                 }
             }
 
-            counter = 0;
             dx = -0.3;
             oldx = 0;
-            faiure = false;
+            failure = false;
             newx = 1;
-            while ((faiure) || (Math.Abs(dx / newx) > acuraccyRelative))
+            while ((failure) || (Math.Abs(dx / newx) > acuraccyRelative))
             {
                 newx = oldx + dx;
 
@@ -1604,9 +1590,9 @@ namespace SectionAnalysis
                     }
                 }
 
-                faiure = !bConverged | exceeding;
+                failure = !bConverged | exceeding;
 
-                if (!faiure)
+                if (!failure)
                 {
                     oldx = newx;
                 }
@@ -1616,7 +1602,6 @@ namespace SectionAnalysis
                 }
 
                 minPhi = newx;
-                counter++;
                 if (Math.Abs(dx) <= 0.000000000000000000001)
                 {
                     break;
@@ -2171,23 +2156,23 @@ namespace SectionAnalysis
                 }
                 else if (r >= 1 && r < 2)
                 {
-                    r += 1.0 / (double)steps_tension_region1;
+                    r += 1.0 / steps_tension_region1;
                 }
                 else if (r >= 2 && r < 3)
                 {
-                    r += 1.0 / (double)steps_tension_region2;
+                    r += 1.0 / steps_tension_region2;
                 }
                 else if (r >= 3 && r < 4)
                 {
-                    r += 1.0 / (double)steps_tension_region3;
+                    r += 1.0 / steps_tension_region3;
                 }
                 else if (r >= 4 && r < 5)
                 {
-                    r += 1.0 / (double)steps_compression_4;
+                    r += 1.0 / steps_compression_4;
                 }
                 else if (r >= 5 && r <= 6)
                 {
-                    r += 1.0 / (double)steps_compression_5;
+                    r += 1.0 / steps_compression_5;
                 }
 
                 // Rounding to 7 digits keeps repeated 1/steps additions landing exactly on the
@@ -2567,17 +2552,17 @@ namespace SectionAnalysis
         /// <summary>
         /// Residual for Brent's search over r: the target axial force minus the force at r.
         /// </summary>
-        double diffN(double r, double N_toFind_r, List<CurviLinearPolygon> __CLPols, double __h, double __d, double __yMaxConc, double __yMinConc, double __yMaxReinf, double __yMinReinf, double __YieldStrainLowerReinforcement, double __theta, double __MaxTensileStrainReinf, double __MaxCompressiveStrainConcBending, double __MaxCompressiveStrainConcAxial)
+        double diffN(double r, double N_toFind_r, List<CurviLinearPolygon> CLPols, double h, double d, double yMaxConc, double yMinConc, double yMaxReinf, double yMinReinf, double YieldStrainLowerReinforcement, double theta, double MaxTensileStrainReinf, double MaxCompressiveStrainConcBending, double MaxCompressiveStrainConcAxial)
         {
             double _N, _My, _Mz, _e0, _phi, NconcReinf;
-            NeutralAxisLocations(__CLPols, __h, __d, __yMaxConc, __yMinConc, __yMaxReinf, __yMinReinf, __theta, r, __MaxTensileStrainReinf, __MaxCompressiveStrainConcBending, __MaxCompressiveStrainConcAxial, __YieldStrainLowerReinforcement, true, out _N, out _My, out _Mz, out _e0, out _phi, out NconcReinf);
+            NeutralAxisLocations(CLPols, h, d, yMaxConc, yMinConc, yMaxReinf, yMinReinf, theta, r, MaxTensileStrainReinf, MaxCompressiveStrainConcBending, MaxCompressiveStrainConcAxial, YieldStrainLowerReinforcement, true, out _N, out _My, out _Mz, out _e0, out _phi, out NconcReinf);
             return N_toFind_r - _N;
         }
 
-        double diffN_concReinf(double r, double NConcReinf_toFind_r, List<CurviLinearPolygon> __CLPols, double __h, double __d, double __yMaxConc, double __yMinConc, double __yMaxReinf, double __yMinReinf, double __YieldStrainLowerReinforcement, double __theta, double __MaxTensileStrainReinf, double __MaxCompressiveStrainConcBending, double __MaxCompressiveStrainConcAxial)
+        double diffN_concReinf(double r, double NConcReinf_toFind_r, List<CurviLinearPolygon> CLPols, double h, double d, double yMaxConc, double yMinConc, double yMaxReinf, double yMinReinf, double YieldStrainLowerReinforcement, double theta, double MaxTensileStrainReinf, double MaxCompressiveStrainConcBending, double MaxCompressiveStrainConcAxial)
         {
             double _N, _My, _Mz, _e0, _phi, NconcReinf;
-            NeutralAxisLocations(__CLPols, __h, __d, __yMaxConc, __yMinConc, __yMaxReinf, __yMinReinf, __theta, r, __MaxTensileStrainReinf, __MaxCompressiveStrainConcBending, __MaxCompressiveStrainConcAxial, __YieldStrainLowerReinforcement, true, out _N, out _My, out _Mz, out _e0, out _phi, out NconcReinf);
+            NeutralAxisLocations(CLPols, h, d, yMaxConc, yMinConc, yMaxReinf, yMinReinf, theta, r, MaxTensileStrainReinf, MaxCompressiveStrainConcBending, MaxCompressiveStrainConcAxial, YieldStrainLowerReinforcement, true, out _N, out _My, out _Mz, out _e0, out _phi, out NconcReinf);
             return NConcReinf_toFind_r - NconcReinf;
         }
 
@@ -3125,25 +3110,24 @@ namespace SectionAnalysis
             bool OutSideMaterialCurve;
             double e0;
             bool bConverged1;
-            double dummy_1, dummy_2;
-            List<CurviLinearPolygon> CLPolygons_0 = PreproccessingOfCrossSection(true, 0, out dummy_1, out dummy_2);
+            List<CurviLinearPolygon> CLPolygons_0 = PreproccessingOfCrossSection(true, 0, out _, out _);
 
             e0 = Find_e0_Parallel(NxcT, phi, 0, out bConverged1, CLPolygons_0);
             FindYLocationsToBreak(CLPolygons_0, e0, phi, false);
             List<CurviLinearPolygon> ModifiedCLPols = BreakAtSpecifiedYLocations(CLPolygons_0, e0, phi, out OutSideMaterialCurve);
             FindMaxMinPhi_wholeSScurve_ecxept_hard_segments(false, NxcT, 0, ModifiedCLPols, 0.05, out double a2, out double a3);
 
-            List<CurviLinearPolygon> CLPolygons_1 = PreproccessingOfCrossSection(true, Math.PI / 2, out dummy_1, out dummy_2); //90 Degress rotation
+            List<CurviLinearPolygon> CLPolygons_1 = PreproccessingOfCrossSection(true, Math.PI / 2, out _, out _); //90 Degress rotation
             FindYLocationsToBreak(CLPolygons_1, e0, phi, false);
             List<CurviLinearPolygon> ModifiedCLPols_1 = BreakAtSpecifiedYLocations(CLPolygons_1, e0, phi, out OutSideMaterialCurve);
             FindMaxMinPhi_wholeSScurve_ecxept_hard_segments(false, NxcT, Math.PI / 2, ModifiedCLPols_1, 0.05, out double a2_1, out double a3_1);
 
-            List<CurviLinearPolygon> CLPolygons_2 = PreproccessingOfCrossSection(true, Math.PI, out dummy_1, out dummy_2); //180 Degress rotation
+            List<CurviLinearPolygon> CLPolygons_2 = PreproccessingOfCrossSection(true, Math.PI, out _, out _); //180 Degress rotation
             FindYLocationsToBreak(CLPolygons_2, e0, phi, false);
             List<CurviLinearPolygon> ModifiedCLPols_2 = BreakAtSpecifiedYLocations(CLPolygons_2, e0, phi, out OutSideMaterialCurve);
             FindMaxMinPhi_wholeSScurve_ecxept_hard_segments(false, NxcT, Math.PI, ModifiedCLPols_2, 0.05, out double a2_2, out double a3_2);
 
-            List<CurviLinearPolygon> CLPolygons_3 = PreproccessingOfCrossSection(true, Math.PI, out dummy_1, out dummy_2);
+            List<CurviLinearPolygon> CLPolygons_3 = PreproccessingOfCrossSection(true, Math.PI, out _, out _);
             FindYLocationsToBreak(CLPolygons_3, e0, phi, false);
             List<CurviLinearPolygon> ModifiedCLPols_3 = BreakAtSpecifiedYLocations(CLPolygons_3, e0, phi, out OutSideMaterialCurve);
             FindMaxMinPhi_wholeSScurve_ecxept_hard_segments(false, NxcT, Math.PI, ModifiedCLPols_3, 0.05, out double a2_3, out double a3_3);
@@ -3208,26 +3192,26 @@ namespace SectionAnalysis
             double[] _SumMyj = new double[ModifiedCLPols.Count];
             double[] _SumMzj = new double[ModifiedCLPols.Count];
 
-            List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-            double[] __phis = new double[ModifiedCLPols.Count];
-            double[] __e0s = new double[ModifiedCLPols.Count];
+            List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+            double[] stripPhis = new double[ModifiedCLPols.Count];
+            double[] stripE0s = new double[ModifiedCLPols.Count];
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
-                __Materials[i - 1] = new List<Material>();
+                stripMaterials[i - 1] = new List<Material>();
                 foreach (Material mat in analysisModel.Materials)
                 {
-                    __Materials[i - 1].Add(mat.Clone());
+                    stripMaterials[i - 1].Add(mat.Clone());
                 }
-                __phis[i - 1] = phi_ref;
-                __e0s[i - 1] = _e0;
+                stripPhis[i - 1] = phi_ref;
+                stripE0s[i - 1] = _e0;
             }
 
             Parallel.For(1, ModifiedCLPols.Count + 1, (i) =>
             {
                 StressResultants strresultants = new StressResultants();
-                strresultants.Materials = __Materials[i - 1];
-                strresultants.phi = __phis[i - 1];
-                strresultants.e0 = __e0s[i - 1];
+                strresultants.Materials = stripMaterials[i - 1];
+                strresultants.phi = stripPhis[i - 1];
+                strresultants.e0 = stripE0s[i - 1];
                 CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                 strresultants.Get_b_values(CLPol);
                 strresultants.Integrations(CLPol, false);
@@ -3235,7 +3219,6 @@ namespace SectionAnalysis
                 _SumMyj[i - 1] = strresultants.My_j(CLPol);
                 _SumMzj[i - 1] = -(strresultants.Mz_j(CLPol));
             });
-            double _ = _SumNj.Sum();
             Myc_cur = _SumMyj.Sum();
             Mzc_cur = _SumMzj.Sum();
 
@@ -3629,26 +3612,26 @@ namespace SectionAnalysis
 
             double[] _SumNj = new double[ModifiedCLPols.Count];
 
-            List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-            double[] __phis = new double[ModifiedCLPols.Count];
-            double[] __e0s = new double[ModifiedCLPols.Count];
+            List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+            double[] stripPhis = new double[ModifiedCLPols.Count];
+            double[] stripE0s = new double[ModifiedCLPols.Count];
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
-                __Materials[i - 1] = new List<Material>();
+                stripMaterials[i - 1] = new List<Material>();
                 foreach (Material mat in analysisModel.Materials)
                 {
-                    __Materials[i - 1].Add(mat.Clone());
+                    stripMaterials[i - 1].Add(mat.Clone());
                 }
-                __phis[i - 1] = phi_toFind_e0;
-                __e0s[i - 1] = e0;
+                stripPhis[i - 1] = phi_toFind_e0;
+                stripE0s[i - 1] = e0;
             }
 
             Parallel.For(1, ModifiedCLPols.Count + 1, (i) =>
             {
                 StressResultants strresultants = new StressResultants();
-                strresultants.Materials = __Materials[i - 1];
-                strresultants.phi = __phis[i - 1];
-                strresultants.e0 = __e0s[i - 1];
+                strresultants.Materials = stripMaterials[i - 1];
+                strresultants.phi = stripPhis[i - 1];
+                strresultants.e0 = stripE0s[i - 1];
                 CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                 strresultants.Get_b_values(CLPol);
                 strresultants.Integrations(CLPol, true);
@@ -3684,26 +3667,26 @@ namespace SectionAnalysis
             double[] _SumMyj = new double[ModifiedCLPols.Count];
             double[] _SumMzj = new double[ModifiedCLPols.Count];
 
-            List<Material>[] __Materials = new List<Material>[ModifiedCLPols.Count];
-            double[] __phis = new double[ModifiedCLPols.Count];
-            double[] __e0s = new double[ModifiedCLPols.Count];
+            List<Material>[] stripMaterials = new List<Material>[ModifiedCLPols.Count];
+            double[] stripPhis = new double[ModifiedCLPols.Count];
+            double[] stripE0s = new double[ModifiedCLPols.Count];
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
-                __Materials[i - 1] = new List<Material>();
+                stripMaterials[i - 1] = new List<Material>();
                 foreach (Material mat in analysisModel.Materials)
                 {
-                    __Materials[i - 1].Add(mat.Clone());
+                    stripMaterials[i - 1].Add(mat.Clone());
                 }
-                __phis[i - 1] = phi;
-                __e0s[i - 1] = e0;
+                stripPhis[i - 1] = phi;
+                stripE0s[i - 1] = e0;
             }
 
             for (int i = 1; i <= ModifiedCLPols.Count; i++)
             {
                 StressResultants strresultants = new StressResultants();
-                strresultants.Materials = __Materials[i - 1];
-                strresultants.phi = __phis[i - 1];
-                strresultants.e0 = __e0s[i - 1];
+                strresultants.Materials = stripMaterials[i - 1];
+                strresultants.phi = stripPhis[i - 1];
+                strresultants.e0 = stripE0s[i - 1];
                 CurviLinearPolygon CLPol = ModifiedCLPols[i - 1];
                 strresultants.Get_b_values(CLPol);
                 strresultants.Integrations(CLPol, false);
@@ -3860,8 +3843,7 @@ namespace SectionAnalysis
                 anotherSolver.analysisModel.CalculationParams = analysisModel.CalculationParams;
                 anotherSolver.setAnalysisModel();
 
-                double dummy1, dummy2;
-                List<CurviLinearPolygon> CLPolygons = anotherSolver.PreproccessingOfCrossSection(true, thetaRad, out dummy1, out dummy2);
+                List<CurviLinearPolygon> CLPolygons = anotherSolver.PreproccessingOfCrossSection(true, thetaRad, out _, out _);
                 anotherSolver.FindYLocationsToBreak(CLPolygons, e0, phiRad, false);
                 bool OutSideMaterialCurve;
                 List<CurviLinearPolygon> ModifiedCLPols = anotherSolver.BreakAtSpecifiedYLocations(CLPolygons, e0, phiRad, out OutSideMaterialCurve);
@@ -4319,9 +4301,8 @@ namespace SectionAnalysis
             res.Wply = wply;
             res.Wplz = wplz;
             res.PlasticCenter = new Point(PMC.x, PMC.y);
-            double dum1, dum2;
-            List<CurviLinearPolygon> CLPols = PreproccessingOfCrossSection(true, Math.PI / 2, out dum1, out dum2);
-            List<CurviLinearPolygon> CLPols_2 = PreproccessingOfCrossSection(true, 0, out dum1, out dum2);
+            List<CurviLinearPolygon> CLPols = PreproccessingOfCrossSection(true, Math.PI / 2, out _, out _);
+            List<CurviLinearPolygon> CLPols_2 = PreproccessingOfCrossSection(true, 0, out _, out _);
 
 
             double E_diff;
@@ -4394,13 +4375,13 @@ namespace SectionAnalysis
         /// </summary>
         Point PlasticModuliAndPlasticCenter(out double Wply, out double Wplz)
         {
-            CLPols_PlasticModuli = PreproccessingOfCrossSection(true, 0, out double dummy_1, out double dummy_2);
+            CLPols_PlasticModuli = PreproccessingOfCrossSection(true, 0, out _, out _);
 
             BrentRootFinder brt1 = new BrentRootFinder();
             StressResultants strresultants = new StressResultants();
 
 
-            double StratinValue_where_yieldForceIsZero = 0;
+            double y_where_yieldForceIsZero = 0;
 
             foreach (CurviLinearPolygon clp in CLPols_PlasticModuli)
             {
@@ -4409,13 +4390,13 @@ namespace SectionAnalysis
 
             // Bracketed between the top and bottom extremes of the section just preprocessed.
             // CalcAxialForceError reads CLPols_PlasticModuli, so it must be set first.
-            brt1.zbrent(CalcAxialForceError, zUp, zDown, out StratinValue_where_yieldForceIsZero);
+            brt1.zbrent(CalcAxialForceError, zUp, zDown, out y_where_yieldForceIsZero);
             foreach (CurviLinearPolygon clp in CLPols_PlasticModuli)
             {
                 clp.YtoBreak = new List<double>();
-                if (StratinValue_where_yieldForceIsZero > clp.Point2.y && StratinValue_where_yieldForceIsZero < clp.Point3.y)
+                if (y_where_yieldForceIsZero > clp.Point2.y && y_where_yieldForceIsZero < clp.Point3.y)
                 {
-                    clp.YtoBreak.Add(StratinValue_where_yieldForceIsZero);
+                    clp.YtoBreak.Add(y_where_yieldForceIsZero);
                 }
             }
 
@@ -4446,7 +4427,7 @@ namespace SectionAnalysis
                 }
                 if (Area == 0) continue; // zero-height piece left at a bar's centre: 0/0 above
 
-                if (clp.Point1.y > StratinValue_where_yieldForceIsZero || clp.Point3.y > StratinValue_where_yieldForceIsZero)
+                if (clp.Point1.y > y_where_yieldForceIsZero || clp.Point3.y > y_where_yieldForceIsZero)
                 {
                     double yieldStress = Area * analysisModel.Materials[clp.MaterialIndex].FindYieldStress();
                     sum1 += yieldStress * dist_fromZeroToCentroid;
@@ -4469,7 +4450,7 @@ namespace SectionAnalysis
 
 
 
-            double StratinValue_where_yieldForceIsZero_2 = 0;
+            double y_where_yieldForceIsZero_2 = 0;
             double sum11, sum22, sum33, sum44, sum55, sum66, y_cp_Mz11, y_cp_Mz22;
             sum11 = 0;
             sum22 = 0;
@@ -4478,19 +4459,19 @@ namespace SectionAnalysis
             sum55 = 0;
             sum66 = 0;
 
-            CLPols_PlasticModuli = PreproccessingOfCrossSection(true, Math.PI / 2, out dummy_1, out dummy_2);
+            CLPols_PlasticModuli = PreproccessingOfCrossSection(true, Math.PI / 2, out _, out _);
             foreach (CurviLinearPolygon clp in CLPols_PlasticModuli)
             {
                 clp.IsReinforcementAndHandleAsConcLoad = false;
             }
 
-            brt1.zbrent(CalcAxialForceError, zUp, zDown, out StratinValue_where_yieldForceIsZero_2);
+            brt1.zbrent(CalcAxialForceError, zUp, zDown, out y_where_yieldForceIsZero_2);
             foreach (CurviLinearPolygon clp in CLPols_PlasticModuli)
             {
                 clp.YtoBreak = new List<double>();
-                if (StratinValue_where_yieldForceIsZero_2 > clp.Point2.y && StratinValue_where_yieldForceIsZero_2 < clp.Point3.y)
+                if (y_where_yieldForceIsZero_2 > clp.Point2.y && y_where_yieldForceIsZero_2 < clp.Point3.y)
                 {
-                    clp.YtoBreak.Add(StratinValue_where_yieldForceIsZero_2);
+                    clp.YtoBreak.Add(y_where_yieldForceIsZero_2);
                 }
             }
 
@@ -4512,7 +4493,7 @@ namespace SectionAnalysis
                 }
                 if (Area == 0) continue; // zero-height piece left at a bar's centre: 0/0 above
 
-                if (clp.Point1.y > StratinValue_where_yieldForceIsZero_2 || clp.Point3.y > StratinValue_where_yieldForceIsZero_2)
+                if (clp.Point1.y > y_where_yieldForceIsZero_2 || clp.Point3.y > y_where_yieldForceIsZero_2)
                 {
                     double yieldStress = Area * analysisModel.Materials[clp.MaterialIndex].FindYieldStress();
                     sum11 += yieldStress * dist_fromZeroToCentroid;
@@ -4531,7 +4512,7 @@ namespace SectionAnalysis
             y_cp_Mz11 = (sum11) / (sum22);
             y_cp_Mz22 = (sum44) / (sum55);
             Wplz = sum33 * y_cp_Mz11 - sum66 * y_cp_Mz22;
-            return new Point(-StratinValue_where_yieldForceIsZero_2, StratinValue_where_yieldForceIsZero);
+            return new Point(-y_where_yieldForceIsZero_2, y_where_yieldForceIsZero);
         }
 
         /// <summary>
