@@ -255,35 +255,34 @@ Imports GeneralTools
     ''' exactly, so values that differ only by rounding count as different.
     ''' </summary>
     Public Overloads Function DeepEquals(v As CalculationParameters) As Boolean Implements IDeepEquals(Of CalculationParameters).DeepEquals
-        Dim comp = v
         Dim equalBaseMaterial As Boolean
         ' Two missing materials count as equal and one missing material as unequal. The material's
         ' own DeepEquals is used only when both are present.
-        If comp.BaseMaterialForInertiaCalc Is Nothing And BaseMaterialForInertiaCalc Is Nothing Then
+        If v.BaseMaterialForInertiaCalc Is Nothing And BaseMaterialForInertiaCalc Is Nothing Then
             equalBaseMaterial = True
-        ElseIf comp.BaseMaterialForInertiaCalc Is Nothing Or BaseMaterialForInertiaCalc Is Nothing Then
+        ElseIf v.BaseMaterialForInertiaCalc Is Nothing Or BaseMaterialForInertiaCalc Is Nothing Then
             equalBaseMaterial = False
         Else
-            equalBaseMaterial = comp.BaseMaterialForInertiaCalc.DeepEquals(BaseMaterialForInertiaCalc)
+            equalBaseMaterial = v.BaseMaterialForInertiaCalc.DeepEquals(BaseMaterialForInertiaCalc)
         End If
-        Return comp.de = de AndAlso
-            comp.dphi = dphi AndAlso
-            comp.MaxIterations = MaxIterations AndAlso
-            comp.RelativeTargetError = RelativeTargetError AndAlso
-            comp.HandleReinforcementsAsPoints = HandleReinforcementsAsPoints AndAlso
-            comp.UtilizationLimit_RCDesign = UtilizationLimit_RCDesign AndAlso
-            comp.InteractionSteps_Region1_RCDesign = InteractionSteps_Region1_RCDesign AndAlso
-            comp.InteractionSteps_Region2_RCDesign = InteractionSteps_Region2_RCDesign AndAlso
-            comp.InteractionSteps_Region3_RCDesign = InteractionSteps_Region3_RCDesign AndAlso
-            comp.InteractionSteps_Region4_RCDesign = InteractionSteps_Region4_RCDesign AndAlso
-            comp.InteractionSteps_Region5_RCDesign = InteractionSteps_Region5_RCDesign AndAlso
-            comp.Interaction_RC_code_thetaIterations = Interaction_RC_code_thetaIterations AndAlso
-            comp.Interaction_general_thetaIterations = Interaction_general_thetaIterations AndAlso
-            comp.Interaction_general_iterations_tension = Interaction_general_iterations_tension AndAlso
-            comp.Interaction_general_iterations_compression = Interaction_general_iterations_compression AndAlso
-            comp.UseGeometricPropertiesForInetriaCalc = UseGeometricPropertiesForInetriaCalc AndAlso
+        Return v.de = de AndAlso
+            v.dphi = dphi AndAlso
+            v.MaxIterations = MaxIterations AndAlso
+            v.RelativeTargetError = RelativeTargetError AndAlso
+            v.HandleReinforcementsAsPoints = HandleReinforcementsAsPoints AndAlso
+            v.UtilizationLimit_RCDesign = UtilizationLimit_RCDesign AndAlso
+            v.InteractionSteps_Region1_RCDesign = InteractionSteps_Region1_RCDesign AndAlso
+            v.InteractionSteps_Region2_RCDesign = InteractionSteps_Region2_RCDesign AndAlso
+            v.InteractionSteps_Region3_RCDesign = InteractionSteps_Region3_RCDesign AndAlso
+            v.InteractionSteps_Region4_RCDesign = InteractionSteps_Region4_RCDesign AndAlso
+            v.InteractionSteps_Region5_RCDesign = InteractionSteps_Region5_RCDesign AndAlso
+            v.Interaction_RC_code_thetaIterations = Interaction_RC_code_thetaIterations AndAlso
+            v.Interaction_general_thetaIterations = Interaction_general_thetaIterations AndAlso
+            v.Interaction_general_iterations_tension = Interaction_general_iterations_tension AndAlso
+            v.Interaction_general_iterations_compression = Interaction_general_iterations_compression AndAlso
+            v.UseGeometricPropertiesForInetriaCalc = UseGeometricPropertiesForInetriaCalc AndAlso
             equalBaseMaterial AndAlso
-            comp.LoadsApplicationPoint = LoadsApplicationPoint
+            v.LoadsApplicationPoint = LoadsApplicationPoint
     End Function
 
 End Class
@@ -399,15 +398,14 @@ End Class
     ''' fields are not compared here; the overloads below add them.
     ''' </summary>
     Public Overridable Overloads Function DeepEquals(v As MaterialBaseClass) As Boolean Implements IDeepEquals(Of MaterialBaseClass).DeepEquals
-        Dim comp = v
-        Return comp.units.DeepEquals(units) AndAlso
-                   comp.NameUI = NameUI AndAlso
-                   comp.Type = Type AndAlso
-                   comp.Notes = Notes AndAlso
-                   comp.AssignedToEntity = AssignedToEntity AndAlso
-                   comp.Color = Color AndAlso
-                   comp.AllowStrainsOutsideCurve = AllowStrainsOutsideCurve AndAlso
-                   comp.IsDefault = IsDefault
+        Return v.units.DeepEquals(units) AndAlso
+                   v.NameUI = NameUI AndAlso
+                   v.Type = Type AndAlso
+                   v.Notes = Notes AndAlso
+                   v.AssignedToEntity = AssignedToEntity AndAlso
+                   v.Color = Color AndAlso
+                   v.AllowStrainsOutsideCurve = AllowStrainsOutsideCurve AndAlso
+                   v.IsDefault = IsDefault
     End Function
 
 End Class
@@ -461,9 +459,8 @@ End Class
     ''' Segments are compared with Tools.CompareLists only after the base fields match.
     ''' </summary>
     Public Overloads Function DeepEquals(v As OtherMaterial) As Boolean Implements IDeepEquals(Of OtherMaterial).DeepEquals
-        Dim comp = v
         Return MyBase.DeepEquals(v) AndAlso
-            Tools.CompareLists(comp.Segments, Segments)
+            Tools.CompareLists(v.Segments, Segments)
     End Function
 
     ''' <summary>
@@ -627,16 +624,15 @@ End Class
     End Function
 
     Public Overloads Function DeepEquals(v As Material_Segment) As Boolean Implements IDeepEquals(Of Material_Segment).DeepEquals
-        Dim comp = v
-        Return comp.e3 = e3 AndAlso
-            comp.e4 = e4 AndAlso
-            comp.s3 = s3 AndAlso
-            comp.s4 = s4 AndAlso
-            comp.eEnd = eEnd AndAlso
-            comp.eStart = eStart AndAlso
-            comp.sStart = sStart AndAlso
-            comp.sEnd = sEnd AndAlso
-            comp.Type = Type
+        Return v.e3 = e3 AndAlso
+            v.e4 = e4 AndAlso
+            v.s3 = s3 AndAlso
+            v.s4 = s4 AndAlso
+            v.eEnd = eEnd AndAlso
+            v.eStart = eStart AndAlso
+            v.sStart = sStart AndAlso
+            v.sEnd = sEnd AndAlso
+            v.Type = Type
     End Function
 
 End Class

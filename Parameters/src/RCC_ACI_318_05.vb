@@ -74,10 +74,9 @@ Public Class RCC_ACI_318_05
     ''' Equal only when the base comparison holds and both the stirrup and frame types match.
     ''' </summary>
     Public Overloads Function DeepEquals(v As RCC_ACI_318_05) As Boolean Implements GeneralTools.IDeepEquals(Of RCC_ACI_318_05).DeepEquals
-        Dim comp = CType(v, RCC_ACI_318_05)
         Return MyBase.DeepEquals(v) AndAlso
-            comp.StirrupType = StirrupType AndAlso
-            comp.FrameType = FrameType
+            v.StirrupType = StirrupType AndAlso
+            v.FrameType = FrameType
     End Function
 
 End Class

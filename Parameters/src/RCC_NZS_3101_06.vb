@@ -53,9 +53,8 @@ Public Class RCC_NZS_3101_06
 
     Public Overloads Function DeepEquals(v As RCC_NZS_3101_06) As Boolean Implements GeneralTools.IDeepEquals(Of RCC_NZS_3101_06).DeepEquals
         ' Equal only when the base comparison holds and the ductility class matches.
-        Dim comp = CType(v, RCC_NZS_3101_06)
         Return MyBase.DeepEquals(v) AndAlso
-            comp.DuctilityClass = DuctilityClass
+            v.DuctilityClass = DuctilityClass
     End Function
 
 End Class

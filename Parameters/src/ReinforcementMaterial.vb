@@ -55,12 +55,11 @@ Public Class ReinforcementMaterial
     End Function
 
     Public Overloads Function DeepEquals(v As ReinforcementMaterial) As Boolean Implements GeneralTools.IDeepEquals(Of ReinforcementMaterial).DeepEquals
-        Dim comp = CType(v, ReinforcementMaterial)
         ' fy is compared with exact Double equality, so values that differ only by rounding count
         ' as different.
         Return MyBase.DeepEquals(v) AndAlso
-            comp.Regulation = Regulation AndAlso
-            comp.fy = fy
+            v.Regulation = Regulation AndAlso
+            v.fy = fy
     End Function
 
 End Class

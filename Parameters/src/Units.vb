@@ -495,20 +495,19 @@ Public Class Units : Inherits NotifyPropertyChangedClass
     ''' argument throws when its Type is read.
     ''' </summary>
     Public Function DeepEquals(v As Units) As Boolean Implements IDeepEquals(Of Units).DeepEquals
-        Dim o = v
-        Return (o.Type = Me.Type) AndAlso
-                (o.Length = Me.Length) AndAlso
-                (o.Force = Me.Force) AndAlso
-                (o.Area = Me.Area) AndAlso
-                (o.ElastisityModulus.SameTo(Me.ElastisityModulus)) AndAlso
-                (o.FirstInertiaMoment = Me.FirstInertiaMoment) AndAlso
-                (o.Moment_Force = Me.Moment_Force) AndAlso
-                (o.Moment_Length = Me.Moment_Length) AndAlso
-                (o.RebarArea = Me.RebarArea) AndAlso
-                (o.RebarDiameter = Me.RebarDiameter) AndAlso
-                (o.SecondInertiaMoment = Me.SecondInertiaMoment) AndAlso
-                (o.SectionModuli = Me.SectionModuli) AndAlso
-                (o.Stress.SameTo(Me.Stress))
+        Return (v.Type = Me.Type) AndAlso
+                (v.Length = Me.Length) AndAlso
+                (v.Force = Me.Force) AndAlso
+                (v.Area = Me.Area) AndAlso
+                (v.ElastisityModulus.SameTo(Me.ElastisityModulus)) AndAlso
+                (v.FirstInertiaMoment = Me.FirstInertiaMoment) AndAlso
+                (v.Moment_Force = Me.Moment_Force) AndAlso
+                (v.Moment_Length = Me.Moment_Length) AndAlso
+                (v.RebarArea = Me.RebarArea) AndAlso
+                (v.RebarDiameter = Me.RebarDiameter) AndAlso
+                (v.SecondInertiaMoment = Me.SecondInertiaMoment) AndAlso
+                (v.SectionModuli = Me.SectionModuli) AndAlso
+                (v.Stress.SameTo(Me.Stress))
 
     End Function
 

@@ -817,7 +817,6 @@ Public Class UserViewOptions
     ''' AxesConvention or fonts may be Nothing either.
     ''' </summary>
     Overloads Function DeepEquals(v As UserViewOptions) As Boolean Implements IDeepEquals(Of UserViewOptions).DeepEquals
-        Dim v2 As UserViewOptions = v
         ' Colours go through Color.Equals, which also compares whether a colour is a named one. So
         ' Color.Red and Color.FromArgb(255, 0, 0) count as different even though they draw the
         ' same pixels. Fonts go through Font.Equals, which compares family, size, style and unit
@@ -825,62 +824,62 @@ Public Class UserViewOptions
         ' GridDistance and ReinfLinesCover use exact Double equality, so a value computed as 0.1 +
         ' 0.2 does not equal a stored 0.3.
         DeepEquals =
-            v2.AxesConvention.DeepEquals(Me.AxesConvention) AndAlso
-            v2.GridDistance = Me.GridDistance AndAlso
-            v2.ReinfLinesCover = Me.ReinfLinesCover AndAlso
-            v2.UnscaledReinforcementDiameterPixels = Me.UnscaledReinforcementDiameterPixels AndAlso
-            v2.ShowReinforcementWithScale = Me.ShowReinforcementWithScale AndAlso
-            v2.SnapCircleRadiusPixels = Me.SnapCircleRadiusPixels AndAlso
-            v2.ZoomStep_pixels = Me.ZoomStep_pixels AndAlso
-            v2.GraphThickness = Me.GraphThickness AndAlso
-            v2.ReinforcementNumberFont.Equals(Me.ReinforcementNumberFont) AndAlso
-            v2.RulerUnitsFont.Equals(Me.RulerUnitsFont) AndAlso
-            v2.DimensionLineTextFont.Equals(Me.DimensionLineTextFont) AndAlso
-            v2.InertiaTextFont.Equals(Me.InertiaTextFont) AndAlso
-            v2.LabelTextFont.Equals(Me.LabelTextFont) AndAlso
-            v2.GraphTitleFont.Equals(Me.GraphTitleFont) AndAlso
-            v2.xAxisFont.Equals(Me.xAxisFont) AndAlso
-            v2.yAxisFont.Equals(Me.yAxisFont) AndAlso
-            v2.xAxisValuesFont.Equals(Me.xAxisValuesFont) AndAlso
-            v2.yAxisValuesFont.Equals(Me.yAxisValuesFont) AndAlso
-                v2.InputGeometryPointsColor.Equals(Me.InputGeometryPointsColor) AndAlso
-            v2.CurrentPointColor.Equals(Me.CurrentPointColor) AndAlso
-            v2.CrossColor.Equals(Me.CrossColor) AndAlso
-            v2.IntersectionColor.Equals(Me.IntersectionColor) AndAlso
-            v2.MidPointsColor.Equals(Me.MidPointsColor) AndAlso
-            v2.AxesColor.Equals(Me.AxesColor) AndAlso
-            v2.GridColor.Equals(Me.GridColor) AndAlso
-            v2.RulerColor.Equals(Me.RulerColor) AndAlso
-            v2.RulerUnitsColor.Equals(Me.RulerUnitsColor) AndAlso
-            v2.EdgeFigureColor.Equals(Me.EdgeFigureColor) AndAlso
-            v2.ResultantsColor.Equals(Me.ResultantsColor) AndAlso
-            v2.NAColor.Equals(Me.NAColor) AndAlso
-            v2.cover_Color.Equals(Me.cover_Color) AndAlso
-            v2.arcCenters_Color.Equals(Me.arcCenters_Color) AndAlso
-            v2.HelpPointsColor.Equals(Me.HelpPointsColor) AndAlso
-            v2.BackgroundColor1.Equals(Me.BackgroundColor1) AndAlso
-            v2.BackgroundColor2.Equals(Me.BackgroundColor2) AndAlso
-            v2.CentroidAxesColor.Equals(Me.CentroidAxesColor) AndAlso
-            v2.CentroidTextColor.Equals(Me.CentroidTextColor) AndAlso
-            v2.PrincipalAxesColor.Equals(Me.PrincipalAxesColor) AndAlso
-            v2.InertiaEllipseColor.Equals(Me.InertiaEllipseColor) AndAlso
-            v2.PrincipalSystemAngleColor.Equals(Me.PrincipalSystemAngleColor) AndAlso
-            v2.ReinforcementNumberColor.Equals(Me.ReinforcementNumberColor) AndAlso
-            v2.SelectionColor.Equals(Me.SelectionColor) AndAlso
-            v2.CurrentStressStrainColor.Equals(Me.CurrentStressStrainColor) AndAlso
-            v2.LabelLineColor.Equals(Me.LabelLineColor) AndAlso
-            v2.LabelSelectedLineColor.Equals(Me.LabelSelectedLineColor) AndAlso
-            v2.LabelTextColor.Equals(Me.LabelTextColor) AndAlso
-            v2.LabelSelectedTextColor.Equals(Me.LabelSelectedTextColor) AndAlso
-            v2.DimLineColor.Equals(Me.DimLineColor) AndAlso
-            v2.SelectedDimLineColor.Equals(Me.SelectedDimLineColor) AndAlso
-            v2.DimLineTextColor.Equals(Me.DimLineTextColor) AndAlso
-            v2.SelectedDimLineTextColor.Equals(Me.SelectedDimLineTextColor) AndAlso
-            v2.InformationTextColor.Equals(Me.InformationTextColor) AndAlso
-            v2.ChartPaneBackColor1.Equals(Me.ChartPaneBackColor1) AndAlso
-            v2.ChartPaneBackColor2.Equals(Me.ChartPaneBackColor2) AndAlso
-            v2.ChartAxesBackColor1.Equals(Me.ChartAxesBackColor1) AndAlso
-            v2.ChartAxesBackColor2.Equals(Me.ChartAxesBackColor2)
+            v.AxesConvention.DeepEquals(Me.AxesConvention) AndAlso
+            v.GridDistance = Me.GridDistance AndAlso
+            v.ReinfLinesCover = Me.ReinfLinesCover AndAlso
+            v.UnscaledReinforcementDiameterPixels = Me.UnscaledReinforcementDiameterPixels AndAlso
+            v.ShowReinforcementWithScale = Me.ShowReinforcementWithScale AndAlso
+            v.SnapCircleRadiusPixels = Me.SnapCircleRadiusPixels AndAlso
+            v.ZoomStep_pixels = Me.ZoomStep_pixels AndAlso
+            v.GraphThickness = Me.GraphThickness AndAlso
+            v.ReinforcementNumberFont.Equals(Me.ReinforcementNumberFont) AndAlso
+            v.RulerUnitsFont.Equals(Me.RulerUnitsFont) AndAlso
+            v.DimensionLineTextFont.Equals(Me.DimensionLineTextFont) AndAlso
+            v.InertiaTextFont.Equals(Me.InertiaTextFont) AndAlso
+            v.LabelTextFont.Equals(Me.LabelTextFont) AndAlso
+            v.GraphTitleFont.Equals(Me.GraphTitleFont) AndAlso
+            v.xAxisFont.Equals(Me.xAxisFont) AndAlso
+            v.yAxisFont.Equals(Me.yAxisFont) AndAlso
+            v.xAxisValuesFont.Equals(Me.xAxisValuesFont) AndAlso
+            v.yAxisValuesFont.Equals(Me.yAxisValuesFont) AndAlso
+                v.InputGeometryPointsColor.Equals(Me.InputGeometryPointsColor) AndAlso
+            v.CurrentPointColor.Equals(Me.CurrentPointColor) AndAlso
+            v.CrossColor.Equals(Me.CrossColor) AndAlso
+            v.IntersectionColor.Equals(Me.IntersectionColor) AndAlso
+            v.MidPointsColor.Equals(Me.MidPointsColor) AndAlso
+            v.AxesColor.Equals(Me.AxesColor) AndAlso
+            v.GridColor.Equals(Me.GridColor) AndAlso
+            v.RulerColor.Equals(Me.RulerColor) AndAlso
+            v.RulerUnitsColor.Equals(Me.RulerUnitsColor) AndAlso
+            v.EdgeFigureColor.Equals(Me.EdgeFigureColor) AndAlso
+            v.ResultantsColor.Equals(Me.ResultantsColor) AndAlso
+            v.NAColor.Equals(Me.NAColor) AndAlso
+            v.cover_Color.Equals(Me.cover_Color) AndAlso
+            v.arcCenters_Color.Equals(Me.arcCenters_Color) AndAlso
+            v.HelpPointsColor.Equals(Me.HelpPointsColor) AndAlso
+            v.BackgroundColor1.Equals(Me.BackgroundColor1) AndAlso
+            v.BackgroundColor2.Equals(Me.BackgroundColor2) AndAlso
+            v.CentroidAxesColor.Equals(Me.CentroidAxesColor) AndAlso
+            v.CentroidTextColor.Equals(Me.CentroidTextColor) AndAlso
+            v.PrincipalAxesColor.Equals(Me.PrincipalAxesColor) AndAlso
+            v.InertiaEllipseColor.Equals(Me.InertiaEllipseColor) AndAlso
+            v.PrincipalSystemAngleColor.Equals(Me.PrincipalSystemAngleColor) AndAlso
+            v.ReinforcementNumberColor.Equals(Me.ReinforcementNumberColor) AndAlso
+            v.SelectionColor.Equals(Me.SelectionColor) AndAlso
+            v.CurrentStressStrainColor.Equals(Me.CurrentStressStrainColor) AndAlso
+            v.LabelLineColor.Equals(Me.LabelLineColor) AndAlso
+            v.LabelSelectedLineColor.Equals(Me.LabelSelectedLineColor) AndAlso
+            v.LabelTextColor.Equals(Me.LabelTextColor) AndAlso
+            v.LabelSelectedTextColor.Equals(Me.LabelSelectedTextColor) AndAlso
+            v.DimLineColor.Equals(Me.DimLineColor) AndAlso
+            v.SelectedDimLineColor.Equals(Me.SelectedDimLineColor) AndAlso
+            v.DimLineTextColor.Equals(Me.DimLineTextColor) AndAlso
+            v.SelectedDimLineTextColor.Equals(Me.SelectedDimLineTextColor) AndAlso
+            v.InformationTextColor.Equals(Me.InformationTextColor) AndAlso
+            v.ChartPaneBackColor1.Equals(Me.ChartPaneBackColor1) AndAlso
+            v.ChartPaneBackColor2.Equals(Me.ChartPaneBackColor2) AndAlso
+            v.ChartAxesBackColor1.Equals(Me.ChartAxesBackColor1) AndAlso
+            v.ChartAxesBackColor2.Equals(Me.ChartAxesBackColor2)
     End Function
 
 
