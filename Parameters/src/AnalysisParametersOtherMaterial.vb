@@ -282,7 +282,7 @@ Public Class AnalysisParametersOtherMaterial
     ''' and in DeepEquals. Otherwise copies lose it and comparisons miss it.
     ''' </summary>
     Public Function Clone() As AnalysisParametersOtherMaterial
-        Dim newObject As New AnalysisParametersOtherMaterial With {
+        Return New AnalysisParametersOtherMaterial With {
             .MaterialName = Me.MaterialName,
             .PartialSafetyFactor = Me.PartialSafetyFactor,
             .UseWholeStressStrainCurve = Me.UseWholeStressStrainCurve,
@@ -302,7 +302,6 @@ Public Class AnalysisParametersOtherMaterial
             .DefinedPointNegativeStrainFromFiberUnderMostNegativeStrain = Me.DefinedPointNegativeStrainFromFiberUnderMostNegativeStrain,
             .NegativeStrainLimit = Me.NegativeStrainLimit
         }
-        Return newObject
     End Function
 
     ''' <summary>

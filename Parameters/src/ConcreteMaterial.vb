@@ -94,7 +94,7 @@ Public Class ConcreteMaterial
     Public Overloads Function Clone() As ConcreteMaterial
         ' Only the properties listed here are copied. Anything else on the base class keeps
         ' the value the constructor gives it.
-        Dim newObject As New ConcreteMaterial() With {
+        Return New ConcreteMaterial() With {
             .units = Me.units.Clone(), ' this has to be the first line
             .Regulation = Me.Regulation,
             .NameUI = Me.NameUI,
@@ -108,7 +108,6 @@ Public Class ConcreteMaterial
             .Euser = Me.Euser,
             .UserDefinedElasticityModulus = Me.UserDefinedElasticityModulus
         }
-        Return newObject
     End Function
 
     ''' <summary>

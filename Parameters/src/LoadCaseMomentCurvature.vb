@@ -123,7 +123,7 @@ Public Class LoadCaseMomentCurvature
   ''' </summary>
   Public Overrides Function Clone() As Loadcase
 
-    Dim l As New LoadCaseMomentCurvature With
+    Return New LoadCaseMomentCurvature With
       {
       .Name = Name,
       .AnalysisParamsName = AnalysisParamsName,
@@ -134,8 +134,6 @@ Public Class LoadCaseMomentCurvature
       .Type = Type,
       .Variation = Variation
       }
-
-    Return l
   End Function
 
   ''' <summary>

@@ -141,7 +141,7 @@ Public Class ReinforcementCheckResultsForLC
     End Sub
 
     Public Function Clone() As ReinforcementCheckResultsForLC
-        Dim cloned_RF_Check As New ReinforcementCheckResultsForLC(LoadCaseName) With
+        Return New ReinforcementCheckResultsForLC(LoadCaseName) With
              {
             .Ratio = Ratio,
             .outside_axial_force_limits = outside_axial_force_limits,
@@ -151,7 +151,6 @@ Public Class ReinforcementCheckResultsForLC
             .UnderTension = UnderTension,
             .UnderCompression = UnderCompression
             }
-        Return cloned_RF_Check
     End Function
 End Class
 
@@ -325,7 +324,7 @@ Public Class InertiaData
     ''' and throws on Nothing.
     ''' </summary>
     Public Function Clone() As InertiaData
-        Dim new_inertia_data As New InertiaData() With {
+        Return New InertiaData() With {
             .A = A,
             .Iy = Iy,
             .Iz = Iz,
@@ -347,6 +346,5 @@ Public Class InertiaData
             .Wply = Wply,
             .Wplz = Wplz
         }
-        Return new_inertia_data
     End Function
 End Class
