@@ -511,21 +511,21 @@ Public Class ParabolicMaterial
             End If
 
             If canTakeTension Then
-                Dim Einit_n As Double = UnitsConverter.ConvertStress(Einit_pos, units.ElastisityModulus, units.Stress)
+                Dim Einit_p As Double = UnitsConverter.ConvertStress(Einit_pos, units.ElastisityModulus, units.Stress)
                 ' B is the initial slope, and A makes the curve reach (emax, StressAt_emax): A
                 ' = (σ - B·emax) / emax². Example: Einit = 30000, emax = 0.003 and σ = 60 give
                 ' A ≈ -3333333, and at x0 = 0.0015 the curve gives -7.5 + 45 = 37.5. An emax
                 ' of zero, the field's default, divides by zero in Double arithmetic and
                 ' yields Infinity or NaN, not an exception.
-                Dim A_n As Double = (StressAt_emax - Einit_n * emax) / emax ^ 2
+                Dim A_p As Double = (StressAt_emax - Einit_p * emax) / emax ^ 2
 
-                Dim B_n As Double = Einit_n
-                Dim x0_n As Double = emax / 2
+                Dim B_p As Double = Einit_p
+                Dim x0_p As Double = emax / 2
                 ' quadratic y values
-                Dim y0_n As Double = A_n * x0_n ^ 2 + B_n * x0_n
+                Dim y0_p As Double = A_p * x0_p ^ 2 + B_p * x0_p
                 ' The segment gets both ends plus the point at half the strain, and three
                 ' points fix the parabola.
-                Dim segment1 As New Material_Segment(Material_Segment.SegmentType.Quadratic, 0, 0, emax, StressAt_emax, x0_n, y0_n, 0, 0)
+                Dim segment1 As New Material_Segment(Material_Segment.SegmentType.Quadratic, 0, 0, emax, StressAt_emax, x0_p, y0_p, 0, 0)
                 .Add(segment1)
             End If
         End With

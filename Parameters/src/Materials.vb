@@ -1044,12 +1044,12 @@ End Class
                 Dim sfail = UnitsConverter.ConvertStress(Me.ey_pos * Me.E1_pos, Me.units.ElastisityModulus, Me.units.Stress)
                 ' With ey_pos = 0.002, E1_pos = 200000, emax = 0.01 and E2_pos = 2000, this gives
                 ' 400 + 0.008 × 2000 = 416 before conversion.
-                Dim suspire = UnitsConverter.ConvertStress(Me.ey_pos * Me.E1_pos + (Me.emax - Me.ey_pos) * Me.E2_pos, Me.units.ElastisityModulus, Me.units.Stress)
+                Dim su_pos = UnitsConverter.ConvertStress(Me.ey_pos * Me.E1_pos + (Me.emax - Me.ey_pos) * Me.E2_pos, Me.units.ElastisityModulus, Me.units.Stress)
 
                 Dim newsegtens As New Material_Segment(Material_Segment.SegmentType.Linear, 0, 0, Me.ey_pos, sy_pos)
                 .Add(newsegtens)
 
-                Dim newsegtensend = New Material_Segment(Material_Segment.SegmentType.Linear, Me.ey_pos, sfail, Me.emax, suspire)
+                Dim newsegtensend = New Material_Segment(Material_Segment.SegmentType.Linear, Me.ey_pos, sfail, Me.emax, su_pos)
                 .Add(newsegtensend)
             End If
         End With
