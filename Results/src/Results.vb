@@ -29,9 +29,9 @@ Imports Geometry
     ''' </summary>
     Public Function Clone() As InteractionResults
 
-        Dim newLoadCase As New InteractionResults(LoadCaseName)
+        Dim newResults As New InteractionResults(LoadCaseName)
 
-        With newLoadCase
+        With newResults
 
             .Type = Type
 
@@ -53,7 +53,7 @@ Imports Geometry
 
         End With
 
-        Return newLoadCase
+        Return newResults
 
     End Function
 
@@ -327,9 +327,9 @@ End Class
 
     Public Function Clone() As MomentForce_CurvatureStrainResults
 
-        Dim newLoadCase As New MomentForce_CurvatureStrainResults(LoadCaseName)
+        Dim newResults As New MomentForce_CurvatureStrainResults(LoadCaseName)
 
-        With newLoadCase
+        With newResults
 
             .values = New List(Of SingleMomentForce_CurvatureStrainCurve)
             ' The constructor does not create values, so Clone throws if it is still Nothing.
@@ -339,7 +339,7 @@ End Class
 
         End With
 
-        Return newLoadCase
+        Return newResults
 
     End Function
 
