@@ -165,7 +165,7 @@ Public Class InteractionResultsForm
         Dim yValue As Double
         Dim values_x, values_y As List(Of Double)
         Dim yPhi_values As List(Of Double)
-        Dim x1, x2, y1, y2, philim1, philim2 As Double
+        Dim x1, x2, y1, y2, xFound, yFound As Double
         Dim phi1, phi2 As Double
         Dim phiOut As Double
         Dim resOut As Results.InteractionResults
@@ -218,8 +218,8 @@ Public Class InteractionResultsForm
                     Dim dist As Double = Math.Abs(pt2.Y - pt1.Y)
                     If dist < distMin Then
                         distMin = dist
-                        philim1 = xPosition
-                        philim2 = yPosition
+                        xFound = xPosition
+                        yFound = yPosition
                         yValue = y1 + (y2 - y1) / (x2 - x1) * (xPosition - x1)
                         If codeBased Then
                             ' The safety factor is interpolated along the same segment, by the
@@ -234,8 +234,8 @@ Public Class InteractionResultsForm
 
         Next
 
-        xPosition = philim1
-        yPosition = philim2
+        xPosition = xFound
+        yPosition = yFound
         ' This empties the whole GraphObjList, not just the previous guides, so any other object
         ' on the pane is removed on each cursor move.
         ZedGraphControl1.GraphPane.GraphObjList.Clear()
