@@ -791,16 +791,16 @@ Public Class OtherMaterialGeneralForm
         ' Outside the overall strain range of the curve, no guides or text are shown.
         If x >= currentMaterial.Segments(0).eStart And x <= currentMaterial.Segments(currentMaterial.Segments.Count - 1).eEnd Then
 
-            Dim startY As Double = ZedGraphControl1.GraphPane.XAxis.Scale.Min
-            Dim startX As Double = ZedGraphControl1.GraphPane.YAxis.Scale.Min
+            Dim xAxisMinimum As Double = ZedGraphControl1.GraphPane.XAxis.Scale.Min
+            Dim yAxisMinimum As Double = ZedGraphControl1.GraphPane.YAxis.Scale.Min
 
             ' Vertical guide from the bottom of the Y scale up to the curve.
-            Dim l1 As ZedGraph.LineObj = New ZedGraph.ArrowObj(Drawing.Color.Black, 0, x, startX, x, y2)
+            Dim l1 As ZedGraph.LineObj = New ZedGraph.ArrowObj(Drawing.Color.Black, 0, x, yAxisMinimum, x, y2)
             l1.Line.Style = Drawing2D.DashStyle.Dash
             ZedGraphControl1.GraphPane.GraphObjList.Add(l1)
 
             ' Horizontal guide from the left of the X scale across to the curve.
-            Dim l2 As ZedGraph.LineObj = New ZedGraph.ArrowObj(Drawing.Color.Black, 0, startY, y2, x, y2)
+            Dim l2 As ZedGraph.LineObj = New ZedGraph.ArrowObj(Drawing.Color.Black, 0, xAxisMinimum, y2, x, y2)
             l2.Line.Style = Drawing2D.DashStyle.Dash
             ZedGraphControl1.GraphPane.GraphObjList.Add(l2)
 
@@ -1296,21 +1296,21 @@ Public Class OtherMaterialGeneralForm
 
             For i As Integer = 1 To currentMaterial.Segments.Count - 1
 
-                Dim previousSection As Material_Segment = currentMaterial.Segments(i - 1)
-                Dim currentSection As Material_Segment = currentMaterial.Segments(i)
+                Dim previousSegment As Material_Segment = currentMaterial.Segments(i - 1)
+                Dim currentSegment As Material_Segment = currentMaterial.Segments(i)
 
                 DataGridView1(1, i).ErrorText = ""
                 DataGridView1(2, i).ErrorText = ""
 
                 ' Exact floating-point equality is required. Example: an end strain of 0.0035
                 ' followed by a start of 0.00350000001 is flagged.
-                If currentSection.eStart <> previousSection.eEnd Then
+                If currentSegment.eStart <> previousSegment.eEnd Then
 
                     DataGridView1(1, i).ErrorText = "Strain should be equal to the last segment's ending strain."
                     ErrorProvider1.SetError(GroupBox1, "Errors in cell values.")
 
                 End If
-                If currentSection.sStart <> previousSection.sEnd Then
+                If currentSegment.sStart <> previousSegment.sEnd Then
 
                     DataGridView1(2, i).ErrorText = "Stress should be equal to the last segment's ending stress."
                     ErrorProvider1.SetError(GroupBox1, "Errors in cell values.")
