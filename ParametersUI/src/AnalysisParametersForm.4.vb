@@ -501,7 +501,7 @@ Partial Public Class AnalysisParametersForm
         GetErrors()
     End Sub
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As Object, e As CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub AnalysisParametersForm_HelpButtonClicked(sender As Object, e As CancelEventArgs) Handles Me.HelpButtonClicked
         Call HelpRequest()
         ' Cancelling stops the form from switching to the context-help cursor, so the help file
         ' opens directly.
@@ -511,7 +511,7 @@ Partial Public Class AnalysisParametersForm
     ''' <summary>
     ''' Reached through F1, and opens the same help topic as the title-bar help button.
     ''' </summary>
-    Private Sub ViewOptionsForm_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
+    Private Sub AnalysisParametersForm_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
         Call HelpRequest()
     End Sub
 

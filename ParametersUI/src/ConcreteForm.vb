@@ -360,14 +360,14 @@ Public Class ConcreteForm
 
 
 #Region "Help"
-    Private Sub ViewOptionsForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub ConcreteForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the form from entering the click-for-help cursor mode after the help
         ' file opens.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(ByVal sender As System.Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub ConcreteForm_HelpRequested(ByVal sender As System.Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
 

@@ -545,7 +545,7 @@ Public Class ConcreteLibraryForm
     End Sub
 
     'handles the help button
-    Private Sub ViewOptionsForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub ConcreteLibraryForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         ' Cancelling keeps the form from entering help mode, so the help file opens once and
         ' HelpRequested is not raised as well.
@@ -553,7 +553,7 @@ Public Class ConcreteLibraryForm
     End Sub
 
     'handles the F1 help request
-    Private Sub ViewOptionsForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub ConcreteLibraryForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
 

@@ -553,14 +553,14 @@ Public Class LoadCasesInteractionForm
 
     End Sub
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub LoadCasesInteractionForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the form from entering click-a-control help mode, so the topic opens at
         ' once.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub LoadCasesInteractionForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
 

@@ -577,14 +577,14 @@ Public Class LoadCasesMomentCurvatureForm
 
 #Region "Form Help events"
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub LoadCasesMomentCurvatureForm_HelpButtonClicked(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the form from entering its context-help cursor mode after the help file
         ' has been opened.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(sender As System.Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub LoadCasesMomentCurvatureForm_HelpRequested(sender As System.Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
     Private Sub HelpRequest()

@@ -632,14 +632,14 @@ Public Class LoadCasesStrainPlaneForm
 
 #Region "Help"
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub LoadCasesStrainPlaneForm_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the "?" button from switching to context-help mode, so the help file
         ' opens directly.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(sender As Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub LoadCasesStrainPlaneForm_HelpRequested(sender As Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
 

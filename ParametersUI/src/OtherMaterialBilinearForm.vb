@@ -588,14 +588,14 @@ Public Class OtherMaterialBilinearForm
         Next
     End Sub
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As Object, e As CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub OtherMaterialBilinearForm_HelpButtonClicked(sender As Object, e As CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the form from entering the question-mark cursor mode, so the help file
         ' opens directly.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
+    Private Sub OtherMaterialBilinearForm_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
 

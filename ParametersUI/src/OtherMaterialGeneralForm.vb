@@ -1489,13 +1489,13 @@ Public Class OtherMaterialGeneralForm
     ''' <summary>
     ''' Cancelling stops the form from entering its default help-cursor mode.
     ''' </summary>
-    Private Sub ViewOptionsForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.HelpButtonClicked
+    Private Sub OtherMaterialGeneralForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.HelpButtonClicked
 
         HelpRequest()
         e.Cancel = True
 
     End Sub
-    Private Sub ViewOptionsForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles MyBase.HelpRequested
+    Private Sub OtherMaterialGeneralForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles MyBase.HelpRequested
 
         HelpRequest()
 

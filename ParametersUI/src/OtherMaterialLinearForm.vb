@@ -545,12 +545,12 @@ Public Class OtherMaterialLinearForm
 #End Region
 
 #Region "Help"
-    Private Sub ViewOptionsForm_HelpButtonClicked(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub OtherMaterialLinearForm_HelpButtonClicked(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         e.Cancel = True 'this prevents from F1 button to cause again the help request. It also stops the question mark symbol from appearing on the dialog box.
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub OtherMaterialLinearForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
 

@@ -722,13 +722,13 @@ Public Class OtherMaterialParabolicForm
 #End Region
 
 #Region "Help"
-    Private Sub ViewOptionsForm_HelpButtonClicked(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub OtherMaterialParabolicForm_HelpButtonClicked(ByVal sender As Object, ByVal e As CancelEventArgs) Handles Me.HelpButtonClicked
         Me.HelpRequest()
         ' Cancelling stops the form from entering help cursor mode once the help file is opened.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub OtherMaterialParabolicForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         Me.HelpRequest()
     End Sub
 

@@ -681,11 +681,11 @@ Public Class OtherMaterialTrilinearForm
     ''' <summary>
     ''' Cancelling stops the form from entering context-help mode and shows the help file instead.
     ''' </summary>
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub OtherMaterialTrilinearForm_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         Call HelpRequest()
         e.Cancel = True
     End Sub
-    Private Sub ViewOptionsForm_HelpRequested(sender As Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub OtherMaterialTrilinearForm_HelpRequested(sender As Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         Call HelpRequest()
     End Sub
     Private Sub HelpRequest()

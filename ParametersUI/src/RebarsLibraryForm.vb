@@ -169,12 +169,12 @@ Public Class RebarsLibraryForm
         insertSelectedRebars = True
         DialogResult = DialogResult.OK
     End Sub
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As Object, e As CancelEventArgs) Handles MyBase.HelpButtonClicked
+    Private Sub RebarsLibraryForm_HelpButtonClicked(sender As Object, e As CancelEventArgs) Handles MyBase.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the form from switching to context help mode after the help file opens.
         e.Cancel = True
     End Sub
-    Private Sub ViewOptionsForm_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
+    Private Sub RebarsLibraryForm_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
     Private Sub HelpRequest()

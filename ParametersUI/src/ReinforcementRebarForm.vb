@@ -383,13 +383,13 @@ Public Class ReinforcementRebarForm
 
     End Function
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As Object, e As CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub ReinforcementRebarForm_HelpButtonClicked(sender As Object, e As CancelEventArgs) Handles Me.HelpButtonClicked
         Me.HelpRequest()
         ' Cancelling stops the question-mark cursor mode and opens the help file directly.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
+    Private Sub ReinforcementRebarForm_HelpRequested(sender As Object, hlpevent As HelpEventArgs) Handles Me.HelpRequested
         Me.HelpRequest()
     End Sub
 

@@ -235,14 +235,14 @@ Public Class InertiaDataResultsForm
         t.SetToolTip(CType(sender, Button), "Copy all values")
     End Sub
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub InertiaDataResultsForm_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         Me.HelpRequest()
         ' Cancelling stops the form from entering help-cursor mode, so help opens at once instead
         ' of waiting for a click on a control.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(sender As Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub InertiaDataResultsForm_HelpRequested(sender As Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         Me.HelpRequest()
     End Sub
 
