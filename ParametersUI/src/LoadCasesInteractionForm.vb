@@ -72,7 +72,7 @@ Public Class LoadCasesInteractionForm
         End If
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub LoadCasesInteractionForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.LoadCasesDataGridView.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         Me.LoadCasesDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
@@ -168,7 +168,7 @@ Public Class LoadCasesInteractionForm
         Button4.Enabled = namesOK
     End Sub
 
-    Private Sub DataGridView1_DataSourceChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.DataSourceChanged
+    Private Sub LoadCasesDataGridView_DataSourceChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.DataSourceChanged
         LoadValues()
     End Sub
 
@@ -224,7 +224,7 @@ Public Class LoadCasesInteractionForm
         Tools.CopyClipboard(Me.LoadCasesDataGridView, True)
     End Sub
 
-    Private Sub DataGridView1_SelectionChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.SelectionChanged
+    Private Sub LoadCasesDataGridView_SelectionChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.SelectionChanged
         Button6.Enabled = LoadCasesDataGridView.SelectedCells.Count > 0
     End Sub
 

@@ -87,7 +87,7 @@ Public Class LoadCasesMomentCurvatureForm
         End If
     End Sub
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub LoadCasesMomentCurvatureForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         LoadCasesDataGridView.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         LoadCasesDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
@@ -178,7 +178,7 @@ Public Class LoadCasesMomentCurvatureForm
 #End Region
 
 #Region "Grid events"
-    Private Sub MomentCurvatureDataGridView_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellClick
+    Private Sub LoadCasesDataGridView_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellClick
         ' Column 4 is the Options button column; row -1 is the header.
         If e.RowIndex > -1 And e.ColumnIndex = 4 Then
             Dim optionForm As New OptionsMomentCurvatureForm With {.Units = Me.Units, .axesConvention = Me.axesConvention}
@@ -218,7 +218,7 @@ Public Class LoadCasesMomentCurvatureForm
         Button4.Enabled = formIsValid
     End Sub
 
-    Private Sub DataGridView1_DataSourceChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.DataSourceChanged
+    Private Sub LoadCasesDataGridView_DataSourceChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.DataSourceChanged
         ' The type column is unbound, so its values must be rewritten whenever the bound rows are
         ' rebuilt.
         LoadValues()
@@ -276,7 +276,7 @@ Public Class LoadCasesMomentCurvatureForm
         Tools.CopyClipboard(LoadCasesDataGridView, True)
     End Sub
 
-    Private Sub DataGridView1_SelectionChanged(sender As System.Object, e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
+    Private Sub LoadCasesDataGridView_SelectionChanged(sender As System.Object, e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
         Button6.Enabled = LoadCasesDataGridView.SelectedCells.Count > 0
     End Sub
     Private Sub LoadCasesDataGridView_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles LoadCasesDataGridView.KeyDown

@@ -120,7 +120,7 @@ Public Class LoadCasesNMMForm
         End If
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+    Private Sub LoadCasesNMMForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         'prepare the LoadCasesDataGridView
         Me.LoadCasesDataGridView.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         Me.LoadCasesDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
@@ -240,7 +240,7 @@ Public Class LoadCasesNMMForm
         Tools.CopyClipboard(Me.LoadCasesDataGridView, True)
     End Sub
 
-    Private Sub DataGridView1_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
+    Private Sub LoadCasesDataGridView_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
         ' Copying selected values needs at least one selected cell.
         Me.Button6.Enabled = Me.LoadCasesDataGridView.SelectedCells.Count > 0
     End Sub

@@ -12,8 +12,9 @@ Public Class LoadCasesStrainPlaneForm
     ' Properties
     Public lcNameToShow As String = ""
     ''' <summary>
-    ''' Must be set before the form loads, because Form1_Load reads Units, LoadCases, AnalysisParams
-    ''' and LoadsApplicationPoint. An empty lcNameToShow means nothing is preselected.
+    ''' Must be set before the form loads, because LoadCasesStrainPlaneForm_Load reads Units,
+    ''' LoadCases, AnalysisParams and LoadsApplicationPoint. An empty lcNameToShow means nothing is
+    ''' preselected.
     ''' </summary>
     Public Units As Parameters.Units
     Public LoadCases As GeneralTools.SortableBindingList(Of Parameters.LoadCaseStrainPlane)
@@ -118,7 +119,7 @@ Public Class LoadCasesStrainPlaneForm
 
     End Sub
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub LoadCasesStrainPlaneForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         ' Change data grid view style - appearance
         Me.LoadCasesDataGridView.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -286,7 +287,7 @@ Public Class LoadCasesStrainPlaneForm
         GeneralTools.Tools.CopyClipboard(Me.LoadCasesDataGridView, True)
     End Sub
 
-    Private Sub DataGridView1_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
+    Private Sub LoadCasesDataGridView_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
         ' Copy follows the selection, while EnableDisableButtons also sets it from the row count.
         Me.Button6.Enabled = Me.LoadCasesDataGridView.SelectedCells.Count > 0          ' Enable copy
     End Sub

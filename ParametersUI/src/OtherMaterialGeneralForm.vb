@@ -60,7 +60,7 @@ Public Class OtherMaterialGeneralForm
         If DialogResult = DialogResult.None Then DialogResult = Windows.Forms.DialogResult.Cancel
 
     End Sub
-    Private Sub MaterialForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub OtherMaterialGeneralForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         If Locked Then
 
@@ -148,7 +148,7 @@ Public Class OtherMaterialGeneralForm
     ''' The new linear segment is given the last segment's ending strain and ending stress, or 0 and
     ''' 0 when the curve is empty, so it continues from where the curve ends.
     ''' </summary>
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         Dim lastStart As Double = 0
         Dim lastEnd As Double = 0

@@ -40,7 +40,7 @@ Public Class OtherMaterialParabolicForm
 
 #End Region
 
-    Private Sub OtherMaterialBilinearForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub OtherMaterialParabolicForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Locked opens the dialog read-only: editing, add, delete, convert and OK are all
         ' disabled.
         If Me.Locked = True Then

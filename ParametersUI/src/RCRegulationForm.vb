@@ -218,7 +218,7 @@ RefreshList:
             End If
         End If
     End Sub
-    Private Sub TextBox12_Validated(sender As Object, e As EventArgs) Handles TextBox2.Validated, TextBox1.Validated
+    Private Sub TextBoxes_Validated(sender As Object, e As EventArgs) Handles TextBox2.Validated, TextBox1.Validated
         GetErrors()
     End Sub
 

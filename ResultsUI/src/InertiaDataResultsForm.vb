@@ -205,7 +205,7 @@ Public Class InertiaDataResultsForm
         Button6.Enabled = DataGridView1.SelectedCells.Count > 0
     End Sub
 
-    Private Sub LoadCasesDataGridView_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyDown
+    Private Sub DataGridView1_KeyDown(sender As Object, e As KeyEventArgs) Handles DataGridView1.KeyDown
         If e.Control Then
 
             Select Case e.KeyCode

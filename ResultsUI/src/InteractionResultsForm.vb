@@ -39,7 +39,7 @@ Public Class InteractionResultsForm
         ComboBox2.DataSource = Nothing
     End Sub
 
-    Private Sub InteractionForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InteractionResultsForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Centred once here; the Fixed3D border without maximize keeps the panel width from
         ' changing later.
