@@ -379,8 +379,8 @@ Public Class OtherMaterialLinearForm
                     Case Material_Segment.SegmentType.Quadratic
                         Dim a, b, c As Double
 
-                        ' A parabolic segment is fitted through its start, end and third point; an
-                        ' STG segment is fitted as a cubic through four points.
+                        ' A parabolic segment is fitted through its start, end and third point; a
+                        ' cubic segment is fitted through four points.
                         Geometry.Tools.FitToQuadraticCurve(seg.eStart, seg.sStart, seg.eEnd, seg.sEnd, seg.e3, seg.s3, a, b, c)
                         s = a * ep ^ 2 + b * ep + c
                     Case Material_Segment.SegmentType.Cubic
