@@ -131,8 +131,8 @@ Public Class MomentCurvatureDataCreator
         myPane.YAxis.Scale.FontSpec.IsUnderline = Section.UserViewOptions.yAxisValuesFont.Underline
 
 
-        ' The legend prefix is N when there is no variation or the axial force is constant, and ρ
-        ' when curvature varies. Any other Variation leaves the prefix and legend empty.
+        ' The legend prefix is N when there is no variation or the axial force varies, and ρ when
+        ' the reinforcement ratio varies. Any other Variation leaves the prefix and legend empty.
         Dim VariationValue As String = ""
 
         If CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.AxialForce Or CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.NoVariation Then
@@ -159,8 +159,8 @@ Public Class MomentCurvatureDataCreator
             Dim strLegend As String = ""
 
             If CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.AxialForce Or CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.NoVariation Then
-                ' Axial force values carry the force unit; curvature values are written without a
-                ' unit.
+                ' Axial force values carry the force unit; reinforcement ratios are written without
+                ' a unit.
                 strLegend = VariationValue + "=" + Number.ConvertToString(Results.value) + " " + Section.Units.Force_string
             ElseIf CurrentLoadCase.Variation = LoadCaseMomentCurvature.ValueToVary.ReinforcementRatio Then
                 strLegend = VariationValue + "=" + Number.ConvertToString(Results.value)
