@@ -335,7 +335,7 @@ End Class
         If Me.FileName = String.Empty Then Return
         ' Load Euro.PRO
         Dim buffer(40) As Char
-        Dim SI As Single
+        Dim version As Single
         Dim units As Single
         Dim count As Single
         Dim h As String
@@ -355,13 +355,13 @@ End Class
             br.ReadChars(40)
             ' The header is 40 chars, three singles and 68 chars, the same 120 bytes as a record
             ' when chars are single-byte.
-            SI = br.ReadSingle()
+            version = br.ReadSingle()
             units = br.ReadSingle()            ' 1=inch 2=foot 3=mm 4=cm 5=dm
             count = br.ReadSingle()            ' number of sections in the library
             br.ReadChars(68)                ' followed by the "err" string
 
             ' Only version 7 is read. Any other value throws before any entry is read.
-            If SI <> 7 Then
+            If version <> 7 Then
                 Throw New Exception("Unsupported version of Euro.pro file")
             End If
 
