@@ -85,9 +85,9 @@ Public Class MaterialDataCreator
         myPane.YAxis.Title.Text = "Stress [" + Units.Stress_string + "]"
 
 
-        ' positiveList is the drawn curve. allSegments holds only segment end points, which are
+        ' curvePoints is the drawn curve. allSegments holds only segment end points, which are
         ' shown as diamonds without a line.
-        Dim positiveList As PointPairList = New PointPairList()
+        Dim curvePoints As PointPairList = New PointPairList()
         Dim allSegments As PointPairList = New PointPairList()
         Dim counter As Integer = 0
 
@@ -107,11 +107,11 @@ Public Class MaterialDataCreator
             End If
             Select Case Segment.Type
                 Case Parameters.Material_Segment.SegmentType.Constant
-                    positiveList.Add(Segment.eStart, Segment.sStart)
-                    positiveList.Add(Segment.eEnd, Segment.sStart)
+                    curvePoints.Add(Segment.eStart, Segment.sStart)
+                    curvePoints.Add(Segment.eEnd, Segment.sStart)
                 Case Parameters.Material_Segment.SegmentType.Linear
-                    positiveList.Add(Segment.eStart, Segment.sStart)
-                    positiveList.Add(Segment.eEnd, Segment.sEnd)
+                    curvePoints.Add(Segment.eStart, Segment.sStart)
+                    curvePoints.Add(Segment.eEnd, Segment.sEnd)
                 Case Parameters.Material_Segment.SegmentType.Quadratic
                     Dim A, B, C As Double
                     ' Coefficients come from the start, end and third points of the segment.
@@ -122,7 +122,7 @@ Public Class MaterialDataCreator
                     For i = 0 To 30
                         Dim e As Double = Segment.eStart + i * (Segment.eEnd - Segment.eStart) / 30
                         Dim s As Double = A * e ^ 2 + B * e + C
-                        If Double.IsNaN(s) = False Then positiveList.Add(e, s)
+                        If Double.IsNaN(s) = False Then curvePoints.Add(e, s)
                     Next
                 Case Parameters.Material_Segment.SegmentType.Cubic
                     Dim A, B, C, d As Double
@@ -130,7 +130,7 @@ Public Class MaterialDataCreator
                     For i = 0 To 30
                         Dim e As Double = Segment.eStart + i * (Segment.eEnd - Segment.eStart) / 30
                         Dim s As Double = A * e ^ 3 + B * e ^ 2 + C * e + d
-                        If Double.IsNaN(s) = False Then positiveList.Add(e, s)
+                        If Double.IsNaN(s) = False Then curvePoints.Add(e, s)
                     Next
             End Select
             counter = counter + 1
@@ -139,7 +139,7 @@ Public Class MaterialDataCreator
         Dim myCurve As LineItem
 
         'Add components
-        myCurve = myPane.AddCurve(materialToDraw.NameUI, positiveList, Color.Red, SymbolType.None)
+        myCurve = myPane.AddCurve(materialToDraw.NameUI, curvePoints, Color.Red, SymbolType.None)
         myCurve.Line.Width = vo.GraphThickness
         myCurve.Line.IsVisible = True
         myCurve.Line.IsAntiAlias = True
