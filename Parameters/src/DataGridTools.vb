@@ -10,9 +10,7 @@ Public Class DataGridTools
   ''' </summary>
   Public Shared Function CheckForSameNames(NameColumnIndex As Integer, control As DataGridView, Names As List(Of String), Optional loadCases As Boolean = True) As Boolean
     Dim i As Integer = 0
-    Dim Cases As New List(Of String)
     For Each item In Names
-      Cases.Add(item)
       ' Earlier marks are cleared first so that a corrected name loses its error.
       control.Item(0, i).ErrorText = ""
       i += 1
@@ -20,7 +18,7 @@ Public Class DataGridTools
 
     CheckForSameNames = True
     i = 0
-    For Each lc As String In Cases
+    For Each lc As String In Names
       If lc = "" Then
         If loadCases Then
           control.Item(0, i).ErrorText = "Load case name cannot be empty"
@@ -30,7 +28,7 @@ Public Class DataGridTools
         End If
       Else
         ' FindIndex returns the first match. For A, B, A this marks row 2 and also row 0.
-        Dim idx = Cases.FindIndex(Function(_lc) _lc = lc)
+        Dim idx = Names.FindIndex(Function(_lc) _lc = lc)
         If idx <> i Then
           If loadCases Then
             control.Item(0, i).ErrorText = "Multiple load cases under the same name are not allowed"
