@@ -84,7 +84,7 @@ Public Class LoadCasesInteractionForm
         Me.LoadCasesDataGridView.Columns.Add(col1)
 
         ' These texts must match LoadValues and SetDataGridViewValue exactly. Their order maps
-        ' index 0, 1, 2 to Mx_My, N_Mx, N_My in InteractionType_SelectedIndexChanged.
+        ' index 0, 1, 2 to MyMz, NMy, NMz in InteractionType_SelectedIndexChanged.
         Dim laNames() As String = {"Moment about " + Me.axesConvention.getHorAxisName + " - Moment about " + Me.axesConvention.getVerAxisName, "Axial force - Moment about " + Me.axesConvention.getHorAxisName, "Axial force - Moment about " + Me.axesConvention.getVerAxisName}
         Dim col2 As New DataGridViewComboBoxColumn() With {.DataSource = laNames, _
                                             .HeaderText = "Interaction type", _

@@ -104,7 +104,7 @@ Public Class LoadCasesMomentCurvatureForm
         LoadCasesDataGridView.Columns.Add(nameColumn)
 
         ' The order of these choices matters. MomentCurvatureType_SelectedIndexChanged maps index
-        ' 0 to AxialForce, 1 to MomentAboutYAxis and 2 to MomentAboutXAxis.
+        ' 0 to Axial, 1 to AboutY and 2 to AboutZ.
         Dim choices As String() = {"Axial force", "Moment about " & axesConvention.getHorAxisName(), "Moment about " & axesConvention.getVerAxisName()}
 
         ' Create the combo box column.

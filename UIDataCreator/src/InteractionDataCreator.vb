@@ -176,7 +176,7 @@ Public Class InteractionDataCreator
                     ' at least as many entries as N_values.
                     For i As Integer = 1 To CurrentResults.valuesPMM(0).InteractionSurface.N_values.Count
                         Dim Mx, N As Double
-                        ' For PMyMz the X value is My, and otherwise it is Mz. Mx only holds the
+                        ' For NMy the X value is My, and otherwise it is Mz. Mx only holds the
                         ' chosen moment.
                         If CurrentResults.Type = InteractionType.NMy Then
                             Mx = CurrentResults.valuesPMM(0).InteractionSurface.My_values(i - 1)

@@ -22,7 +22,7 @@ Public Class MomentCurvatureDataCreator
     ''' <summary>
     ''' An Axial load case plots axial force against strain; any other type plots moment against
     ''' curvature. With forReport a new off-screen control of imageWidth by imageHeight is drawn and
-    ''' saved as a JPEG to imageFileNameReport. Otherwise ZedGraph1 on screen is used.
+    ''' saved as a JPEG to imageFileNameReport. Otherwise ZedGraphControl1 on screen is used.
     ''' </summary>
     Public Sub MomentCurvature(ByVal CurrentLoadCase As LoadCaseMomentCurvature,
                                ByVal CurrentResults As MomentForce_CurvatureStrainResults,
