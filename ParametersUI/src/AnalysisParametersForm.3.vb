@@ -64,7 +64,7 @@ Partial Public Class AnalysisParametersForm
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
                     ' The cast to the code-specific type assumes every set in the list was made
                     ' for the current regulation.
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_UBC97).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_UBC97).Clone
                 Else
                     newParameterSet = New ANP_UBC97(Me.Name, CType(RCCRegulation, RCC_UBC97))
                     ' A fresh set gets one entry per other material, keyed by the material's
@@ -73,116 +73,116 @@ Partial Public Class AnalysisParametersForm
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_UBC97).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
             Case ReinforcedConcreteCode.AASHTO_LRFD_2017
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_AASHTO_LRFD_2017).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_AASHTO_LRFD_2017).Clone
                 Else
                     newParameterSet = New ANP_AASHTO_LRFD_2017(Me.Name, CType(RCCRegulation, RCC_AASHTO_LRFD_2017))
                     Dim cpOtherMaterial As AnalysisParametersOtherMaterial
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_AASHTO_LRFD_2017).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
             Case ReinforcedConcreteCode.ACI_318_19
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_ACI_318_05).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_ACI_318_05).Clone
                 Else
                     newParameterSet = New ANP_ACI_318_05(Me.Name, CType(RCCRegulation, RCC_ACI_318_05))
                     Dim cpOtherMaterial As AnalysisParametersOtherMaterial
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_ACI_318_05).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
             Case ReinforcedConcreteCode.CSA_A233_19
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_CSA_A233_19).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_CSA_A233_19).Clone
                 Else
                     newParameterSet = New ANP_CSA_A233_19(Me.Name, CType(RCCRegulation, RCC_CSA_A233_19))
                     Dim cpOtherMaterial As AnalysisParametersOtherMaterial
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_CSA_A233_19).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
             Case ReinforcedConcreteCode.EUROCODE_2_2004
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_EUROCODE_2_2004).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_EUROCODE_2_2004).Clone
                 Else
                     newParameterSet = New ANP_EUROCODE_2_2004(Me.Name, CType(RCCRegulation, RCC_EUROCODE_2_2004))
                     Dim cpOtherMaterial As AnalysisParametersOtherMaterial
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_EUROCODE_2_2004).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
             Case ReinforcedConcreteCode.IS_456_2000
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_IS_456_2000).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_IS_456_2000).Clone
                 Else
                     newParameterSet = New ANP_IS_456_2000(Me.Name, CType(RCCRegulation, RCC_IS_456_2000))
                     Dim cpOtherMaterial As AnalysisParametersOtherMaterial
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_IS_456_2000).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
             Case ReinforcedConcreteCode.NZS_3101_2006
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_NZS_3101_06).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_NZS_3101_06).Clone
                 Else
                     newParameterSet = New ANP_NZS_3101_06(Me.Name, CType(RCCRegulation, RCC_NZS_3101_06))
                     Dim cpOtherMaterial As AnalysisParametersOtherMaterial
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_NZS_3101_06).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
             Case ReinforcedConcreteCode.AS_3600_18
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_AS_3600_18).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_AS_3600_18).Clone
                 Else
                     newParameterSet = New ANP_AS_3600_18(Me.Name, CType(RCCRegulation, RCC_AS_3600_18))
                     Dim cpOtherMaterial As AnalysisParametersOtherMaterial
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_AS_3600_18).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
             Case ReinforcedConcreteCode.BS_8110_97 'BS 8110-97
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_BS_8110_97).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_BS_8110_97).Clone
                 Else
                     newParameterSet = New ANP_BS_8110_97(Me.Name, CType(RCCRegulation, RCC_BS_8110_97))
                     Dim cpOtherMaterial As AnalysisParametersOtherMaterial
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_BS_8110_97).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
 
             Case ReinforcedConcreteCode.CP_65_1999
                 If list_AnalysisParams.Count > 0 AndAlso BindingContext(list_AnalysisParams).Position > -1 Then
-                    newParameterSet = CType(CType(BindingContext(list_AnalysisParams).Current, ANP_CP_65_1999).Clone, AnalysisParameters)
+                    newParameterSet = CType(BindingContext(list_AnalysisParams).Current, ANP_CP_65_1999).Clone
                 Else
                     newParameterSet = New ANP_CP_65_1999(Me.Name, CType(RCCRegulation, RCC_CP_65_1999))
                     Dim cpOtherMaterial As AnalysisParametersOtherMaterial
                     For Each item As Parameters.OtherMaterial In otherMaterials
                         cpOtherMaterial = New AnalysisParametersOtherMaterial
                         cpOtherMaterial.MaterialName = item.NameUI
-                        CType(newParameterSet, ANP_CP_65_1999).AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
+                        newParameterSet.AnalysisParams_OtherMaterial.Add(cpOtherMaterial)
                     Next
                 End If
 
