@@ -270,24 +270,24 @@ Public Class MaterialsLibraryForm
             .AutoGenerateColumns = False
             .AutoSize = True
 
-            Dim mu As New System.Windows.Forms.DataGridViewTextBoxColumn
-            mu.DataPropertyName = "NameUI"
-            mu.HeaderText = "NameUI"
-            mu.SortMode = DataGridViewColumnSortMode.NotSortable
-            .Columns.Add(mu)
+            Dim nameColumn As New System.Windows.Forms.DataGridViewTextBoxColumn
+            nameColumn.DataPropertyName = "NameUI"
+            nameColumn.HeaderText = "NameUI"
+            nameColumn.SortMode = DataGridViewColumnSortMode.NotSortable
+            .Columns.Add(nameColumn)
 
-            Dim mat As New System.Windows.Forms.DataGridViewTextBoxColumn
-            mat.DataPropertyName = "Type_string"
-            mat.HeaderText = "Type"
-            mat.SortMode = DataGridViewColumnSortMode.Programmatic
-            .Columns.Add(mat)
+            Dim typeColumn As New System.Windows.Forms.DataGridViewTextBoxColumn
+            typeColumn.DataPropertyName = "Type_string"
+            typeColumn.HeaderText = "Type"
+            typeColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+            .Columns.Add(typeColumn)
 
 
-            Dim desc As New System.Windows.Forms.DataGridViewTextBoxColumn
-            desc.DataPropertyName = "Notes"
-            desc.HeaderText = "Notes"
-            desc.SortMode = DataGridViewColumnSortMode.Programmatic
-            .Columns.Add(desc)
+            Dim notesColumn As New System.Windows.Forms.DataGridViewTextBoxColumn
+            notesColumn.DataPropertyName = "Notes"
+            notesColumn.HeaderText = "Notes"
+            notesColumn.SortMode = DataGridViewColumnSortMode.Programmatic
+            .Columns.Add(notesColumn)
 
         End With
         ' The caller reads these flags after the dialog closes with OK. Clearing them here keeps
