@@ -587,9 +587,9 @@ Public Class LoadCasesStrainPlaneForm
     Private Sub Button8_Click(sender As Object, e As System.EventArgs) Handles Button8.Click
 
         ' The assignment dialog gets the same parameter list instance, not a copy.
-        Dim BC As New AssignAnalysisParamsForm
-        BC.analysisParams = Me.AnalysisParams
-        If BC.ShowDialog = Windows.Forms.DialogResult.OK Then
+        Dim assignForm As New AssignAnalysisParamsForm
+        assignForm.analysisParams = Me.AnalysisParams
+        If assignForm.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' Get selected indexes
             Dim selectedRowIndexes As List(Of Integer) = New List(Of Integer)
             Dim indexCounter As Integer
@@ -611,18 +611,18 @@ Public Class LoadCasesStrainPlaneForm
             selectedRowIndexes.Sort()
 
             ' Otherwise every load case gets the set, whatever is selected.
-            If BC.assignToSelectedLoadCasesOnly = True Then
+            If assignForm.assignToSelectedLoadCasesOnly = True Then
                 For Each index As Integer In selectedRowIndexes
                     ' The row's Name is read and then looked up in the list. This way the
                     ' assignment doesn't depend on grid row order matching list order, but it does
                     ' rely on names being unique.
                     Dim lcName As String = Me.LoadCasesDataGridView(0, index).Value
                     Dim posInList As Integer = Me.LoadCases.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Parameters.LoadCaseStrainPlane))("Name"), lcName)
-                    Me.LoadCases(posInList).AnalysisParamsName = BC.analysisParamsSetNameToAssign
+                    Me.LoadCases(posInList).AnalysisParamsName = assignForm.analysisParamsSetNameToAssign
                 Next
             Else
                 For Each lc In Me.LoadCases
-                    lc.AnalysisParamsName = BC.analysisParamsSetNameToAssign
+                    lc.AnalysisParamsName = assignForm.analysisParamsSetNameToAssign
                 Next
             End If
             Me.LoadCasesDataGridView.Refresh()
