@@ -540,16 +540,16 @@ Public Class OtherMaterialTrilinearForm
     Private Sub UpdateListBoxDataBindings()
         ' The selection is remembered by name because sorting changes positions. If nothing is
         ' selected, the lookup runs with an empty name.
-        Dim MaterialIsSelected As String = ""
+        Dim selectedMaterialName As String = ""
         If Me.BindingContext(OtherMaterialsTrilinear).Position > -1 Then
             Dim selectedMaterial As OtherMaterial = Me.BindingContext(Me.OtherMaterialsTrilinear).Current
-            MaterialIsSelected = selectedMaterial.NameUI
+            selectedMaterialName = selectedMaterial.NameUI
         End If
         Me.OtherMaterialsTrilinear.Sort(TypeDescriptor.GetProperties(GetType(TrilinearMaterial))("NameUI"), ListSortDirection.Ascending)
         Me.ListBox1.DataSource = Nothing
         Me.ListBox1.DisplayMember = "NameUI"
         Me.ListBox1.DataSource = Me.OtherMaterialsTrilinear
-        Me.ListBox1.SelectedIndex = OtherMaterialsTrilinear.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(OtherMaterial))("NameUI"), MaterialIsSelected)
+        Me.ListBox1.SelectedIndex = OtherMaterialsTrilinear.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(OtherMaterial))("NameUI"), selectedMaterialName)
 
         ' Snapshot of the order before sorting. The Reset branch of allMaterialsList_ListChanged
         ' reads it to turn each figure's old material index into a name, then looks that name up
