@@ -160,7 +160,7 @@ Public Class InteractionResultsForm
     End Sub
 
     Private Function CursorValueEvent(ByVal sender As Object, ByVal pane As GraphPane, ByVal mousePt As Point) As String
-        ' The pt is the position of the mouse on the ControlChart in screen coordinates
+        ' mousePt is the position of the mouse on ZedGraphControl1, in pixels
         Dim xPosition, yPosition As Double ' x| position and y| position
         Dim yValue As Double
         Dim values_x, values_y As List(Of Double)
