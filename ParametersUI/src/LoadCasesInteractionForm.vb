@@ -72,7 +72,7 @@ Public Class LoadCasesInteractionForm
         End If
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub LoadCasesInteractionForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Me.LoadCasesDataGridView.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         Me.LoadCasesDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
@@ -84,7 +84,7 @@ Public Class LoadCasesInteractionForm
         Me.LoadCasesDataGridView.Columns.Add(col1)
 
         ' These texts must match LoadValues and SetDataGridViewValue exactly. Their order maps
-        ' index 0, 1, 2 to Mx_My, N_Mx, N_My in InteractionType_SelectedIndexChanged.
+        ' index 0, 1, 2 to MyMz, NMy, NMz in InteractionType_SelectedIndexChanged.
         Dim laNames() As String = {"Moment about " + Me.axesConvention.getHorAxisName + " - Moment about " + Me.axesConvention.getVerAxisName, "Axial force - Moment about " + Me.axesConvention.getHorAxisName, "Axial force - Moment about " + Me.axesConvention.getVerAxisName}
         Dim col2 As New DataGridViewComboBoxColumn() With {.DataSource = laNames, _
                                             .HeaderText = "Interaction type", _
@@ -168,7 +168,7 @@ Public Class LoadCasesInteractionForm
         Button4.Enabled = namesOK
     End Sub
 
-    Private Sub DataGridView1_DataSourceChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.DataSourceChanged
+    Private Sub LoadCasesDataGridView_DataSourceChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.DataSourceChanged
         LoadValues()
     End Sub
 
@@ -224,7 +224,7 @@ Public Class LoadCasesInteractionForm
         Tools.CopyClipboard(Me.LoadCasesDataGridView, True)
     End Sub
 
-    Private Sub DataGridView1_SelectionChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.SelectionChanged
+    Private Sub LoadCasesDataGridView_SelectionChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.SelectionChanged
         Button6.Enabled = LoadCasesDataGridView.SelectedCells.Count > 0
     End Sub
 
@@ -553,14 +553,14 @@ Public Class LoadCasesInteractionForm
 
     End Sub
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub LoadCasesInteractionForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the form from entering click-a-control help mode, so the topic opens at
         ' once.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub LoadCasesInteractionForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
 

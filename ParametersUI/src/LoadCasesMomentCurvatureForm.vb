@@ -87,7 +87,7 @@ Public Class LoadCasesMomentCurvatureForm
         End If
     End Sub
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub LoadCasesMomentCurvatureForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         LoadCasesDataGridView.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         LoadCasesDataGridView.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
@@ -104,7 +104,7 @@ Public Class LoadCasesMomentCurvatureForm
         LoadCasesDataGridView.Columns.Add(nameColumn)
 
         ' The order of these choices matters. MomentCurvatureType_SelectedIndexChanged maps index
-        ' 0 to AxialForce, 1 to MomentAboutYAxis and 2 to MomentAboutXAxis.
+        ' 0 to Axial, 1 to AboutY and 2 to AboutZ.
         Dim choices As String() = {"Axial force", "Moment about " & axesConvention.getHorAxisName(), "Moment about " & axesConvention.getVerAxisName()}
 
         ' Create the combo box column.
@@ -178,7 +178,7 @@ Public Class LoadCasesMomentCurvatureForm
 #End Region
 
 #Region "Grid events"
-    Private Sub MomentCurvatureDataGridView_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellClick
+    Private Sub LoadCasesDataGridView_CellClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles LoadCasesDataGridView.CellClick
         ' Column 4 is the Options button column; row -1 is the header.
         If e.RowIndex > -1 And e.ColumnIndex = 4 Then
             Dim optionForm As New OptionsMomentCurvatureForm With {.Units = Me.Units, .axesConvention = Me.axesConvention}
@@ -218,7 +218,7 @@ Public Class LoadCasesMomentCurvatureForm
         Button4.Enabled = formIsValid
     End Sub
 
-    Private Sub DataGridView1_DataSourceChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.DataSourceChanged
+    Private Sub LoadCasesDataGridView_DataSourceChanged(sender As Object, e As EventArgs) Handles LoadCasesDataGridView.DataSourceChanged
         ' The type column is unbound, so its values must be rewritten whenever the bound rows are
         ' rebuilt.
         LoadValues()
@@ -276,7 +276,7 @@ Public Class LoadCasesMomentCurvatureForm
         Tools.CopyClipboard(LoadCasesDataGridView, True)
     End Sub
 
-    Private Sub DataGridView1_SelectionChanged(sender As System.Object, e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
+    Private Sub LoadCasesDataGridView_SelectionChanged(sender As System.Object, e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
         Button6.Enabled = LoadCasesDataGridView.SelectedCells.Count > 0
     End Sub
     Private Sub LoadCasesDataGridView_KeyDown(sender As System.Object, e As System.Windows.Forms.KeyEventArgs) Handles LoadCasesDataGridView.KeyDown
@@ -577,14 +577,14 @@ Public Class LoadCasesMomentCurvatureForm
 
 #Region "Form Help events"
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub LoadCasesMomentCurvatureForm_HelpButtonClicked(sender As System.Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the form from entering its context-help cursor mode after the help file
         ' has been opened.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(sender As System.Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub LoadCasesMomentCurvatureForm_HelpRequested(sender As System.Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
     Private Sub HelpRequest()

@@ -12,8 +12,9 @@ Public Class LoadCasesStrainPlaneForm
     ' Properties
     Public lcNameToShow As String = ""
     ''' <summary>
-    ''' Must be set before the form loads, because Form1_Load reads Units, LoadCases, AnalysisParams
-    ''' and LoadsApplicationPoint. An empty lcNameToShow means nothing is preselected.
+    ''' Must be set before the form loads, because LoadCasesStrainPlaneForm_Load reads Units,
+    ''' LoadCases, AnalysisParams and LoadsApplicationPoint. An empty lcNameToShow means nothing is
+    ''' preselected.
     ''' </summary>
     Public Units As Parameters.Units
     Public LoadCases As GeneralTools.SortableBindingList(Of Parameters.LoadCaseStrainPlane)
@@ -118,7 +119,7 @@ Public Class LoadCasesStrainPlaneForm
 
     End Sub
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub LoadCasesStrainPlaneForm_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
         ' Change data grid view style - appearance
         Me.LoadCasesDataGridView.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -286,7 +287,7 @@ Public Class LoadCasesStrainPlaneForm
         GeneralTools.Tools.CopyClipboard(Me.LoadCasesDataGridView, True)
     End Sub
 
-    Private Sub DataGridView1_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
+    Private Sub LoadCasesDataGridView_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadCasesDataGridView.SelectionChanged
         ' Copy follows the selection, while EnableDisableButtons also sets it from the row count.
         Me.Button6.Enabled = Me.LoadCasesDataGridView.SelectedCells.Count > 0          ' Enable copy
     End Sub
@@ -586,9 +587,9 @@ Public Class LoadCasesStrainPlaneForm
     Private Sub Button8_Click(sender As Object, e As System.EventArgs) Handles Button8.Click
 
         ' The assignment dialog gets the same parameter list instance, not a copy.
-        Dim BC As New AssignAnalysisParamsForm
-        BC.analysisParams = Me.AnalysisParams
-        If BC.ShowDialog = Windows.Forms.DialogResult.OK Then
+        Dim assignForm As New AssignAnalysisParamsForm
+        assignForm.analysisParams = Me.AnalysisParams
+        If assignForm.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' Get selected indexes
             Dim selectedRowIndexes As List(Of Integer) = New List(Of Integer)
             Dim indexCounter As Integer
@@ -610,18 +611,18 @@ Public Class LoadCasesStrainPlaneForm
             selectedRowIndexes.Sort()
 
             ' Otherwise every load case gets the set, whatever is selected.
-            If BC.assignToSelectedLoadCasesOnly = True Then
+            If assignForm.assignToSelectedLoadCasesOnly = True Then
                 For Each index As Integer In selectedRowIndexes
                     ' The row's Name is read and then looked up in the list. This way the
                     ' assignment doesn't depend on grid row order matching list order, but it does
                     ' rely on names being unique.
                     Dim lcName As String = Me.LoadCasesDataGridView(0, index).Value
                     Dim posInList As Integer = Me.LoadCases.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Parameters.LoadCaseStrainPlane))("Name"), lcName)
-                    Me.LoadCases(posInList).AnalysisParamsName = BC.analysisParamsSetNameToAssign
+                    Me.LoadCases(posInList).AnalysisParamsName = assignForm.analysisParamsSetNameToAssign
                 Next
             Else
                 For Each lc In Me.LoadCases
-                    lc.AnalysisParamsName = BC.analysisParamsSetNameToAssign
+                    lc.AnalysisParamsName = assignForm.analysisParamsSetNameToAssign
                 Next
             End If
             Me.LoadCasesDataGridView.Refresh()
@@ -632,14 +633,14 @@ Public Class LoadCasesStrainPlaneForm
 
 #Region "Help"
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
+    Private Sub LoadCasesStrainPlaneForm_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the "?" button from switching to context-help mode, so the help file
         ' opens directly.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(sender As Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
+    Private Sub LoadCasesStrainPlaneForm_HelpRequested(sender As Object, hlpevent As System.Windows.Forms.HelpEventArgs) Handles Me.HelpRequested
         HelpRequest()
     End Sub
 

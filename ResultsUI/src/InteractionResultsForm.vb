@@ -39,7 +39,7 @@ Public Class InteractionResultsForm
         ComboBox2.DataSource = Nothing
     End Sub
 
-    Private Sub InteractionForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub InteractionResultsForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Centred once here; the Fixed3D border without maximize keeps the panel width from
         ' changing later.
@@ -160,12 +160,12 @@ Public Class InteractionResultsForm
     End Sub
 
     Private Function CursorValueEvent(ByVal sender As Object, ByVal pane As GraphPane, ByVal mousePt As Point) As String
-        ' The pt is the position of the mouse on the ControlChart in screen coordinates
+        ' mousePt is the position of the mouse on ZedGraphControl1, in pixels
         Dim xPosition, yPosition As Double ' x| position and y| position
         Dim yValue As Double
         Dim values_x, values_y As List(Of Double)
         Dim yPhi_values As List(Of Double)
-        Dim x1, x2, y1, y2, philim1, philim2 As Double
+        Dim x1, x2, y1, y2, xFound, yFound As Double
         Dim phi1, phi2 As Double
         Dim phiOut As Double
         Dim resOut As Results.InteractionResults
@@ -218,8 +218,8 @@ Public Class InteractionResultsForm
                     Dim dist As Double = Math.Abs(pt2.Y - pt1.Y)
                     If dist < distMin Then
                         distMin = dist
-                        philim1 = xPosition
-                        philim2 = yPosition
+                        xFound = xPosition
+                        yFound = yPosition
                         yValue = y1 + (y2 - y1) / (x2 - x1) * (xPosition - x1)
                         If codeBased Then
                             ' The safety factor is interpolated along the same segment, by the
@@ -234,8 +234,8 @@ Public Class InteractionResultsForm
 
         Next
 
-        xPosition = philim1
-        yPosition = philim2
+        xPosition = xFound
+        yPosition = yFound
         ' This empties the whole GraphObjList, not just the previous guides, so any other object
         ' on the pane is removed on each cursor move.
         ZedGraphControl1.GraphPane.GraphObjList.Clear()
@@ -586,14 +586,14 @@ Public Class InteractionResultsForm
         End Select
     End Sub
 
-    Private Sub ViewOptionsForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.HelpButtonClicked
+    Private Sub InteractionResultsForm_HelpButtonClicked(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.HelpButtonClicked
         HelpRequest()
         ' Cancelling stops the title-bar help button from entering the context-help cursor mode;
         ' help opens at once instead.
         e.Cancel = True
     End Sub
 
-    Private Sub ViewOptionsForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles MyBase.HelpRequested
+    Private Sub InteractionResultsForm_HelpRequested(ByVal sender As Object, ByVal hlpevent As System.Windows.Forms.HelpEventArgs) Handles MyBase.HelpRequested
         HelpRequest()
     End Sub
 
