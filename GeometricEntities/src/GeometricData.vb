@@ -196,19 +196,18 @@ Public Class GeometricData
 
     ''' <summary>
     ''' Compares figures, then dimension lines, then labels, and stops at the first difference. A
-    ''' Nothing argument throws NullReferenceException at vv1.Figures.
+    ''' Nothing argument throws NullReferenceException at v.Figures.
     ''' </summary>
     Public Function DeepEquals(ByVal v As GeometricData) As Boolean Implements IDeepEquals(Of GeometricData).DeepEquals
-        Dim vv1 As GeometricData = v
-        If Not GeneralTools.Tools.CompareLists(Of GeometricEntities.IFigure)(vv1.Figures, Me.Figures) Then
+        If Not GeneralTools.Tools.CompareLists(Of GeometricEntities.IFigure)(v.Figures, Me.Figures) Then
             occuredChangeGeometricData = occuredChange.Geometry
             Return False
         End If
-        If Not GeneralTools.Tools.CompareLists(Of GeometricEntities.DimensionLine)(vv1.DimensionLines, Me.DimensionLines) Then
+        If Not GeneralTools.Tools.CompareLists(Of GeometricEntities.DimensionLine)(v.DimensionLines, Me.DimensionLines) Then
             occuredChangeGeometricData = occuredChange.DimensionLine
             Return False
         End If
-        If Not GeneralTools.Tools.CompareLists(Of GeometricEntities.Label)(vv1.Labels, Me.Labels) Then
+        If Not GeneralTools.Tools.CompareLists(Of GeometricEntities.Label)(v.Labels, Me.Labels) Then
             occuredChangeGeometricData = occuredChange.Label
             Return False
         End If

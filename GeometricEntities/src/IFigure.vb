@@ -127,18 +127,16 @@ Imports Geometry
     Public Function FigureInsideFigure(ByVal other As IFigure) As Boolean
         If TypeOf Me Is ReinforcementLine AndAlso Not TypeOf (other) Is ReinforcementLine Then
             Dim selfR As GeometricEntities.ReinforcementLine = CType(Me, GeometricEntities.ReinforcementLine)
-            Dim otherR As IFigure = other
             For Each Circle As Circle In selfR.Circles
-                If otherR.PointInside(Circle.Center) Then Return True
+                If other.PointInside(Circle.Center) Then Return True
             Next
             Return False
         End If
         If Not TypeOf (Me) Is ReinforcementLine AndAlso TypeOf (other) Is ReinforcementLine Then
             'rinf inside material
             Dim otherR As ReinforcementLine = CType(other, ReinforcementLine)
-            Dim selfR As IFigure = Me
             For Each Circle As Circle In otherR.Circles
-                If selfR.PointInside(Circle.Center) Then Return False
+                If Me.PointInside(Circle.Center) Then Return False
             Next
             Return True
         End If
