@@ -189,8 +189,7 @@ Public Class DimensionLine
     ''' </summary>
     Public ReadOnly Property Distance As Double
         Get
-            Dim dist As Double = Math.Sqrt(Math.Pow((xStart - xEnd), 2) + Math.Pow((yStart - yEnd), 2))
-            Return dist
+            Return Math.Sqrt(Math.Pow((xStart - xEnd), 2) + Math.Pow((yStart - yEnd), 2))
         End Get
     End Property
     ''' <summary>
@@ -297,8 +296,8 @@ Public Class DimensionLine
                 End If
             End If
 
-            ' Despite the name, this is the on-screen length of the measured segment in pixels.
-            Dim textSize As Double = Math.Sqrt(Math.Pow(ParrayF(0).X - ParrayF(1).X, 2) + _
+            ' This is the on-screen length of the measured segment in pixels.
+            Dim lengthPixels As Double = Math.Sqrt(Math.Pow(ParrayF(0).X - ParrayF(1).X, 2) + _
                                                Math.Pow(ParrayF(0).Y - ParrayF(1).Y, 2))
 
             Dim gs As Drawing2D.GraphicsState
@@ -374,38 +373,37 @@ Public Class DimensionLine
             ' line, the threshold is 36 px and the fraction is 24/30 = 0.8, so each stub is 0.8 ×
             ' 30 = 24 px long. For Radial, showStartArrow still gates this branch even though
             ' Radial never sets a start cap.
-            If textSize < 6 * capSize And showStartArrow And showEndArrow Then
+            If lengthPixels < 6 * capSize And showStartArrow And showEndArrow Then
                 Select Case Type
                     ' 2 LINEAR DIM LINE ARROWS GIVEN TEXT SIZE IS LESS THAN DOUBLE(ARROW SIZE) PLUS THE GAP INCREMENT, WHICH WE SET AT 6 * the capSize
                     Case DimensionLineType.Linear
                         'SHORTEN THE ARROWS
                         'THIS IS TO INCREMENT THE LENGTH OF THE START DIM LINE CAP FROM THE DIMLINESTART CLICK
                         'FRACTION MULTIPLIED BY THE DIMENSION IN QUESTION
-                        Dim fractionOfTextSizeForEachDirection As Double = (4 * capSize) / textSize
+                        Dim fractionOfLengthForEachDirection As Double = (4 * capSize) / lengthPixels
                         Dim p_StartLine As Pen = CType(p.Clone, Pen)
                         ' Only the start cap is kept, so the arrow sits on the drawn end and the
                         ' far end of the stub is bare.
                         p_StartLine.EndCap = Drawing2D.LineCap.NoAnchor
                         Dim P_ShortenedAlongDimLine As PointF = New PointF
-                        P_ShortenedAlongDimLine.X = ParrayF(2).X + (-fractionOfTextSizeForEachDirection) * (ParrayF(3).X - ParrayF(2).X)
-                        P_ShortenedAlongDimLine.Y = ParrayF(2).Y + (-fractionOfTextSizeForEachDirection) * (ParrayF(3).Y - ParrayF(2).Y)
+                        P_ShortenedAlongDimLine.X = ParrayF(2).X + (-fractionOfLengthForEachDirection) * (ParrayF(3).X - ParrayF(2).X)
+                        P_ShortenedAlongDimLine.Y = ParrayF(2).Y + (-fractionOfLengthForEachDirection) * (ParrayF(3).Y - ParrayF(2).Y)
                         g.DrawLine(p_StartLine, ParrayF(2), P_ShortenedAlongDimLine)
 
                         'THIS IS TO REDUCE THE LENGTH OF THE END DIM LINE CAP FROM THE DIMLINEEND CLICK
                         'FRACTION MULTIPLIED BY THE DIMENSION IN QUESTION
                         Dim p_EndLine As Pen = CType(p.Clone, Pen)
                         p_EndLine.EndCap = Drawing2D.LineCap.NoAnchor
-                        P_ShortenedAlongDimLine.X = ParrayF(2).X + (1 + fractionOfTextSizeForEachDirection) * (ParrayF(3).X - ParrayF(2).X)
-                        P_ShortenedAlongDimLine.Y = ParrayF(2).Y + (1 + fractionOfTextSizeForEachDirection) * (ParrayF(3).Y - ParrayF(2).Y)
+                        P_ShortenedAlongDimLine.X = ParrayF(2).X + (1 + fractionOfLengthForEachDirection) * (ParrayF(3).X - ParrayF(2).X)
+                        P_ShortenedAlongDimLine.Y = ParrayF(2).Y + (1 + fractionOfLengthForEachDirection) * (ParrayF(3).Y - ParrayF(2).Y)
                         g.DrawLine(p_EndLine, ParrayF(3), P_ShortenedAlongDimLine)
                         ' NO RADIAL LINE SO WE NEED TO ADJUST CENTER PLACE TO SHORTEN FROM THE END ARROW INSTEAD OF CENTER IF THERE IS A RADIUS LINE
                     Case DimensionLineType.Radial
-                        Dim fractionOfTextSizeForEachDirection As Double = (4 * capSize) / textSize
+                        Dim fractionOfLengthForEachDirection As Double = (4 * capSize) / lengthPixels
                         Dim p_StartLine As Pen = CType(p.Clone, Pen)
                         Dim P_ShortenedAlongDimLine As PointF = New PointF
-                        p_StartLine = CType(p.Clone, Pen)
-                        P_ShortenedAlongDimLine.X = ParrayF(2).X + (-fractionOfTextSizeForEachDirection) * (ParrayF(3).X - ParrayF(2).X)
-                        P_ShortenedAlongDimLine.Y = ParrayF(2).Y + (-fractionOfTextSizeForEachDirection) * (ParrayF(3).Y - ParrayF(2).Y)
+                        P_ShortenedAlongDimLine.X = ParrayF(2).X + (-fractionOfLengthForEachDirection) * (ParrayF(3).X - ParrayF(2).X)
+                        P_ShortenedAlongDimLine.Y = ParrayF(2).Y + (-fractionOfLengthForEachDirection) * (ParrayF(3).Y - ParrayF(2).Y)
                         ' Radial draws one line from a point beyond the start through to the drawn
                         ' end, keeping its end arrow. The dot marks the new start, and the text
                         ' centre moves to the middle of that line.

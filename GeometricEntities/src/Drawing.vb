@@ -251,11 +251,11 @@ Public Class ArcPolygon
             g.Transform.TransformPoints(Points)
 
             ' Radius in device pixels, measured from centre to PointA; the square of side 2 *
-            ' rrr assumes equal x and y scaling.
-            Dim rrr As Double = Math.Sqrt(Math.Pow(Points(0).X - Points(1).X, 2) + Math.Pow(Points(0).Y - Points(1).Y, 2))
+            ' radiusPixels assumes equal x and y scaling.
+            Dim radiusPixels As Double = Math.Sqrt(Math.Pow(Points(0).X - Points(1).X, 2) + Math.Pow(Points(0).Y - Points(1).Y, 2))
             ' A zero device radius leaves nothing to draw.
-            If rrr = 0 Then Return
-            Dim rectF As New RectangleF(Points(3), New SizeF(2 * rrr, 2 * rrr))
+            If radiusPixels = 0 Then Return
+            Dim rectF As New RectangleF(Points(3), New SizeF(2 * radiusPixels, 2 * radiusPixels))
 
             Dim Arcseg As Segment = GetArcSegment()
 
@@ -463,36 +463,35 @@ Public Class CHSPolygon
                 Dim PointCenter As New PointF(Me.Points(2).x, Me.Points(2).y)
 
                 'points outer
-                Dim cornerNE As New PointF(Me.Points(2).x, Me.Points(2).y)
-                Dim cornerSE As New PointF(Me.Points(0).x, Me.Points(0).y)
+                Dim outerRimPoint As New PointF(Me.Points(0).x, Me.Points(0).y)
 
                 Points = New PointF(2) {}
-                Points(0) = cornerNE
+                Points(0) = PointCenter
                 ' Top-left corner of the outer bounding square, from D rather than from
                 ' Points.
                 Points(1) = New PointF(PointCenter.X - Me.D / 2, PointCenter.Y + Me.D / 2)
-                Points(2) = cornerSE
+                Points(2) = outerRimPoint
 
                 g.Transform.TransformPoints(Points)
 
                 ' Outer radius in device pixels, from the centre to the outer rim point.
-                Dim rrr As Double = Math.Sqrt(Math.Pow(Points(2).X - Points(0).X, 2) + Math.Pow(Points(2).Y - Points(0).Y, 2))
-                Dim rectF As New RectangleF(Points(1).X, Points(1).Y, 2 * rrr, 2 * rrr)
+                Dim radiusPixels As Double = Math.Sqrt(Math.Pow(Points(2).X - Points(0).X, 2) + Math.Pow(Points(2).Y - Points(0).Y, 2))
+                Dim rectF As New RectangleF(Points(1).X, Points(1).Y, 2 * radiusPixels, 2 * radiusPixels)
                 .AddArc(rectF, 0, 360)
 
                 'the points inner
-                Dim cornerSW As New PointF(Me.Points(1).x, Me.Points(1).y)
+                Dim innerRimPoint As New PointF(Me.Points(1).x, Me.Points(1).y)
                 Points = New PointF(2) {}
-                Points(0) = cornerNE
+                Points(0) = PointCenter
                 ' Inner square corner is inset by t. With D = 100 and t = 5 it is 45 left and
                 ' 45 up from the centre, matching the inner radius of 45.
                 Points(1) = New PointF(PointCenter.X - Me.D / 2 + Me.t, PointCenter.Y + Me.D / 2 - Me.t)
-                Points(2) = cornerSW
+                Points(2) = innerRimPoint
 
                 g.Transform.TransformPoints(Points)
 
-                rrr = Math.Sqrt(Math.Pow(Points(2).X - Points(0).X, 2) + Math.Pow(Points(2).Y - Points(0).Y, 2))
-                rectF = New RectangleF(Points(1).X, Points(1).Y, 2 * rrr, 2 * rrr)
+                radiusPixels = Math.Sqrt(Math.Pow(Points(2).X - Points(0).X, 2) + Math.Pow(Points(2).Y - Points(0).Y, 2))
+                rectF = New RectangleF(Points(1).X, Points(1).Y, 2 * radiusPixels, 2 * radiusPixels)
                 ' Both circles sit in one path; GraphicsPath fills with Alternate mode by
                 ' default, so the ring is filled and the bore left empty.
                 .AddArc(rectF, 0, 360)
