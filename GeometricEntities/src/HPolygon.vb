@@ -135,9 +135,9 @@ Imports Drawing2D = System.Drawing.Drawing2D
     Public Function angle() As Double
         ' Points 0 and 11 are the ends of the top flange edge, b apart along local X, so this
         ' gives the section's current rotation. If b is 0, both components are 0/0, which is NaN.
-        Dim diameter As Double = DistanceBetweenPoints(Points(0), Points(11))
+        Dim length As Double = DistanceBetweenPoints(Points(0), Points(11))
         Dim line As New Point(Points(11).x - Points(0).x, Points(11).y - Points(0).y)
-        Return GetAngleInDegrees(line.y / diameter, line.x / diameter)
+        Return GetAngleInDegrees(line.y / length, line.x / length)
     End Function
     Public Function IsMirror() As Boolean
         Dim v1 As New Point(Points(1).x - Points(0).x, Points(1).y - Points(0).y)
@@ -560,7 +560,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
 
                     g.Transform.TransformPoints(pts2F)
 
-                    Dim Rect_top_left As New RectangleF(pts2F(0).X, pts2F(0).Y, CSng(2 * Arc_radius), CSng(2 * Arc_radius))
+                    Dim Rect_top_left As New RectangleF(pts2F(0).X, pts2F(0).Y, 2 * Arc_radius, 2 * Arc_radius)
 
                     If IsMirror() Then
                         .AddArc(Rect_top_left, CSng(-180 - angle()), 90)
@@ -582,7 +582,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
                     pts2F(0) = New PointF(CSng(Center.X - r), CSng(Center.Y + r))
                     g.Transform.TransformPoints(pts2F)
 
-                    Dim Rect_top_left As New RectangleF(pts2F(0).X, pts2F(0).Y, CSng(2 * Arc_radius), CSng(2 * Arc_radius))
+                    Dim Rect_top_left As New RectangleF(pts2F(0).X, pts2F(0).Y, 2 * Arc_radius, 2 * Arc_radius)
 
                     If IsMirror() Then
                         .AddArc(Rect_top_left, CSng(-90 - angle()), 90)
@@ -601,7 +601,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
                     pts2F(0) = New PointF(CSng(Center.X - r), CSng(Center.Y + r))
                     g.Transform.TransformPoints(pts2F)
 
-                    Dim Rect_top_left As New RectangleF(pts2F(0).X, pts2F(0).Y, CSng(2 * Arc_radius), CSng(2 * Arc_radius))
+                    Dim Rect_top_left As New RectangleF(pts2F(0).X, pts2F(0).Y, 2 * Arc_radius, 2 * Arc_radius)
 
                     If IsMirror() Then
                         .AddArc(Rect_top_left, CSng((0) - angle()), 90)

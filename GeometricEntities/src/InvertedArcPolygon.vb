@@ -233,11 +233,11 @@ Public Class InvertedArcPolygon
 
             Dim R1 As New Drawing.RectangleF(Points(4), New Drawing.SizeF(2 * Radius, 2 * Radius))
 
-            Dim obc As New Drawing.Drawing2D.GraphicsPath
+            Dim path As New Drawing.Drawing2D.GraphicsPath
 
-            obc.AddArc(R1, -Polygons(0).Segments(0).theta1, -Polygons(0).Segments(0).TotalAngle)
-            obc.AddLine(Points(2), Points(3))
-            obc.AddLine(Points(3), Points(1))
+            path.AddArc(R1, -Polygons(0).Segments(0).theta1, -Polygons(0).Segments(0).TotalAngle)
+            path.AddLine(Points(2), Points(3))
+            path.AddLine(Points(3), Points(1))
 
             Dim gs0 As Drawing.Drawing2D.GraphicsState = g.Save()
 
@@ -245,9 +245,9 @@ Public Class InvertedArcPolygon
             g.ResetTransform()
 
             ' Close the curve. It automatically connects the last point to the first.
-            obc.CloseFigure()
-            g.DrawPath(Pen, obc)
-            g.FillPath(Brush, obc)
+            path.CloseFigure()
+            g.DrawPath(Pen, path)
+            g.FillPath(Brush, path)
 
             ' Restore the graphic state.
             g.Restore(gs0)

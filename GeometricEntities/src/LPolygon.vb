@@ -99,12 +99,12 @@ Public Class LPolygon
         '7+0-6
         '5+1-4
         'v3-v2      v0-v1    
-        Dim vh21 As Point, vb32 As Point
-        vh21 = New Point(Points(1).x - Points(0).x, _
+        Dim v1 As Point, v2 As Point
+        v1 = New Point(Points(1).x - Points(0).x, _
                          Points(1).y - Points(0).y)
-        vb32 = New Point(Points(2).x - Points(0).x, _
+        v2 = New Point(Points(2).x - Points(0).x, _
                          Points(2).y - Points(0).y)
-        Return vh21.x * vb32.y - vh21.y * vb32.x > 0
+        Return v1.x * v2.y - v1.y * v2.x > 0
     End Function
     ''' <summary>
     ''' Appends to Points, so it must run once on an empty list. The fixed indices 0 to 11 used

@@ -187,11 +187,9 @@ Public Class TPolygon
                 .Add(New Point(r, 0.0))
             End With
 
-            Dim x As Integer = Points.Count
-
             ' Shift so CardinalPointLocal becomes the origin, rotate by RotationAngleDegrees, then
             ' place that origin on CardinalPointGlobal.
-            For i = 1 To x
+            For i = 1 To Points.Count
                 Points.Item(i - 1) = Points.Item(i - 1).TranslateOrigin(CardinalPointLocal.x, CardinalPointLocal.y).RotateSystem(-RotationAngleDegrees / 180 * Math.PI).TranslateOrigin(-CardinalPointGlobal.x, -CardinalPointGlobal.y)
             Next
 
@@ -388,9 +386,7 @@ Public Class TPolygon
     ''' RotationAngleDegrees keep their constructor values.
     ''' </summary>
     Public Overrides Sub Translate(ByVal dx As Double, ByVal dy As Double)
-        Dim x As Integer = Points.Count
-
-        For i = 1 To x
+        For i = 1 To Points.Count
             Points(i - 1) = Points(i - 1).TranslateOrigin(-dx, -dy)
         Next
 
@@ -409,9 +405,7 @@ Public Class TPolygon
     Public Overrides Sub Rotate(ByVal aboutPoint As Point, ByVal angleDegrees As Double)
 
         Dim angle As Double = angleDegrees / 180 * Math.PI
-        Dim x As Integer = Points.Count
-
-        For i = 1 To x
+        For i = 1 To Points.Count
             Points(i - 1) = Points(i - 1).TranslateOrigin(aboutPoint.x, aboutPoint.y).RotateSystem(-angle).TranslateOrigin(-aboutPoint.x, -aboutPoint.y).Clone
         Next
 
@@ -421,9 +415,7 @@ Public Class TPolygon
 
     Public Overrides Sub Mirror(ByVal aboutAxis As SingleSegment)
 
-        Dim x As Integer = Points.Count
-
-        For i = 1 To x
+        For i = 1 To Points.Count
             Points(i - 1) = Geometry.Tools.MirrorPointAboutAxis(Points(i - 1), aboutAxis.Seg)
         Next
 
@@ -442,10 +434,10 @@ Public Class TPolygon
 
 
             Dim Points(2) As Drawing.PointF
-            Dim Corner As Drawing.PointF
+            Dim filletCenter As Drawing.PointF
 
             Dim R1 As Drawing.RectangleF
-            Dim alpha As Single
+            Dim arcRadius As Single
 
             Dim gp As New Drawing.Drawing2D.GraphicsPath
 
@@ -476,21 +468,21 @@ Public Class TPolygon
                     ' The circle's bounding square stays axis-aligned whatever the rotation, so
                     ' its top-left is the fillet center offset by (-r, +r) in world units with y
                     ' up.
-                    Corner = New Drawing.PointF(Me.Points(14).x, Me.Points(14).y)
+                    filletCenter = New Drawing.PointF(Me.Points(14).x, Me.Points(14).y)
                     Dim Origin As New Drawing.PointF(Me.Points(0).x, Me.Points(0).y)
                     Dim EndPoint As New Drawing.PointF(Me.Points(17).x, Me.Points(17).y)
                     ReDim Points(2)
                     Points(0) = Origin
-                    Points(1) = New Drawing.PointF(CSng(Corner.X - r), CSng(Corner.Y + r))
+                    Points(1) = New Drawing.PointF(CSng(filletCenter.X - r), CSng(filletCenter.Y + r))
                     Points(2) = EndPoint
 
                     g.Transform.TransformPoints(Points)
 
 
-                    ' The distance from point 0 to point 17 is r in pixels. alpha holds that
+                    ' The distance from point 0 to point 17 is r in pixels. arcRadius holds that
                     ' radius and is reused for the left fillet.
-                    alpha = CSng(Math.Sqrt((Points(2).X - Points(0).X) ^ 2 + (Points(2).Y - Points(0).Y) ^ 2))
-                    R1 = New Drawing.RectangleF(Points(1).X, Points(1).Y, 2 * alpha, 2 * alpha)
+                    arcRadius = CSng(Math.Sqrt((Points(2).X - Points(0).X) ^ 2 + (Points(2).Y - Points(0).Y) ^ 2))
+                    R1 = New Drawing.RectangleF(Points(1).X, Points(1).Y, 2 * arcRadius, 2 * arcRadius)
                     ' Start angles subtract angle() so each arc follows the section's rotation.
                     ' The sweep sign reverses with IsMirror because mirroring reverses the path
                     ' direction.
@@ -507,13 +499,13 @@ Public Class TPolygon
 
 
                 If r > 0 Then
-                    Corner = New Drawing.PointF(Me.Points(11).x, Me.Points(11).y)
+                    filletCenter = New Drawing.PointF(Me.Points(11).x, Me.Points(11).y)
                     ReDim Points(0)
-                    Points(0) = New Drawing.PointF(CSng(Corner.X - r), CSng(Corner.Y + r))
+                    Points(0) = New Drawing.PointF(CSng(filletCenter.X - r), CSng(filletCenter.Y + r))
                     g.Transform.TransformPoints(Points)
 
 
-                    R1 = New Drawing.RectangleF(Points(0).X, Points(0).Y, 2 * alpha, 2 * alpha)
+                    R1 = New Drawing.RectangleF(Points(0).X, Points(0).Y, 2 * arcRadius, 2 * arcRadius)
                     If Me.IsMirror Then
                         .AddArc(R1, CSng(0 - Me.angle), 90)
                     Else
