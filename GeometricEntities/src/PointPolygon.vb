@@ -142,7 +142,6 @@
             If Pts.Count <= 1 Then Exit Sub
 
             Dim path As New Drawing2D.GraphicsPath, pathD As New Drawing2D.GraphicsPath
-            Dim p As Drawing2D.GraphicsPath = path
             Dim devPts(Pts.Count - 1) As PointF
             Dim j As Integer = 0
             For Each pt In Pts
@@ -155,7 +154,7 @@
             g.Transform.TransformPoints(devPts)
 
             For i As Integer = 2 To Pts.Count - 1
-                p.AddLine(devPts(i - 2), devPts(i - 1))
+                path.AddLine(devPts(i - 2), devPts(i - 1))
             Next
             ' When set, the last two edges (into the last point and back to the first) are
             ' drawn dashed and the shape is not filled.
@@ -166,7 +165,6 @@
                 path.AddLine(devPts(Pts.Count - 2), devPts(Pts.Count - 1))
                 path.AddLine(devPts(Pts.Count - 1), devPts(0))
             End If
-            p = Nothing
             path.CloseFigure()
             pathD.CloseFigure()
             Dim gstate = g.Save

@@ -574,17 +574,14 @@ Partial Public Class RHSPolygon
 
                 If Me.r2 > 0 Then
                     cpt = New System.Drawing.PointF(Me.Points(24).x, Me.Points(24).y)
-                    Dim one As System.Drawing.PointF = New System.Drawing.PointF(Me.Points(32).x, Me.Points(32).y)
-                    Dim tre As System.Drawing.PointF = New System.Drawing.PointF(Me.Points(33).x, Me.Points(33).y)
 
                     ReDim ar(2)
-                    ar(0) = one
+                    ar(0) = New System.Drawing.PointF(Me.Points(32).x, Me.Points(32).y)
                     ' The world point (cx - r, cy + r) becomes the top-left of the arc's bounding
                     ' box only when the world-to-device transform flips y, does not rotate and
                     ' scales both axes equally.
-                    Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
-                    ar(1) = two
-                    ar(2) = tre
+                    ar(1) = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
+                    ar(2) = New System.Drawing.PointF(Me.Points(33).x, Me.Points(33).y)
 
                     g.Transform.TransformPoints(ar)
                     ' This is the radius in device units, taken from the transformed 32–33
@@ -616,8 +613,7 @@ Partial Public Class RHSPolygon
 
                     ReDim ar(0)
 
-                    Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
-                    ar(0) = two
+                    ar(0) = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
                     g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror Then
@@ -633,8 +629,7 @@ Partial Public Class RHSPolygon
 
                     ReDim ar(0)
 
-                    Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
-                    ar(0) = two
+                    ar(0) = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
                     g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror Then
@@ -651,8 +646,7 @@ Partial Public Class RHSPolygon
 
                     ReDim ar(0)
 
-                    Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
-                    ar(0) = two
+                    ar(0) = New System.Drawing.PointF(cpt.X - Me.r2, cpt.Y + Me.r2)
                     g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror Then
@@ -669,14 +663,11 @@ Partial Public Class RHSPolygon
 
                 If Me.r1 > 0 Then
                     cpt = New System.Drawing.PointF(Me.Points(28).x, Me.Points(28).y)
-                    Dim one As System.Drawing.PointF = New System.Drawing.PointF(Me.Points(32).x, Me.Points(32).y)
-                    Dim tre As System.Drawing.PointF = New System.Drawing.PointF(Me.Points(34).x, Me.Points(34).y)
 
                     ReDim ar(2)
-                    ar(0) = one
-                    Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
-                    ar(1) = two
-                    ar(2) = tre
+                    ar(0) = New System.Drawing.PointF(Me.Points(32).x, Me.Points(32).y)
+                    ar(1) = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
+                    ar(2) = New System.Drawing.PointF(Me.Points(34).x, Me.Points(34).y)
 
                     g.Transform.TransformPoints(ar)
                     rad = Math.Sqrt(((ar(2).X - ar(0).X) ^ 2 + (ar(2).Y - ar(0).Y) ^ 2))
@@ -700,8 +691,7 @@ Partial Public Class RHSPolygon
 
                     ReDim ar(0)
 
-                    Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
-                    ar(0) = two
+                    ar(0) = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
                     g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror() Then
@@ -717,8 +707,7 @@ Partial Public Class RHSPolygon
 
                     ReDim ar(0)
 
-                    Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
-                    ar(0) = two
+                    ar(0) = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
                     g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror() Then
@@ -735,8 +724,7 @@ Partial Public Class RHSPolygon
 
                     ReDim ar(0)
 
-                    Dim two As System.Drawing.PointF = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
-                    ar(0) = two
+                    ar(0) = New System.Drawing.PointF(cpt.X - Me.r1, cpt.Y + Me.r1)
                     g.Transform.TransformPoints(ar)
                     rec = New System.Drawing.RectangleF(ar(0).X, ar(0).Y, 2 * rad, 2 * rad)
                     If Me.IsMirror() Then

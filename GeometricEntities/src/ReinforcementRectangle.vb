@@ -368,25 +368,25 @@ Public Class ReinforcementRectangle
         Dim yMin As Double = sc2.y - Me.UnscaledReinforcementDiameter / 2
         Dim yMax As Double = sc1.y + Me.UnscaledReinforcementDiameter / 2
         If p.x > xMin And p.x < xMax And p.y > yMin And p.y < yMax Then Return True
-        ' point p is on the left segther rebar
+        ' point p is on the left rebar line
         xMin = sc2.x - Me.UnscaledReinforcementDiameter / 2
         xMax = sc2.x + Me.UnscaledReinforcementDiameter / 2
         yMin = sc2.y - Me.UnscaledReinforcementDiameter / 2
         yMax = sc1.y + Me.UnscaledReinforcementDiameter / 2
         If p.x > xMin And p.x < xMax And p.y > yMin And p.y < yMax Then Return True
-        ' point p is on the right segther rebar
+        ' point p is on the right rebar line
         xMin = sc1.x - Me.UnscaledReinforcementDiameter / 2
         xMax = sc2.x + Me.UnscaledReinforcementDiameter / 2
         yMin = sc2.y - Me.UnscaledReinforcementDiameter / 2
         yMax = sc2.y + Me.UnscaledReinforcementDiameter / 2
         If p.x > xMin And p.x < xMax And p.y > yMin And p.y < yMax Then Return True
-        ' point p is on the top segther rebar
+        ' point p is on the bottom rebar line
         xMin = sc1.x - Me.UnscaledReinforcementDiameter / 2
         xMax = sc2.x + Me.UnscaledReinforcementDiameter / 2
         yMin = sc1.y - Me.UnscaledReinforcementDiameter / 2
         yMax = sc1.y + Me.UnscaledReinforcementDiameter / 2
         If p.x > xMin And p.x < xMax And p.y > yMin And p.y < yMax Then Return True
-        ' point p is on the bottom segther rebar
+        ' point p is on the top rebar line
         Return False
     End Function
     ''' <summary>
