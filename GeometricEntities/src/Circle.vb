@@ -228,9 +228,9 @@ Imports Geometry
 
         ' AddArc cannot take a zero-size rectangle.
         If radius = 0 Then Exit Sub
-        Dim g1 As New System.Drawing.Drawing2D.GraphicsPath
-        g1.AddArc(New RectangleF(New PointF(CSng(r(0).X - radius), CSng(r(0).Y - radius)), New SizeF(CSng(2 * radius), CSng(2 * radius))), 0, 360)
-        g1.CloseFigure()
+        Dim path As New System.Drawing.Drawing2D.GraphicsPath
+        path.AddArc(New RectangleF(New PointF(CSng(r(0).X - radius), CSng(r(0).Y - radius)), New SizeF(CSng(2 * radius), CSng(2 * radius))), 0, 360)
+        path.CloseFigure()
 
         ' Drawing in pixel space keeps the pen width in pixels. The saved state puts the caller's
         ' transform back.
@@ -238,8 +238,8 @@ Imports Geometry
 
 
         g.ResetTransform()
-        g.DrawPath(Pen, g1)
-        g.FillPath(Brush, g1)
+        g.DrawPath(Pen, path)
+        g.FillPath(Brush, path)
         If IsReinforcement Then
             Dim LinePen As New Pen(Color.Black, 1)
             LinePen.DashStyle = DashStyle.Dot

@@ -235,8 +235,8 @@ Imports Geometry
                 pc = DoubleArcPointC.Clone
             End If
 
-            Dim g1 As New System.Drawing.Drawing2D.GraphicsPath
-            With g1
+            Dim path As New System.Drawing.Drawing2D.GraphicsPath
+            With path
                 Dim r() As PointF = {New PointF(CSng(DoubleArcCenter.x), CSng(DoubleArcCenter.y)),
                                      New PointF(CSng(pp.x), CSng(pp.y)),
                                      New PointF(CSng(pq.x), CSng(pq.y)),
@@ -286,8 +286,8 @@ Imports Geometry
 
 
             g.ResetTransform()
-            g.DrawPath(Pen, g1)
-            g.FillPath(Brush, g1)
+            g.DrawPath(Pen, path)
+            g.FillPath(Brush, path)
 
             g.Restore(state)
 
