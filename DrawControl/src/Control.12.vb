@@ -65,8 +65,8 @@ Partial Public Class Control
                 End If
                 ' The grow factor matters only when the line may change during design, so it is
                 ' checked only then.
-                If Not CType(InputFormReinforcementLineData, ReinforcementLineFormData).KeepConstantDuringDesign Then
-                    If CType(InputFormReinforcementLineData, ReinforcementLineFormData).GrowFactor <= 0.0 Then
+                If Not InputFormReinforcementLineData.KeepConstantDuringDesign Then
+                    If InputFormReinforcementLineData.GrowFactor <= 0.0 Then
                         MessageBox.Show("Grow factor should be positive!", "Action needed", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         e.Cancel = True
                         FigureBeingModified = CType(CType(FigureBeingModified_Initial, ReinforcementLine).Clone(), IFigure)
@@ -172,8 +172,8 @@ Partial Public Class Control
                     e.Cancel = True
                     Exit Sub
                 End If
-                If Not CType(InputFormReinforcementLineData, ReinforcementLineFormData).KeepConstantDuringDesign Then
-                    If CType(InputFormReinforcementLineData, ReinforcementLineFormData).GrowFactor <= 0.0 Then
+                If Not InputFormReinforcementLineData.KeepConstantDuringDesign Then
+                    If InputFormReinforcementLineData.GrowFactor <= 0.0 Then
                         InputFormReinforcementLineForm.DialogResult = DialogResult.None
                         MessageBox.Show("Grow factor should be positive!", "Action needed", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         e.Cancel = True

@@ -34,7 +34,7 @@ Partial Public Class Control
             ' no dialog is shown, but ModifyingSpecificFigure is already True and the clone is
             ' already stored.
             If DrawPrisma.Type = PointPolygon.PointPolygonType.Polygon Then
-                PolygonBeingInserted = CType(DrawPrisma, PointPolygon)
+                PolygonBeingInserted = DrawPrisma
                 InputFormPointPolygonForm = New PointPolygonForm
                 InputFormPointPolygonForm.Modifying = True
                 ' The figure is placed in PolygonBeingInserted before the bindings are added, so
@@ -52,7 +52,7 @@ Partial Public Class Control
                     ' set. GetAllMaterials is called and indexed on every pass, and an index
                     ' beyond its count throws.
                     For Each item As MaterialBaseClass In InputFormPointPolygonForm.ComboBox1.Items
-                        If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                        If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                             InputFormPointPolygonForm.ComboBox1.SelectedIndex = i
                             Exit For
                         Else
@@ -82,7 +82,7 @@ Partial Public Class Control
                     If DrawPrisma.MaterialIndexProperty >= 0 Then
                         Dim i As Integer = 0
                         For Each item As MaterialBaseClass In InputFormRectangleForm.ComboBox1.Items
-                            If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                            If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                                 InputFormRectangleForm.ComboBox1.SelectedIndex = i
                                 Exit For
                             Else
@@ -115,7 +115,7 @@ Partial Public Class Control
                     If DrawPrisma.MaterialIndexProperty >= 0 Then
                         Dim i As Integer = 0
                         For Each item As MaterialBaseClass In InputFormRectangle2Form.ComboBox1.Items
-                            If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                            If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                                 InputFormRectangle2Form.ComboBox1.SelectedIndex = i
                                 Exit For
                             Else
@@ -141,7 +141,7 @@ Partial Public Class Control
                 If DrawPrisma.MaterialIndexProperty >= 0 Then
                     Dim i As Integer = 0
                     For Each item As MaterialBaseClass In InputFormInscribedPolygonForm.ComboBox1.Items
-                        If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                        If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                             InputFormInscribedPolygonForm.ComboBox1.SelectedIndex = i
                             Exit For
                         Else
@@ -180,7 +180,7 @@ Partial Public Class Control
                 If DrawPrisma.MaterialIndexProperty >= 0 Then
                     Dim i As Integer = 0
                     For Each item As MaterialBaseClass In InputFormSingleReinforcementBarForm.ComboBox1.Items
-                        If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                        If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                             InputFormSingleReinforcementBarForm.ComboBox1.SelectedIndex = i
                             Exit For
                         Else
@@ -206,7 +206,7 @@ Partial Public Class Control
                     If DrawPrisma.MaterialIndexProperty >= 0 Then
                         Dim i As Integer = 0
                         For Each item As MaterialBaseClass In InputFormCircleForm.ComboBox1.Items
-                            If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                            If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                                 InputFormCircleForm.ComboBox1.SelectedIndex = i
                                 Exit For
                             Else
@@ -234,7 +234,7 @@ Partial Public Class Control
                     If DrawPrisma.MaterialIndexProperty >= 0 Then
                         Dim i As Integer = 0
                         For Each item As MaterialBaseClass In InputFormCircle2Form.ComboBox1.Items
-                            If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                            If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                                 InputFormCircle2Form.ComboBox1.SelectedIndex = i
                                 Exit For
                             Else
@@ -275,7 +275,7 @@ Partial Public Class Control
             If DrawPrisma.MaterialIndexProperty >= 0 Then
                 Dim i As Integer = 0
                 For Each item As MaterialBaseClass In InputFormArcForm.ComboBox1.Items
-                    If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                    If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                         InputFormArcForm.ComboBox1.SelectedIndex = i
                         Exit For
                     Else
@@ -307,7 +307,7 @@ Partial Public Class Control
                 If DrawPrisma.MaterialIndexProperty >= 0 Then
                     Dim i As Integer = 0
                     For Each item As MaterialBaseClass In InputFormDonoughtForm.ComboBox1.Items
-                        If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                        If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                             InputFormDonoughtForm.ComboBox1.SelectedIndex = i
                             Exit For
                         Else
@@ -335,7 +335,7 @@ Partial Public Class Control
                 If DrawPrisma.MaterialIndexProperty >= 0 Then
                     Dim i As Integer = 0
                     For Each item As MaterialBaseClass In InputFormDoubleArcForm.ComboBox1.Items
-                        If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                        If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                             InputFormDoubleArcForm.ComboBox1.SelectedIndex = i
                             Exit For
                         Else
@@ -366,7 +366,7 @@ Partial Public Class Control
             If DrawPrisma.MaterialIndexProperty >= 0 Then
                 Dim i As Integer = 0
                 For Each item As MaterialBaseClass In InputFormInvertedArcForm.ComboBox1.Items
-                    If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                    If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                         InputFormInvertedArcForm.ComboBox1.SelectedIndex = i
                         Exit For
                     Else
@@ -386,7 +386,7 @@ Partial Public Class Control
             FigureBeingModified_Initial = CType(DrawPrisma.Clone, IFigure)
             ' The segment is also placed in PolygonBeingInserted, as the point polygon is, so the
             ' dialog works on its polyline.
-            PolygonBeingInserted = CType(DrawPrisma, SegmentFromPolyline)
+            PolygonBeingInserted = DrawPrisma
             InputFormSegmentFromPolylineForm = New SegmentFromPolylineForm
             InputFormSegmentFromPolylineForm.Modifying = True
             InputFormSegmentFromPolylineData.Thickness = DrawPrisma.Thickness
@@ -412,7 +412,7 @@ Partial Public Class Control
             If DrawPrisma.MaterialIndexProperty >= 0 Then
                 Dim i As Integer = 0
                 For Each item As MaterialBaseClass In InputFormSegmentFromPolylineForm.ComboBox1.Items
-                    If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawPrisma.MaterialIndexProperty).NameUI Then
+                    If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawPrisma.MaterialIndexProperty).NameUI Then
                         InputFormSegmentFromPolylineForm.ComboBox1.SelectedIndex = i
                         Exit For
                     Else
@@ -453,7 +453,7 @@ Partial Public Class Control
             If DrawReinfLine.MaterialIndexProperty >= 0 Then
                 Dim i As Integer = 0
                 For Each item As MaterialBaseClass In InputFormReinforcementLineForm.ComboBox1.Items
-                    If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawReinfLine.MaterialIndexProperty).NameUI Then
+                    If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawReinfLine.MaterialIndexProperty).NameUI Then
                         InputFormReinforcementLineForm.ComboBox1.SelectedIndex = i
                         Exit For
                     Else
@@ -488,7 +488,7 @@ Partial Public Class Control
             If DrawReinfline.MaterialIndexProperty >= 0 Then
                 Dim i As Integer = 0
                 For Each item As MaterialBaseClass In InputFormReinforcementCircleForm.ComboBox1.Items
-                    If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawReinfline.MaterialIndexProperty).NameUI Then
+                    If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawReinfline.MaterialIndexProperty).NameUI Then
                         InputFormReinforcementCircleForm.ComboBox1.SelectedIndex = i
                         Exit For
                     Else
@@ -527,7 +527,7 @@ Partial Public Class Control
             If DrawReinfline.MaterialIndexProperty >= 0 Then
                 Dim i As Integer = 0
                 For Each item As MaterialBaseClass In InputFormReinforcementRectangleForm.ComboBox1.Items
-                    If item.NameUI = CType(Section.ParametersData.Materials.GetAllMaterials, System.Collections.ObjectModel.Collection(Of MaterialBaseClass))(DrawReinfline.MaterialIndexProperty).NameUI Then
+                    If item.NameUI = Section.ParametersData.Materials.GetAllMaterials(DrawReinfline.MaterialIndexProperty).NameUI Then
                         InputFormReinforcementRectangleForm.ComboBox1.SelectedIndex = i
                         Exit For
                     Else

@@ -94,7 +94,7 @@ Partial Public Class Control
     'dimension option is to draw only the y-axis
 
     'get transform
-    Dim currentTransform As Drawing2D.Matrix = CType(g.Transform.Clone, Drawing2D.Matrix)
+    Dim currentTransform As Drawing2D.Matrix = g.Transform.Clone
     ' With an identity transform the axes are drawn in device pixels, so their size does not
     ' change with zoom.
     g.Transform = New Drawing2D.Matrix
@@ -148,7 +148,7 @@ Partial Public Class Control
                  AxisTextBrush, -3 - textSize.Width, -(axisLengthInPixels - 13) - textSize.Height)
 
     'return transform
-    g.Transform = CType(currentTransform.Clone, Drawing2D.Matrix)
+    g.Transform = currentTransform.Clone
 
   End Sub
 
@@ -494,14 +494,14 @@ Partial Public Class Control
       If tempSegment.P1.x > tempSegment.P2.x Then
         'rightmost point should be at xmax
         tempSegment.P1.x = VO.xmax
-        tempSegment.P1.y = CDbl(slope * tempSegment.P1.x + y_origin)
+        tempSegment.P1.y = slope * tempSegment.P1.x + y_origin
         tempSegment.P2.x = VO.xmin
-        tempSegment.P2.y = CDbl(slope * tempSegment.P2.x + y_origin)
+        tempSegment.P2.y = slope * tempSegment.P2.x + y_origin
       Else
         tempSegment.P1.x = VO.xmin
-        tempSegment.P1.y = CDbl(slope * tempSegment.P1.x + y_origin)
+        tempSegment.P1.y = slope * tempSegment.P1.x + y_origin
         tempSegment.P2.x = VO.xmax
-        tempSegment.P2.y = CDbl(slope * tempSegment.P2.x + y_origin)
+        tempSegment.P2.y = slope * tempSegment.P2.x + y_origin
       End If
     End If
 
@@ -520,7 +520,7 @@ Partial Public Class Control
     PenPolygonEdge.DashPattern = {1.0F, 1.0F}
 
     'thin lines always
-    PenPolygonEdge.Width = CSng(PixelsToWorldHorizontal(1))
+    PenPolygonEdge.Width = PixelsToWorldHorizontal(1)
     g.DrawLine(PenPolygonEdge, P1, P2)
 
     Dim P As New Pen(PenCurrentPoint.Color, PixelsToWorldHorizontal(2))

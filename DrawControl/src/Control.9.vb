@@ -199,7 +199,7 @@ Partial Public Class Control
         ' units so the product is a plain strain. Example: e0 = 0.001, phi = -0.0001 and y = 20
         ' and -20 give -0.001 at the top and 0.003 at the bottom.
         Me.topStrain = R.NeutralAxisInfo.e0 + fi * (max_y)
-        Me.BotStrain = R.NeutralAxisInfo.e0 + CType(fi * (min_y), Double)
+        Me.BotStrain = R.NeutralAxisInfo.e0 + fi * (min_y)
 
         ' Check whether NA is outside of the section limits
         ' If the value is True then the NA not shown and is not used for sizing
@@ -230,7 +230,7 @@ Partial Public Class Control
                 ' stroke never exceeds scaleNAparameter2. Example: parameters 30 and 10, top
                 ' -0.001 and bottom 0.003 give Min(30000, 3333.3) = 3333.3, which makes a bottom
                 ' stroke of 10 and a top stroke of -3.33.
-                scaleNA = Min(CType(VO.scaleNAparameter1 / Abs(Me.topStrain), Double), CType(VO.scaleNAparameter2 / Abs(BotStrain), Double))
+                scaleNA = Min(VO.scaleNAparameter1 / Abs(Me.topStrain), VO.scaleNAparameter2 / Abs(BotStrain))
             End If
 
             'Show bot Strain as tension or compression
