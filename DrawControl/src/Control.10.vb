@@ -27,7 +27,7 @@ Partial Public Class Control
             ElseIf TypeOf fig Is CHSPolygon Then
                 Dim chs = CType(fig, CHSPolygon)
                 ' A CHSPolygon's centre is taken from the arc centre of its first edge segment.
-                ArcCenters.Add(CType(chs, IFigure).EdgeSegments(0).ArcCenter)
+                ArcCenters.Add(chs.EdgeSegments(0).ArcCenter)
             ElseIf TypeOf fig Is ArcPolygon Then
                 Dim arc = CType(fig, ArcPolygon)
                 ' An ArcPolygon contributes a centre only when its two end points coincide (a full
@@ -79,16 +79,16 @@ Partial Public Class Control
                         ' its points are stored. When the second stored point equals the second
                         ' counter-clockwise point, the outline is counter-clockwise, so the sign
                         ' of the offset is flipped.
-                        If CType(a, IFigure).Polygons(0).GetPoints.Item(1).Equals(CType(a, IFigure).Polygons(0).GetPointsCounterClockwise.Item(1)) Then
+                        If a.Polygons(0).GetPoints.Item(1).Equals(a.Polygons(0).GetPointsCounterClockwise.Item(1)) Then
                             Move = Move * (-1)
                         End If
                         ' Each pair of neighbouring offset edges meets at one corner snap point.
                         ' With n edges this loop yields n-1 corners, and the closing corner is
                         ' added after the loop. At least two edges are needed, otherwise seg_temp2
                         ' and EdgetoDraw stay Nothing.
-                        For i As Integer = 0 To CType(a, IFigure).EdgeSegments.Count - 2
-                            seg_temp1 = Geometry.Tools.FindParallelSegmentAtDistance(CType(a, IFigure).EdgeSegments(i), Move)
-                            seg_temp2 = Geometry.Tools.FindParallelSegmentAtDistance(CType(a, IFigure).EdgeSegments(i + 1), Move)
+                        For i As Integer = 0 To a.EdgeSegments.Count - 2
+                            seg_temp1 = Geometry.Tools.FindParallelSegmentAtDistance(a.EdgeSegments(i), Move)
+                            seg_temp2 = Geometry.Tools.FindParallelSegmentAtDistance(a.EdgeSegments(i + 1), Move)
                             If i = 0 Then
                                 EdgetoDraw = seg_temp1
                             End If
@@ -151,18 +151,18 @@ Partial Public Class Control
                         ' plus the last edge's end point, so the same offset-and-intersect steps
                         ' can run on it.
                         Dim Poly As BindingList(Of Point) = New BindingList(Of Point)
-                        For Each element As Segment In CType(a, IFigure).EdgeSegments
+                        For Each element As Segment In a.EdgeSegments
                             Poly.Add(element.P1.Clone)
                         Next
-                        Poly.Add(CType(a, IFigure).EdgeSegments(CType(a, IFigure).EdgeSegments.Count - 1).P2.Clone)
+                        Poly.Add(a.EdgeSegments(a.EdgeSegments.Count - 1).P2.Clone)
                         Dim tempP As PointPolygon = New PointPolygon(Poly, PointPolygon.PointPolygonType.Polygon)
                         Dim Move As Double = -point_cover
-                        If CType(tempP, IFigure).Polygons(0).GetPoints.Item(0).Equals(CType(tempP, IFigure).Polygons(0).GetPointsCounterClockwise.Item(0)) Then
+                        If tempP.Polygons(0).GetPoints.Item(0).Equals(tempP.Polygons(0).GetPointsCounterClockwise.Item(0)) Then
                             Move = Move * (-1)
                         End If
-                        For i As Integer = 0 To CType(tempP, IFigure).EdgeSegments.Count - 2
-                            seg_temp1 = Tools.FindParallelSegmentAtDistance(CType(tempP, IFigure).EdgeSegments(i), Move)
-                            seg_temp2 = Tools.FindParallelSegmentAtDistance(CType(tempP, IFigure).EdgeSegments(i + 1), Move)
+                        For i As Integer = 0 To tempP.EdgeSegments.Count - 2
+                            seg_temp1 = Tools.FindParallelSegmentAtDistance(tempP.EdgeSegments(i), Move)
+                            seg_temp2 = Tools.FindParallelSegmentAtDistance(tempP.EdgeSegments(i + 1), Move)
                             If i = 0 Then
                                 EdgetoDraw = seg_temp1
                             End If

@@ -159,7 +159,7 @@ Partial Public Class Control
                 ' a position in GetAllMaterials, so the chosen name is looked up again there; the
                 ' two lists can order materials differently.
                 Dim ID As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass))("NameUI"), CType(InputFormReinforcementCircleForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
-                CType(circle, IFigure).MaterialIndexProperty = ID
+                circle.MaterialIndexProperty = ID
 
                 ' Point1 and Point2 stay bound to the form's text boxes and are zeroed below, so
                 ' the figure receives clones of them.
@@ -172,7 +172,7 @@ Partial Public Class Control
                     ' no longer points at this figure.
                     Section.GeometricData.Figures.RemoveAt(PolygonIndexProperties)
                     For Each circlei In circle.Circles
-                        CType(circlei, IFigure).MaterialIndexProperty = ID
+                        circlei.MaterialIndexProperty = ID
                         Section.GeometricData.Figures.Add(circlei)
                     Next
                 End If
@@ -252,11 +252,11 @@ Partial Public Class Control
                     circle.KeepConstantDuringDesign = InputFormReinforcementCircleData.KeepConstantDuringDesign
                     circle.GrowFactor = InputFormReinforcementCircleData.GrowFactor
                     Dim ID8 As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass))("NameUI"), CType(InputFormReinforcementCircleForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
-                    CType(circle, IFigure).MaterialIndexProperty = ID8
+                    circle.MaterialIndexProperty = ID8
 
                     If InputFormReinforcementCircleData.SplitToSingleCircles Then
                         For Each circlei In circle.Circles
-                            CType(circlei, IFigure).MaterialIndexProperty = ID8
+                            circlei.MaterialIndexProperty = ID8
                             Section.GeometricData.Figures.Add(circlei)
                         Next
                     Else
@@ -344,7 +344,7 @@ Partial Public Class Control
 
                 'draw parallel line with pen pattern
                 Dim penParallelSegment As New Pen(PenPolygonEdge.Color, 0.00000000000000000001)
-                If CType(reinfCircle, IFigure).Selected Then
+                If reinfCircle.Selected Then
                     penParallelSegment.DashStyle = Drawing2D.DashStyle.Dash
                     penParallelSegment.Width = 2
                 Else

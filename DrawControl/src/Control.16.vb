@@ -348,13 +348,13 @@ Partial Public Class Control
 
                     'Specify material and geometry properties
                     If InputFormRectangle2Form.CheckBoxHole.Checked Then
-                        CType(rect, IFigure).MaterialIndexProperty = -1
+                        rect.MaterialIndexProperty = -1
                     Else
-                        CType(rect, IFigure).MaterialIndexProperty = Section.ParametersData.Materials.GetAllMaterials().FindIndexByProperty _
+                        rect.MaterialIndexProperty = Section.ParametersData.Materials.GetAllMaterials().FindIndexByProperty _
                                                              (TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), CType(InputFormRectangle2Form.ComboBox1.SelectedItem, MaterialBaseClass).NameUI)
                     End If
 
-                    Section.GeometricData.Figures.Add(CType(rect, IFigure))
+                    Section.GeometricData.Figures.Add(rect)
                     ' Overlaps are checked right after the add and before sorting; an overlapping
                     ' rectangle stays in the list and only InvalidPolygonInserted reports it.
                     Dim intersectionPts = IntersectionCheckBetweenPolygons(Section.GeometricData.Figures)

@@ -120,18 +120,18 @@ Partial Public Class Control
                 For Each circle As GeometricEntities.Circle In DirectCast(fig, GeometricEntities.ReinforcementLine).Circles
                     ' Each single bar takes the material of the group it came from, so material
                     ' assignment is kept after the split.
-                    DirectCast(circle, GeometricEntities.IFigure).MaterialIndexProperty = fig.MaterialIndexProperty
-                    Section.GeometricData.Figures.Add(DirectCast(circle, GeometricEntities.IFigure))
+                    circle.MaterialIndexProperty = fig.MaterialIndexProperty
+                    Section.GeometricData.Figures.Add(circle)
                 Next
             ElseIf TypeOf fig Is GeometricEntities.ReinforcementCircle Then
                 For Each circle As GeometricEntities.Circle In DirectCast(fig, GeometricEntities.ReinforcementCircle).Circles
-                    DirectCast(circle, GeometricEntities.IFigure).MaterialIndexProperty = fig.MaterialIndexProperty
-                    Section.GeometricData.Figures.Add(DirectCast(circle, GeometricEntities.IFigure))
+                    circle.MaterialIndexProperty = fig.MaterialIndexProperty
+                    Section.GeometricData.Figures.Add(circle)
                 Next
             ElseIf TypeOf fig Is GeometricEntities.ReinforcementRectangle Then
                 For Each circle As GeometricEntities.Circle In DirectCast(fig, GeometricEntities.ReinforcementRectangle).Circles
-                    DirectCast(circle, GeometricEntities.IFigure).MaterialIndexProperty = fig.MaterialIndexProperty
-                    Section.GeometricData.Figures.Add(DirectCast(circle, GeometricEntities.IFigure))
+                    circle.MaterialIndexProperty = fig.MaterialIndexProperty
+                    Section.GeometricData.Figures.Add(circle)
                 Next
             End If
             ' The bars were appended at the end of Figures, so the group still sits at

@@ -569,20 +569,20 @@ Partial Public Class Control
             ' A polygon is committed only if its segments do not cross and its area exceeds
             ' ZeroDist squared. With a ZeroDist of 0.001 the area must be above 0.000001.
             ' Otherwise Enter does nothing and the polygon stays in progress.
-            If pol.GetIntersectionsBetweenSegments(False).Count = 0 And CType(pol, IFigure).Area > Math.Pow(Geometry.GeometricParameters.ZeroDist, 2) Then
+            If pol.GetIntersectionsBetweenSegments(False).Count = 0 And pol.Area > Math.Pow(Geometry.GeometricParameters.ZeroDist, 2) Then
 
                 If Me.InputFormPointPolygonForm.CheckBoxHole.Checked Then
                     ' A material index of -1 marks the figure as a hole.
-                    CType(pol, IFigure).MaterialIndexProperty = -1
+                    pol.MaterialIndexProperty = -1
                 Else
                     ' The index is found by matching the NameUI property of the material chosen in
                     ' the combo box against all materials.
-                    CType(pol, IFigure).MaterialIndexProperty = Me.Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass)).Item("NameUI"), CType(Me.InputFormPointPolygonForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
+                    pol.MaterialIndexProperty = Me.Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass)).Item("NameUI"), CType(Me.InputFormPointPolygonForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
                 End If
 
                 ' The figure is added before sorting, intersection checking and snap point
                 ' filling, so all three include it.
-                Me.Section.GeometricData.Figures.Add(CType(pol, IFigure))
+                Me.Section.GeometricData.Figures.Add(pol)
 
                 SortFigures(Me.Section.GeometricData.Figures)
                 lastMaterialused = CType(Me.InputFormPointPolygonForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI
@@ -610,15 +610,15 @@ Partial Public Class Control
 
             ' Here GetIntersectionsBetweenSegments is called without an argument, unlike the point
             ' polygon branch, which passes False.
-            If pol.GetIntersectionsBetweenSegments().Count = 0 And CType(pol, IFigure).Area > Math.Pow(Geometry.GeometricParameters.ZeroDist, 2) Then
+            If pol.GetIntersectionsBetweenSegments().Count = 0 And pol.Area > Math.Pow(Geometry.GeometricParameters.ZeroDist, 2) Then
 
                 If Me.InputFormSegmentFromPolylineForm.CheckBoxHole.Checked Then
-                    CType(pol, IFigure).MaterialIndexProperty = -1
+                    pol.MaterialIndexProperty = -1
                 Else
-                    CType(pol, IFigure).MaterialIndexProperty = Me.Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass)).Item("NameUI"), CType(Me.InputFormSegmentFromPolylineForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
+                    pol.MaterialIndexProperty = Me.Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass)).Item("NameUI"), CType(Me.InputFormSegmentFromPolylineForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
                 End If
 
-                Me.Section.GeometricData.Figures.Add(CType(pol, IFigure))
+                Me.Section.GeometricData.Figures.Add(pol)
                 SortFigures(Me.Section.GeometricData.Figures)
                 Me.Flags.InsertSegmentFromPolyline = False
 

@@ -698,7 +698,7 @@ Partial Public Class Control
                 Dim par As New GeometricEntities.ReinforcementLine(Point1, p2, curRebar, Section.Units)
                 ' The material index is found by matching the NameUI of the material selected in
                 ' the form. The same lookup is used for the circle and rectangle previews below.
-                DirectCast(par, GeometricEntities.IFigure).MaterialIndexProperty = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(System.ComponentModel.TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), _
+                par.MaterialIndexProperty = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(System.ComponentModel.TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), _
                     ((DirectCast(InputFormReinforcementLineForm.ComboBox1.SelectedItem, MaterialBaseClass)).NameUI))
                 par.DrawReinforcementScaled = Parameters.ShowReinforcementsWithScale
                 par.UnscaledReinforcementDiameter = PixelsToWorldHorizontal(Parameters.UnscaledReinforcementDiameterPixels)
@@ -731,7 +731,7 @@ Partial Public Class Control
                 Dim par As New GeometricEntities.ReinforcementCircle(Point1, p2, _
                     curRebar, Section.Units)
 
-                DirectCast(par, GeometricEntities.IFigure).MaterialIndexProperty = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(System.ComponentModel.TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), _
+                par.MaterialIndexProperty = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(System.ComponentModel.TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), _
                     ((DirectCast(InputFormReinforcementCircleForm.ComboBox1.SelectedItem, MaterialBaseClass)).NameUI))
                 par.DrawReinforcementScaled = Parameters.ShowReinforcementsWithScale
                 par.UnscaledReinforcementDiameter = PixelsToWorldHorizontal(Parameters.UnscaledReinforcementDiameterPixels)
@@ -761,7 +761,7 @@ Partial Public Class Control
                 Dim par As New GeometricEntities.ReinforcementRectangle(Point1, p2, curRebar, Section.Units)
                 par.cornerRebar = cornerRebar
 
-                DirectCast(par, GeometricEntities.IFigure).MaterialIndexProperty = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(System.ComponentModel.TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), _
+                par.MaterialIndexProperty = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(System.ComponentModel.TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), _
                     (DirectCast(InputFormReinforcementRectangleForm.ComboBox1.SelectedItem, MaterialBaseClass)).NameUI)
                 par.DrawReinforcementScaled = Parameters.ShowReinforcementsWithScale
                 par.UnscaledReinforcementDiameter = PixelsToWorldHorizontal(Parameters.UnscaledReinforcementDiameterPixels)

@@ -57,9 +57,9 @@ Partial Public Class Control
                 ' whatever the world transform scale is.
                 Dim pen2 As New Pen(PenPolygonEdge.Color, 1.0E-20F)
 
-                ' Selected is read through IFigure. A selected rectangle draws its parallel
-                ' segments dashed and wider, and an unselected one draws them dotted.
-                If CType(reinfRect, IFigure).Selected Then
+                ' A selected rectangle draws its parallel segments dashed and wider, and an
+                ' unselected one draws them dotted.
+                If reinfRect.Selected Then
                     pen2.DashStyle = Drawing2D.DashStyle.Dash
                     pen2.Width = 2
                 Else
@@ -255,9 +255,9 @@ Partial Public Class Control
                     cir.specifiedUsing2Points = False
 
                     If InputFormCircle2Form.CheckBoxHole.Checked Then
-                        CType(cir, IFigure).MaterialIndexProperty = -1 'Hole
+                        cir.MaterialIndexProperty = -1 'Hole
                     Else
-                        CType(cir, IFigure).MaterialIndexProperty = Me.Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), DirectCast(InputFormCircle2Form.ComboBox1.SelectedItem, MaterialBaseClass).NameUI)
+                        cir.MaterialIndexProperty = Me.Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), DirectCast(InputFormCircle2Form.ComboBox1.SelectedItem, MaterialBaseClass).NameUI)
                     End If
 
                     ' The circle is added before the intersection check so that the check
