@@ -446,8 +446,7 @@ Partial Public Class Control
                             ' repaint.
                             Dim pol As GeometricEntities.IFigure = Section.GeometricData.Figures(polIndex).Clone
                             pol.Rotate(RotationCenter, theta)
-                            Dim a As GeometricEntities.IFigure = pol ' uses auto cast and implicit conversions
-                            RotatedPolygons.Add(a)
+                            RotatedPolygons.Add(pol)
 
                             listCheck.Add(polIndex)
                             cnt += 1

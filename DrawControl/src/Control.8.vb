@@ -246,15 +246,10 @@ Partial Public Class Control
             COGx = COGx / Npoints
             COGy = COGy / Npoints
 
-            Dim Neus As Geometry.Point
-
-            Neus = New Geometry.Point(COGx, COGy)
-
-
             Dim StrainX As Double
             Dim Stress As Double
 
-            Me.CalculateStressStrainAtPoint(Neus.x, Neus.y, StrainX, Stress, Polygon)
+            Me.CalculateStressStrainAtPoint(COGx, COGy, StrainX, Stress, Polygon)
 
             ' Colours are scaled between the min and max stress of DeformedResultsToDraw, the same
             ' limits the scale bar uses.
