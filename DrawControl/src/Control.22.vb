@@ -79,7 +79,7 @@ Partial Public Class Control
             If SelectedPolygonIndeces.Count > 0 Then
                 ' Unlike the other commands, deletion runs at once instead of setting a flag for a
                 ' later step.
-                DeleteSelected(False) '2.1.* 'Quick
+                DeleteSelected(False)
             End If
         End Sub
 
@@ -108,9 +108,6 @@ Partial Public Class Control
         End Sub
 
 
-        ''' <summary>
-        ''' 1.0.6
-        ''' </summary>
         Private Sub ToolStripMenuItem37_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem37.Click
             ' Breaks the reinforcement group under the context menu into single bars.
             ' PolygonIndexProperties must point at an existing figure here, because this handler

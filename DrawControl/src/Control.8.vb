@@ -314,8 +314,6 @@ Partial Public Class Control
                             If Segment.Type = Geometry.SegmentType.CircleArc Then
 
 
-                                '' 20131202 Replace Drawline for Arcs with DrawArc
-
                                 Dim center As New PointF(Segment.ArcCenter.x, Segment.ArcCenter.y)
 
                                 Dim r As Double = Geometry.Tools.DistanceBetweenPoints(Segment.ArcCenter, Segment.P1)

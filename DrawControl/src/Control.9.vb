@@ -533,7 +533,7 @@ Partial Public Class Control
                 End If
                 c = Color.FromArgb(ii, Color.AliceBlue)
 
-                'if chosen all polygons color then the same for all 20080109
+                'if chosen all polygons color then the same for all
                 If Me.Parameters.UseSpecificColorForAllPolygons Then
                     ' This colour is used as given, including its own alpha, and ignores
                     ' Transparent.
