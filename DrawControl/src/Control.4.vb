@@ -16,7 +16,7 @@ Partial Public Class Control
         ' Captured before CurrentPoint is reassigned further down. Every insertion, rotation and
         ' mirroring step therefore uses the point as it was when the click arrived, not the
         ' recomputed one.
-        Dim g As New Point(CurrentPoint.X, CurrentPoint.Y)
+        Dim clickPoint As New Point(CurrentPoint.X, CurrentPoint.Y)
 
         If e.Button = MouseButtons.Middle Then
             ' The first press of a double click already has Clicks = 1 and may have started
@@ -214,7 +214,7 @@ Partial Public Class Control
                 ' index counts positions in PointsToHighlight. Only the first point within half
                 ' the circle diameter, converted from pixels to world units, is reported.
                 For Each coord As Point In Me.Parameters.PointsToHighlight
-                    If Geometry.Tools.DistanceBetweenPoints(g, coord) <= PixelsToWorldHorizontal(Me.Parameters.CircleDiameterAboutHighlightedPoints / 2) Then
+                    If Geometry.Tools.DistanceBetweenPoints(clickPoint, coord) <= PixelsToWorldHorizontal(Me.Parameters.CircleDiameterAboutHighlightedPoints / 2) Then
                         Me.Parameters.PointToHighLightFillBrush = coord.Clone
                         Refresh()
                         RaiseEvent HighlightPointIndexClicked(index)
@@ -357,8 +357,8 @@ Partial Public Class Control
                     Else
                         ' A base point on the rotation center is ignored and the step waits for
                         ' another click. An arm of zero length cannot define a rotation angle.
-                        If Geometry.Tools.DistanceBetweenPoints(g, RotationCenter) > Geometry.GeometricParameters.ZeroDist Then
-                            RotationPoint1 = g
+                        If Geometry.Tools.DistanceBetweenPoints(clickPoint, RotationCenter) > Geometry.GeometricParameters.ZeroDist Then
+                            RotationPoint1 = clickPoint
                             RaiseEvent ShowUserInfo("Rotating: Specify end point of rotation")
                             RotationPoint1Specified = True
                         End If
@@ -366,7 +366,7 @@ Partial Public Class Control
 
                 Else
 
-                    RotationCenter = g
+                    RotationCenter = clickPoint
                     RaiseEvent ShowUserInfo("Rotating: Specify base point of rotation")
                     RotationCenterSpecified = True
 
@@ -407,7 +407,7 @@ Partial Public Class Control
                     End If
                 Else
 
-                    MirrorAxisP1 = g
+                    MirrorAxisP1 = clickPoint
                     RaiseEvent ShowUserInfo("Mirroring: Specify end point of the axis of symmetry")
                     MirrorAxisP1Specified = True
 
@@ -596,10 +596,10 @@ Partial Public Class Control
                     If Pol.FigureInsideFigure(BoxedPolygon) Then Pol.Selected = True
                 Next
 
-                Dim SLeft As New Geometry.Segment(New Point(Xmin, Ymin), New Point(Xmax, Ymin), Geometry.SegmentType.Straight, Nothing)
-                Dim [STop] As New Geometry.Segment(New Point(Xmax, Ymin), New Point(Xmax, Ymax), Geometry.SegmentType.Straight, Nothing)
-                Dim SRight As New Geometry.Segment(New Point(Xmax, Ymax), New Point(Xmin, Ymax), Geometry.SegmentType.Straight, Nothing)
-                Dim SBot As New Geometry.Segment(New Point(Xmin, Ymax), New Point(Xmin, Ymin), Geometry.SegmentType.Straight, Nothing)
+                Dim boxBottom As New Geometry.Segment(New Point(Xmin, Ymin), New Point(Xmax, Ymin), Geometry.SegmentType.Straight, Nothing)
+                Dim boxRight As New Geometry.Segment(New Point(Xmax, Ymin), New Point(Xmax, Ymax), Geometry.SegmentType.Straight, Nothing)
+                Dim boxTop As New Geometry.Segment(New Point(Xmax, Ymax), New Point(Xmin, Ymax), Geometry.SegmentType.Straight, Nothing)
+                Dim boxLeft As New Geometry.Segment(New Point(Xmin, Ymax), New Point(Xmin, Ymin), Geometry.SegmentType.Straight, Nothing)
 
                 For Each Pol As IFigure In Section.GeometricData.Figures
 
@@ -609,10 +609,10 @@ Partial Public Class Control
                         Dim pointOnS1 As Boolean
                         ' One crossing edge is enough. The Exit For stops testing the remaining
                         ' edges of that figure.
-                        If Geometry.Tools.SegmentLineIntersection(es, SLeft, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
-                Geometry.Tools.SegmentLineIntersection(es, [STop], Px, Py, AreCoincident, True, True, False, pointOnS1) Or
-                Geometry.Tools.SegmentLineIntersection(es, SRight, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
-                Geometry.Tools.SegmentLineIntersection(es, SBot, Px, Py, AreCoincident, True, True, False, pointOnS1) Then
+                        If Geometry.Tools.SegmentLineIntersection(es, boxBottom, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
+                Geometry.Tools.SegmentLineIntersection(es, boxRight, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
+                Geometry.Tools.SegmentLineIntersection(es, boxTop, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
+                Geometry.Tools.SegmentLineIntersection(es, boxLeft, Px, Py, AreCoincident, True, True, False, pointOnS1) Then
 
                             Pol.Selected = True : Exit For
 
@@ -634,10 +634,10 @@ Partial Public Class Control
                     Dim Px, Py As Geometry.Point
                     Dim AreCoincident As Boolean
                     Dim pointOnS1 As Boolean
-                    If Geometry.Tools.SegmentLineIntersection(DimLineSegment, SLeft, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
-                    Geometry.Tools.SegmentLineIntersection(DimLineSegment, [STop], Px, Py, AreCoincident, True, True, False, pointOnS1) Or
-                    Geometry.Tools.SegmentLineIntersection(DimLineSegment, SRight, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
-                    Geometry.Tools.SegmentLineIntersection(DimLineSegment, SBot, Px, Py, AreCoincident, True, True, False, pointOnS1) Then
+                    If Geometry.Tools.SegmentLineIntersection(DimLineSegment, boxBottom, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
+                    Geometry.Tools.SegmentLineIntersection(DimLineSegment, boxRight, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
+                    Geometry.Tools.SegmentLineIntersection(DimLineSegment, boxTop, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
+                    Geometry.Tools.SegmentLineIntersection(DimLineSegment, boxLeft, Px, Py, AreCoincident, True, True, False, pointOnS1) Then
 
                         DimLine.Selected = True
 
@@ -662,10 +662,10 @@ Partial Public Class Control
                     Dim Px, Py As Geometry.Point
                     Dim AreCoincident As Boolean
                     Dim pointOnS1 As Boolean
-                    If Geometry.Tools.SegmentLineIntersection(ls, SLeft, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
-                    Geometry.Tools.SegmentLineIntersection(ls, [STop], Px, Py, AreCoincident, True, True, False, pointOnS1) Or
-                    Geometry.Tools.SegmentLineIntersection(ls, SRight, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
-                    Geometry.Tools.SegmentLineIntersection(ls, SBot, Px, Py, AreCoincident, True, True, False, pointOnS1) Then
+                    If Geometry.Tools.SegmentLineIntersection(ls, boxBottom, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
+                    Geometry.Tools.SegmentLineIntersection(ls, boxRight, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
+                    Geometry.Tools.SegmentLineIntersection(ls, boxTop, Px, Py, AreCoincident, True, True, False, pointOnS1) Or
+                    Geometry.Tools.SegmentLineIntersection(ls, boxLeft, Px, Py, AreCoincident, True, True, False, pointOnS1) Then
 
                         lbl.Selected = True
 
@@ -734,16 +734,16 @@ Partial Public Class Control
 
                 If Not FirstPointSpecified_dimLine Then
 
-                    FirstPoint_dimLine = g
+                    FirstPoint_dimLine = clickPoint
                     FirstPointSpecified_dimLine = True
                     RaiseEvent ShowUserInfo("Linear Dimension Line: Specify end point")
                 ElseIf Not SecondPointSpecified_dimLine Then
-                    SecondPoint_dimLine = g
+                    SecondPoint_dimLine = clickPoint
                     SecondPointSpecified_dimLine = True
                     RaiseEvent ShowUserInfo("Linear Dimension Line: Specify dimension line placement")
                 ElseIf Not ThirdPointSpecified_dimLine Then
 
-                    ThirdPoint_dimLine = g
+                    ThirdPoint_dimLine = clickPoint
                     ThirdPointSpecified_dimLine = True
 
                     Dim DimLine As New GeometricEntities.DimensionLine(FirstPoint_dimLine.x, FirstPoint_dimLine.y, SecondPoint_dimLine.x, SecondPoint_dimLine.y, Geometry.Tools.DistanceBetweenPoints(New Point(FirstPoint_dimLine.x, FirstPoint_dimLine.y), New Point(SecondPoint_dimLine.x, SecondPoint_dimLine.y)), DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, 1.0, DimensionLineTextFont, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlwaysHorizontal, True, 0.0, 1.0, 0)
@@ -774,23 +774,23 @@ Partial Public Class Control
 
                 If Not FirstPointSpecified_dimLine Then
 
-                    FirstPoint_dimLine = g
+                    FirstPoint_dimLine = clickPoint
                     FirstPointSpecified_dimLine = True
                     RaiseEvent ShowUserInfo("Radial Dimension Line: Specify end point")
                 ElseIf Not SecondPointSpecified_dimLine Then
-                    SecondPoint_dimLine = g
+                    SecondPoint_dimLine = clickPoint
                     SecondPointSpecified_dimLine = True
                     RaiseEvent ShowUserInfo("Radial Dimension Line: Specify dimension line placement")
                 ElseIf Not ThirdPointSpecified_dimLine Then
 
-                    ThirdPoint_dimLine = g
+                    ThirdPoint_dimLine = clickPoint
                     ThirdPointSpecified_dimLine = True
 
                     Dim DimLine As New GeometricEntities.DimensionLine(FirstPoint_dimLine.x, FirstPoint_dimLine.y, SecondPoint_dimLine.x, SecondPoint_dimLine.y, Geometry.Tools.DistanceBetweenPoints(New Point(FirstPoint_dimLine.x, FirstPoint_dimLine.y), New Point(SecondPoint_dimLine.x, SecondPoint_dimLine.y)), DimLineColor, DimLineTextColor, SelectedDimLineColor, SelectedDimLineTextColor, 1.0, DimensionLineTextFont, 4, DimensionLine.DimensionLineType.Radial, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlwaysHorizontal, True, 0.0, 1.0, 0)
 
                     ' The end of a radial dimension line is derived from the third click, and the
                     ' start is taken from the line's own start coordinates.
-                    Dim Pts As Geometry.Point = DimLine.GetNewEndingPointForSpecifiedOtherPoint(g)
+                    Dim Pts As Geometry.Point = DimLine.GetNewEndingPointForSpecifiedOtherPoint(clickPoint)
                     DimLine.Pstart_dimLine = New Geometry.Point(DimLine.xStart, DimLine.yStart)
                     DimLine.Pend_dimLine = New Geometry.Point(Pts.x, Pts.y)
 
@@ -819,14 +819,14 @@ Partial Public Class Control
 
                 ' Labels take two clicks: the arrow point first, then the label center.
                 If Not FirstPointSpecified_label Then
-                    FirstPoint_label = g
+                    FirstPoint_label = clickPoint
                     RaiseEvent ShowUserInfo("Label: Specify center point of label and containing text")
                     FirstPointSpecified_label = True
                 Else
 
                     Dim lbl As New GeometricEntities.Label("User label", LabelLineColor, LabelTextColor, LabelSelectedLineColor, LabelSelectedTextColor, LabelTextFont)
                     lbl.ArrowPoint = FirstPoint_label.Clone
-                    lbl.LabelCenterPoint = g.Clone
+                    lbl.LabelCenterPoint = clickPoint.Clone
 
                     Dim inputForm As New LabelForm With {.Label = lbl}
                     ' The label is added only if the dialog returns OK. Either way the insert mode
@@ -855,9 +855,9 @@ Partial Public Class Control
                 ' PolygonBeingInserted must already hold a PointPolygon while this flag is set. An
                 ' empty point list means this click is the first vertex.
                 If CType(PolygonBeingInserted, PointPolygon).Pts.Count = 0 Then
-                    SpecifyFirstPoint_PointPolygon(g)
+                    SpecifyFirstPoint_PointPolygon(clickPoint)
                 Else
-                    SpecifyNextPoint_PointPolygon(g)
+                    SpecifyNextPoint_PointPolygon(clickPoint)
                 End If
             End If
         End If
@@ -869,9 +869,9 @@ Partial Public Class Control
             ElseIf e.Button = MouseButtons.Left Then
                 ' Same rule as for point polygons, with a SegmentFromPolyline.
                 If CType(PolygonBeingInserted, GeometricEntities.SegmentFromPolyline).Pts.Count = 0 Then
-                    SpecifyFirstPoint_SegmentFromPolylinePolygon(g)
+                    SpecifyFirstPoint_SegmentFromPolylinePolygon(clickPoint)
                 Else
-                    SpecifyNextPoint_SegmentFromPolylinePolygon(g)
+                    SpecifyNextPoint_SegmentFromPolylinePolygon(clickPoint)
                 End If
             End If
         End If
@@ -883,9 +883,9 @@ Partial Public Class Control
             ElseIf e.Button = MouseButtons.Left Then
                 ' No polygon yet means this click sets the first corner.
                 If PolygonBeingInserted Is Nothing Then
-                    SpecifyFirstPoint_Rectangle(g)
+                    SpecifyFirstPoint_Rectangle(clickPoint)
                 Else
-                    SpecifySecondPoint_Rectangle(g)
+                    SpecifySecondPoint_Rectangle(clickPoint)
                 End If
             End If
         End If
@@ -901,7 +901,7 @@ Partial Public Class Control
                 ' Only the center click is handled here. Once the center is set, further left
                 ' clicks do nothing in this block.
                 If Not centerPointSpecified Then
-                    SpecifyCenterPoint_Rectangle2(g)
+                    SpecifyCenterPoint_Rectangle2(clickPoint)
                 End If
             End If
         End If
@@ -912,10 +912,10 @@ Partial Public Class Control
 
             ElseIf e.Button = MouseButtons.Left Then
                 If Not centerPointSpecified Then
-                    SpecifyCenter_InscribedPolygon(g)
+                    SpecifyCenter_InscribedPolygon(clickPoint)
                 Else
                     ' The number of sides is read from the input data before its form is closed.
-                    SpecifyOtherPoint_InscribedPolygon(g, InputFormInscribedPolygonData.sidesNr)
+                    SpecifyOtherPoint_InscribedPolygon(clickPoint, InputFormInscribedPolygonData.sidesNr)
                     InputFormInscribedPolygonForm.Close()
                 End If
             End If
@@ -927,9 +927,9 @@ Partial Public Class Control
 
             ElseIf e.Button = MouseButtons.Left Then
                 If Not centerPointSpecified Then
-                    SpecifyCenter_Circle(g)
+                    SpecifyCenter_Circle(clickPoint)
                 Else
-                    SpecifyOtherPoint_Circle(g)
+                    SpecifyOtherPoint_Circle(clickPoint)
                 End If
             End If
         End If
@@ -941,11 +941,11 @@ Partial Public Class Control
             ElseIf e.Button = MouseButtons.Left Then
                 ' Arcs take three clicks: center, first point, second point.
                 If Not centerPointSpecified Then
-                    SpecifyCenter_Arc(g)
+                    SpecifyCenter_Arc(clickPoint)
                 ElseIf Not Point1Specified Then
-                    SpecifyPoint1_Arc(g)
+                    SpecifyPoint1_Arc(clickPoint)
                 Else
-                    SpecifyPoint2_Arc(g)
+                    SpecifyPoint2_Arc(clickPoint)
                 End If
             End If
         End If
@@ -956,9 +956,9 @@ Partial Public Class Control
 
             ElseIf e.Button = MouseButtons.Left Then
                 If Not centerPointSpecified Then
-                    SpecifyCenter_InvertedArc(g)
+                    SpecifyCenter_InvertedArc(clickPoint)
                 Else
-                    SpecifyPoint1_InvertedArc(g)
+                    SpecifyPoint1_InvertedArc(clickPoint)
                 End If
             End If
         End If
@@ -971,13 +971,13 @@ Partial Public Class Control
 
                 ' Double arcs take four clicks: center, then three further points.
                 If Not centerPointSpecified Then
-                    SpecifyCenter_DoubleArc(g)
+                    SpecifyCenter_DoubleArc(clickPoint)
                 ElseIf Not Point1Specified Then
-                    SpecifyPoint1_DoubleArc(g)
+                    SpecifyPoint1_DoubleArc(clickPoint)
                 ElseIf Not Point2Specified Then
-                    SpecifyPoint2_DoubleArc(g)
+                    SpecifyPoint2_DoubleArc(clickPoint)
                 ElseIf Not Point3Specified Then
-                    SpecifyPoint3_DoubleArc(g)
+                    SpecifyPoint3_DoubleArc(clickPoint)
                 End If
             End If
         End If
@@ -989,11 +989,11 @@ Partial Public Class Control
             ElseIf e.Button = MouseButtons.Left Then
 
                 If Not centerPointSpecified Then
-                    SpecifyCenter_Donought(g)
+                    SpecifyCenter_Donought(clickPoint)
                 ElseIf Not Point1Specified Then
-                    SpecifyPoint1_Donought(g)
+                    SpecifyPoint1_Donought(clickPoint)
                 ElseIf Not Point2Specified Then
-                    SpecifyPoint2_Donought(g)
+                    SpecifyPoint2_Donought(clickPoint)
                 End If
             End If
         End If
@@ -1007,7 +1007,7 @@ Partial Public Class Control
 
             ElseIf e.Button = MouseButtons.Left Then
                 If Not centerPointSpecified Then
-                    SpecifyCenterPoint_Circle2(g)
+                    SpecifyCenterPoint_Circle2(clickPoint)
                 End If
             End If
         End If
@@ -1022,7 +1022,7 @@ Partial Public Class Control
                 ' Only the first click is handled here. After the center is set, further left
                 ' clicks are ignored in this block.
                 If Not centerPointSpecified Then
-                    SpecifyCenterPoint_SingleReinforcementBar(g)
+                    SpecifyCenterPoint_SingleReinforcementBar(clickPoint)
                 End If
             End If
         End If
@@ -1035,10 +1035,10 @@ Partial Public Class Control
             ElseIf e.Button = MouseButtons.Left Then
                 ' Reinforcement lines take two clicks: start point, then end point.
                 If Not Point1Specified Then
-                    SpecifyFirstPoint_ReinforcementLine(g)
+                    SpecifyFirstPoint_ReinforcementLine(clickPoint)
 
                 ElseIf Not Point2Specified Then
-                    SpecifySecondPoint_ReinforcementLine(g)
+                    SpecifySecondPoint_ReinforcementLine(clickPoint)
                 End If
             End If
         End If
@@ -1051,10 +1051,10 @@ Partial Public Class Control
             ElseIf e.Button = MouseButtons.Left Then
                 ' Reinforcement circles take two clicks: center, then a point that sets the size.
                 If Not Point1Specified Then
-                    SpecifyCenterPoint_ReinforcementCircle(g)
+                    SpecifyCenterPoint_ReinforcementCircle(clickPoint)
 
                 ElseIf Not Point2Specified Then
-                    SpecifyOtherPoint_ReinforcementCircle(g)
+                    SpecifyOtherPoint_ReinforcementCircle(clickPoint)
                 End If
             End If
 
@@ -1069,10 +1069,10 @@ Partial Public Class Control
                 ' Reinforcement rectangles take two clicks: the first corner, then the other
                 ' point.
                 If Not Point1Specified Then
-                    SpecifyFirstPoint_ReinforcementRectangle(g)
+                    SpecifyFirstPoint_ReinforcementRectangle(clickPoint)
                     Exit Sub
                 ElseIf Not Point2Specified Then
-                    SpecifyOtherPoint_ReinforcementRectangle(g)
+                    SpecifyOtherPoint_ReinforcementRectangle(clickPoint)
                     Exit Sub
                 End If
             End If

@@ -259,16 +259,16 @@ Partial Public Class Control
         View_Width = xmax - xmin
         View_Height = ymax - ymin
 
-        Dim Dxlg As Double
+        Dim viewMargin As Double
 
         ' The margin is one thirtieth of the larger extent and is added on all four sides.
         ' Example: width 3 and height 1.5 give 0.1, so the x range becomes 3.2 wide.
-        Dxlg = Math.Max(View_Width / 30, View_Height / 30)
+        viewMargin = Math.Max(View_Width / 30, View_Height / 30)
 
-        VO.ymax = ymax + Dxlg
-        VO.ymin = ymin - Dxlg
-        VO.xmax = xmax + Dxlg
-        VO.xmin = xmin - Dxlg
+        VO.ymax = ymax + viewMargin
+        VO.ymin = ymin - viewMargin
+        VO.xmax = xmax + viewMargin
+        VO.xmin = xmin - viewMargin
 
         If forceRefresh Then
             Me.Refresh()

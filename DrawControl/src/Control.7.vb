@@ -266,8 +266,8 @@ Partial Public Class Control
         ' undone, in reverse order, after drawing.
         g.TranslateTransform(CSng(X), CSng(VO.ymax - PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.ScaleTransform(1, -1)
-        Dim sx As String = Number.ConvertToString(X, 3)
-        Dim textSize As SizeF = measure(sx)
+        Dim tickLabel As String = Number.ConvertToString(X, 3)
+        Dim textSize As SizeF = measure(tickLabel)
         MaximumWidthVerticalRulerValues = Max(MaximumWidthVerticalRulerValues, CDbl(textSize.Width))
 
         ' textSize is in model units, as measure returns it, so labels are compared in model x. A
@@ -275,7 +275,7 @@ Partial Public Class Control
         ' written.
         Dim drawValue As Boolean = (X - textSize.Width / 2) > lastWrittenValue
         If drawValue Then
-          drawLabel(sx, -textSize.Width / 2, 0)
+          drawLabel(tickLabel, -textSize.Width / 2, 0)
           lastWrittenValue = X + textSize.Width / 2
         End If
 
@@ -287,14 +287,14 @@ Partial Public Class Control
                    CSng(X), CSng(VO.ymin + PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.TranslateTransform(CSng(X), CSng(VO.ymin + PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.ScaleTransform(1, -1)
-        sx = Number.ConvertToString(X, 3)
-        textSize = measure(sx)
+        tickLabel = Number.ConvertToString(X, 3)
+        textSize = measure(tickLabel)
         MaximumWidthVerticalRulerValues = Max(MaximumWidthVerticalRulerValues, CDbl(textSize.Width))
 
         ' The drawValue found for the top ruler is reused, so the bottom ruler shows the same
         ' labels.
         If drawValue Then
-          drawLabel(sx, -textSize.Width / 2, -textSize.Height)
+          drawLabel(tickLabel, -textSize.Width / 2, -textSize.Height)
         End If
 
         g.ScaleTransform(1, -1)
@@ -323,13 +323,13 @@ Partial Public Class Control
                    CSng(X), CSng(VO.ymax - PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.TranslateTransform(CSng(X), CSng(VO.ymax - PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.ScaleTransform(1, -1)
-        Dim sx As String = Number.ConvertToString(X, 3)
-        Dim textSize As SizeF = measure(sx)
+        Dim tickLabel As String = Number.ConvertToString(X, 3)
+        Dim textSize As SizeF = measure(tickLabel)
         MaximumWidthVerticalRulerValues = Max(MaximumWidthVerticalRulerValues, CDbl(textSize.Width))
 
         Dim drawValue As Boolean = (X + textSize.Width / 2) < lastWrittenValue
         If drawValue Then
-          drawLabel(sx, -textSize.Width / 2, 0)
+          drawLabel(tickLabel, -textSize.Width / 2, 0)
           lastWrittenValue = X - textSize.Width / 2
         End If
 
@@ -341,12 +341,12 @@ Partial Public Class Control
                    CSng(X), CSng(VO.ymin + PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.TranslateTransform(CSng(X), CSng(VO.ymin + PixelsToWorldVertical(RulerOffsetPixels + RulerMajorLinePixels)))
         g.ScaleTransform(1, -1)
-        sx = Number.ConvertToString(X, 3)
-        textSize = measure(sx)
+        tickLabel = Number.ConvertToString(X, 3)
+        textSize = measure(tickLabel)
         MaximumWidthVerticalRulerValues = Max(MaximumWidthVerticalRulerValues, CDbl(textSize.Width))
 
         If drawValue Then
-          drawLabel(sx, -textSize.Width / 2, -textSize.Height)
+          drawLabel(tickLabel, -textSize.Width / 2, -textSize.Height)
         End If
 
         g.ScaleTransform(1, -1)
@@ -372,8 +372,8 @@ Partial Public Class Control
                    CSng(VO.xmax - PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.TranslateTransform(CSng(VO.xmax - PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.ScaleTransform(1, -1)
-        Dim sy As String = Number.ConvertToString(X, 3)
-        Dim textSize As SizeF = measure(sy)
+        Dim tickLabel As String = Number.ConvertToString(X, 3)
+        Dim textSize As SizeF = measure(tickLabel)
         MaximumHeightHorizontalRulerValues = Max(MaximumHeightHorizontalRulerValues, CDbl(textSize.Height))
 
         ' This also skips labels within VO.grid_dist of the top ruler line, where they would run
@@ -382,7 +382,7 @@ Partial Public Class Control
         If drawValue Then
           ' On the right ruler the label ends at the tick, and on the left ruler it starts
           ' there. Both are centred on the tick vertically.
-          drawLabel(sy, -textSize.Width, -textSize.Height / 2)
+          drawLabel(tickLabel, -textSize.Width, -textSize.Height / 2)
           lastWrittenValue = X + textSize.Height / 2
         End If
 
@@ -394,12 +394,12 @@ Partial Public Class Control
                    CSng(VO.xmin + PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.TranslateTransform(CSng(VO.xmin + PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.ScaleTransform(1, -1)
-        sy = Number.ConvertToString(X, 3)
-        textSize = measure(sy)
+        tickLabel = Number.ConvertToString(X, 3)
+        textSize = measure(tickLabel)
         MaximumHeightHorizontalRulerValues = Max(MaximumHeightHorizontalRulerValues, CDbl(textSize.Height))
 
         If drawValue Then
-          drawLabel(sy, 0, -textSize.Height / 2)
+          drawLabel(tickLabel, 0, -textSize.Height / 2)
         End If
 
         g.ScaleTransform(1, -1)
@@ -425,14 +425,14 @@ Partial Public Class Control
                    CSng(VO.xmax - PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.TranslateTransform(CSng(VO.xmax - PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.ScaleTransform(1, -1)
-        Dim sy As String = Number.ConvertToString(X, 3)
-        Dim textSize As SizeF = measure(sy)
+        Dim tickLabel As String = Number.ConvertToString(X, 3)
+        Dim textSize As SizeF = measure(tickLabel)
         MaximumHeightHorizontalRulerValues = Max(MaximumHeightHorizontalRulerValues, CDbl(textSize.Height))
 
         ' This applies the same margin at the bottom end, measured from the lower ruler line.
         Dim drawValue As Boolean = (X + textSize.Height / 2) < lastWrittenValue And X >= VO.ymin + PixelsToWorldVertical(RulerOffsetPixels) + VO.grid_dist
         If drawValue Then
-          drawLabel(sy, -textSize.Width, -textSize.Height / 2)
+          drawLabel(tickLabel, -textSize.Width, -textSize.Height / 2)
           lastWrittenValue = X - textSize.Height / 2
         End If
 
@@ -444,12 +444,12 @@ Partial Public Class Control
                    CSng(VO.xmin + PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.TranslateTransform(CSng(VO.xmin + PixelsToWorldHorizontal(RulerOffsetPixels + RulerMajorLinePixels)), CSng(X))
         g.ScaleTransform(1, -1)
-        sy = Number.ConvertToString(X, 3)
-        textSize = measure(sy)
+        tickLabel = Number.ConvertToString(X, 3)
+        textSize = measure(tickLabel)
         MaximumHeightHorizontalRulerValues = Max(MaximumHeightHorizontalRulerValues, CDbl(textSize.Height))
 
         If drawValue Then
-          drawLabel(sy, 0, -textSize.Height / 2)
+          drawLabel(tickLabel, 0, -textSize.Height / 2)
         End If
 
         g.ScaleTransform(1, -1)
@@ -588,12 +588,12 @@ Partial Public Class Control
 
   End Function
 
-  Private Function WorldToPixelsHorizontal(ByVal millimeters As Single) As Single
-    Return CSng(millimeters * sx)
+  Private Function WorldToPixelsHorizontal(ByVal worldLength As Single) As Single
+    Return CSng(worldLength * sx)
   End Function
 
-  Private Function WorldToPixelsVertical(ByVal millimeters As Single) As Single
-    Return CSng(millimeters * sy)
+  Private Function WorldToPixelsVertical(ByVal worldLength As Single) As Single
+    Return CSng(worldLength * sy)
   End Function
 
   Public Function PixelsToWorldHorizontal(ByVal pixels As Single) As Single
