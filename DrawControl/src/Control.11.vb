@@ -47,8 +47,8 @@ Partial Public Class Control
     ''' count settings from the form data onto it.
     ''' </summary>
     Private Sub SpecifySecondPoint_ReinforcementLine(ByVal p As Geometry.Point)
-        Point2.X = p.X 'The second point of the rectangle
-        Point2.Y = p.Y 'The second point of the rectangle
+        Point2.X = p.X 'The second point of the line
+        Point2.Y = p.Y 'The second point of the line
         Point2Specified = True
         FillAdditionalSnapPointsAndMidPointsToSnap()
 
@@ -68,20 +68,20 @@ Partial Public Class Control
         Else
             ' PolygonBeingInserted was assigned a ReinforcementLine just above, so this cast
             ' holds.
-            Dim x As ReinforcementLine = CType(PolygonBeingInserted, ReinforcementLine)
+            Dim rebLine As ReinforcementLine = CType(PolygonBeingInserted, ReinforcementLine)
 
-            x.DrawReinforcementScaled = Parameters.ShowReinforcementsWithScale
+            rebLine.DrawReinforcementScaled = Parameters.ShowReinforcementsWithScale
             ' The pixel size is converted with the horizontal scale at the moment of insertion, so
             ' the unscaled diameter depends on the zoom at that time.
-            x.UnscaledReinforcementDiameter = PixelsToWorldHorizontal(Parameters.UnscaledReinforcementDiameterPixels)
+            rebLine.UnscaledReinforcementDiameter = PixelsToWorldHorizontal(Parameters.UnscaledReinforcementDiameterPixels)
 
-            x.InsertRebarLineOnTop = InputFormReinforcementLineData.InsertRebarLineOnTop
-            x.OffsetToRebarCenter = InputFormReinforcementLineData.OffsetToRebarCenter
-            x.RebarDistance = InputFormReinforcementLineData.RebarDistance
-            x.RebarNr = InputFormReinforcementLineData.RebarNr
-            x.RebarNrIsGiven = InputFormReinforcementLineData.RebarNrIsGiven
-            x.s1Distance = InputFormReinforcementLineData.s1Distance
-            x.s2Distance = InputFormReinforcementLineData.s2Distance
+            rebLine.InsertRebarLineOnTop = InputFormReinforcementLineData.InsertRebarLineOnTop
+            rebLine.OffsetToRebarCenter = InputFormReinforcementLineData.OffsetToRebarCenter
+            rebLine.RebarDistance = InputFormReinforcementLineData.RebarDistance
+            rebLine.RebarNr = InputFormReinforcementLineData.RebarNr
+            rebLine.RebarNrIsGiven = InputFormReinforcementLineData.RebarNrIsGiven
+            rebLine.s1Distance = InputFormReinforcementLineData.s1Distance
+            rebLine.s2Distance = InputFormReinforcementLineData.s2Distance
 
             RaiseEvent ShowUserInfo("Inserting Reinforcement Line: Specify reinforcement parameters")
         End If

@@ -478,15 +478,15 @@ Partial Public Class Control
                 If drawDimLines Then
 
                     If reinfLine.OffsetToRebarCenter <> 0 Then
-                        Dim offsetAbs As Double
+                        Dim signedOffset As Double
                         ' InsertRebarLineOnTop flips the side the cover line is drawn on. The
                         ' label always shows the absolute offset.
                         If reinfLine.InsertRebarLineOnTop Then
-                            offsetAbs = -reinfLine.OffsetToRebarCenter
+                            signedOffset = -reinfLine.OffsetToRebarCenter
                         Else
-                            offsetAbs = reinfLine.OffsetToRebarCenter
+                            signedOffset = reinfLine.OffsetToRebarCenter
                         End If
-                        Dim psNew As New SingleSegment(Tools.FindParallelSegmentAtDistance(ps.Seg, offsetAbs))
+                        Dim psNew As New SingleSegment(Tools.FindParallelSegmentAtDistance(ps.Seg, signedOffset))
                         psNew.Draw(g, dPen)
 
                         ' The cover dimension is placed two thirds along both segments, so it

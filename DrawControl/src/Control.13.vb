@@ -35,12 +35,12 @@ Partial Public Class Control
         AddInputFormReinforcementCircleFormDataBindings()
 
         'Select last material used
-        Dim index6 As Integer = Section.ParametersData.Materials.ReinforcementMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass))("NameUI"), lastMaterialused_reinf)
+        Dim indexLastUsedMaterial As Integer = Section.ParametersData.Materials.ReinforcementMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass))("NameUI"), lastMaterialused_reinf)
         ' This index is a position in ReinforcementMaterials, which matches ComboBox1's data
         ' source, unlike the GetAllMaterials index stored on figures. When no earlier material
         ' name matches, the combo keeps its default selection.
-        If index6 > -1 Then
-            InputFormReinforcementCircleForm.ComboBox1.SelectedIndex = index6
+        If indexLastUsedMaterial > -1 Then
+            InputFormReinforcementCircleForm.ComboBox1.SelectedIndex = indexLastUsedMaterial
         End If
 
     End Sub
@@ -158,8 +158,8 @@ Partial Public Class Control
                 ' The combo lists only reinforcement materials, but the figure's material index is
                 ' a position in GetAllMaterials, so the chosen name is looked up again there; the
                 ' two lists can order materials differently.
-                Dim ID As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass))("NameUI"), CType(InputFormReinforcementCircleForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
-                circle.MaterialIndexProperty = ID
+                Dim materialIndex As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass))("NameUI"), CType(InputFormReinforcementCircleForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
+                circle.MaterialIndexProperty = materialIndex
 
                 ' Point1 and Point2 stay bound to the form's text boxes and are zeroed below, so
                 ' the figure receives clones of them.
@@ -172,7 +172,7 @@ Partial Public Class Control
                     ' no longer points at this figure.
                     Section.GeometricData.Figures.RemoveAt(PolygonIndexProperties)
                     For Each circlei In circle.Circles
-                        circlei.MaterialIndexProperty = ID
+                        circlei.MaterialIndexProperty = materialIndex
                         Section.GeometricData.Figures.Add(circlei)
                     Next
                 End If
@@ -251,12 +251,12 @@ Partial Public Class Control
                     circle.Rebar = Section.ParametersData.ReinforcementRebars(Section.ParametersData.ReinforcementRebars.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.ReinforcementRebar))("Name"), CType(InputFormReinforcementCircleForm.ComboBox2.SelectedItem, Global.Parameters.ReinforcementRebar).Name))
                     circle.KeepConstantDuringDesign = InputFormReinforcementCircleData.KeepConstantDuringDesign
                     circle.GrowFactor = InputFormReinforcementCircleData.GrowFactor
-                    Dim ID8 As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass))("NameUI"), CType(InputFormReinforcementCircleForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
-                    circle.MaterialIndexProperty = ID8
+                    Dim materialIndex As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(Global.Parameters.MaterialBaseClass))("NameUI"), CType(InputFormReinforcementCircleForm.ComboBox1.SelectedItem, Global.Parameters.MaterialBaseClass).NameUI)
+                    circle.MaterialIndexProperty = materialIndex
 
                     If InputFormReinforcementCircleData.SplitToSingleCircles Then
                         For Each circlei In circle.Circles
-                            circlei.MaterialIndexProperty = ID8
+                            circlei.MaterialIndexProperty = materialIndex
                             Section.GeometricData.Figures.Add(circlei)
                         Next
                     Else
@@ -267,8 +267,8 @@ Partial Public Class Control
 
                     ' An intersecting circle is still kept in Figures; the intersection only
                     ' raises InvalidPolygonInserted as a notice.
-                    Dim checkPolygonRectangle = IntersectionCheckBetweenPolygons(Section.GeometricData.Figures)
-                    Dim intersect As Boolean = (checkPolygonRectangle.Count > 0)
+                    Dim overlapPoints = IntersectionCheckBetweenPolygons(Section.GeometricData.Figures)
+                    Dim intersect As Boolean = (overlapPoints.Count > 0)
 
                     PolygonBeingInserted = Nothing
                     SortFigures(Section.GeometricData.Figures)

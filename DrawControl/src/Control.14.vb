@@ -47,12 +47,12 @@ Partial Public Class Control
         ' CurrencyManager, so choosing a corner rebar would also change the main rebar. Because
         ' the items are clones, the choice is mapped back to the shared list by Name when the
         ' dialog closes.
-        Dim scc As New SortableBindingList(Of ReinforcementRebar)
+        Dim cornerRebars As New SortableBindingList(Of ReinforcementRebar)
         For Each rebarTemp In Me.Section.ParametersData.ReinforcementRebars
-            scc.Add(rebarTemp.Clone)
+            cornerRebars.Add(rebarTemp.Clone)
         Next
         InputFormReinforcementRectangleForm.ComboBox3.DataSource =
-        scc
+        cornerRebars
         InputFormReinforcementRectangleForm.ComboBox3.DisplayMember =
         "Name"
 
@@ -276,10 +276,10 @@ Partial Public Class Control
                     rect.GrowFactor = InputFormReinforcementRectangleData.GrowFactor
                     rect.cornerGrowFactor = InputFormReinforcementRectangleData.cornerGrowFactor
                     ''Add Material 
-                    Dim materialtemp As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty( _
+                    Dim materialIndex As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty( _
                     TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), _
                     CType(InputFormReinforcementRectangleForm.ComboBox1.SelectedItem, MaterialBaseClass).NameUI)
-                    rect.MaterialindexProperty = materialtemp
+                    rect.MaterialindexProperty = materialIndex
                     ' The figure gets clones of the bound points. The fields themselves are zeroed
                     ' below and stay bound to the text boxes.
                     CType(FigureBeingModified, ReinforcementRectangle).Point1 = Point1.Clone
@@ -289,9 +289,9 @@ Partial Public Class Control
                         ' at the rectangle only until the list is reordered. The circles are
                         ' appended and then placed by the sort.
                         Section.GeometricData.Figures.RemoveAt(PolygonIndexProperties)
-                        For Each cordinateTemp In rect.Circles
-                            cordinateTemp.MaterialindexProperty = materialtemp
-                            Section.GeometricData.Figures.Add(cordinateTemp)
+                        For Each barCircle In rect.Circles
+                            barCircle.MaterialindexProperty = materialIndex
+                            Section.GeometricData.Figures.Add(barCircle)
                         Next
                     End If
                     SortFigures(Section.GeometricData.Figures)
@@ -403,16 +403,16 @@ Partial Public Class Control
                         rect.GrowFactor = InputFormReinforcementRectangleData.GrowFactor
                         rect.cornerGrowFactor = InputFormReinforcementRectangleData.cornerGrowFactor
                         'Add Material 
-                        Dim materialtemp As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty( _
+                        Dim materialIndex As Integer = Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty( _
                             TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), _
                             CType(InputFormReinforcementRectangleForm.ComboBox1.SelectedItem, MaterialBaseClass).NameUI)
-                        rect.MaterialindexProperty = materialtemp
+                        rect.MaterialindexProperty = materialIndex
                         If InputFormReinforcementRectangleData.SplitToSingleCircles Then
                             ' In split mode only the circles go into the list. The rectangle is
                             ' dropped when PolygonBeingInserted is cleared.
-                            For Each cordinateTemp In rect.Circles
-                                cordinateTemp.MaterialindexProperty = materialtemp
-                                Section.GeometricData.Figures.Add(cordinateTemp)
+                            For Each barCircle In rect.Circles
+                                barCircle.MaterialindexProperty = materialIndex
+                                Section.GeometricData.Figures.Add(barCircle)
                             Next
                         Else
                             Section.GeometricData.Figures.Add(CType(PolygonBeingInserted, ReinforcementRectangle).Clone)
@@ -496,13 +496,13 @@ Partial Public Class Control
         ' This has to follow AddInputFormReinforcementRectangleFormDataBindings, which assigns
         ' ComboBox1's DataSource. The lookup uses ReinforcementMaterials because the index selects
         ' from that list.
-        Dim temp As Integer = Section.ParametersData.Materials.ReinforcementMaterials.FindIndexByProperty( _
+        Dim indexLastUsedMaterial As Integer = Section.ParametersData.Materials.ReinforcementMaterials.FindIndexByProperty( _
             TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), _
             lastMaterialused_reinf)
         ' A negative index means the last material used is not in the list, so the combo box keeps
         ' its default selection.
-        If temp > -1 Then
-            InputFormReinforcementRectangleForm.ComboBox1.SelectedIndex = temp
+        If indexLastUsedMaterial > -1 Then
+            InputFormReinforcementRectangleForm.ComboBox1.SelectedIndex = indexLastUsedMaterial
         End If
 
     End Sub

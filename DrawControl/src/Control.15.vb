@@ -108,9 +108,9 @@ Partial Public Class Control
                 End If
                 If (Me.Flags.InsertSingleReinforcementBar = True) And (centerPointSpecified = True) Then
                     'NEW REINFORCEMENT BAR:
-                    Dim Polygon As Point
-                    Polygon = New Point(Me.centerPoint.x + Me.InputFormSingleReinforcementBarData.CenterPointOffsetDx, Me.centerPoint.y + Me.InputFormSingleReinforcementBarData.CenterPointOffsetDy)
-                    Dim SingleReinforcementBefore As New Circle(Polygon, Diameter, Me.Section.Units)
+                    Dim barCenter As Point
+                    barCenter = New Point(Me.centerPoint.x + Me.InputFormSingleReinforcementBarData.CenterPointOffsetDx, Me.centerPoint.y + Me.InputFormSingleReinforcementBarData.CenterPointOffsetDy)
+                    Dim SingleReinforcementBefore As New Circle(barCenter, Diameter, Me.Section.Units)
                     SingleReinforcementBefore.Units = Me.Section.Units.Clone()
                     SingleReinforcementBefore.MaterialIndexProperty = Me.Section.ParametersData.Materials.GetAllMaterials.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), CType(Me.InputFormSingleReinforcementBarForm.ComboBox1.SelectedItem, MaterialBaseClass).NameUI)
                     SingleReinforcementBefore.IsReinforcement = True
@@ -333,13 +333,13 @@ Partial Public Class Control
 
         Me.InputFormPointPolygonForm.ComboBox1.DataSource = Me.Section.ParametersData.Materials.GetMaterialsNonReinforcement
         Me.InputFormPointPolygonForm.ComboBox1.DisplayMember = "NameUI"
-        Dim ii As Integer
-        Dim tt As String
+        Dim initialIndex As Integer
+        Dim initialMaterial As String
         ' At least one concrete material must exist, because the default selection is
         ' ConcreteMaterials(0), found by name in the non-reinforcement list.
-        tt = Me.Section.ParametersData.Materials.ConcreteMaterials(0).NameUI
-        ii = Me.Section.ParametersData.Materials.GetMaterialsNonReinforcement.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), tt)
-        Me.InputFormPointPolygonForm.ComboBox1.SelectedIndex = ii
+        initialMaterial = Me.Section.ParametersData.Materials.ConcreteMaterials(0).NameUI
+        initialIndex = Me.Section.ParametersData.Materials.GetMaterialsNonReinforcement.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), initialMaterial)
+        Me.InputFormPointPolygonForm.ComboBox1.SelectedIndex = initialIndex
 
     End Sub
     Private Sub InputFormPointPolygonForm_cancelAction() Handles InputFormPointPolygonForm.cancelAction

@@ -164,11 +164,11 @@ Partial Public Class Control
 
         ' Replaces the default chosen in AddInputFormRectangleFormDataBindings with the last
         ' material used; when the lookup gives -1 the default stays.
-        Dim tmp = Section.ParametersData.Materials.GetMaterialsNonReinforcement().FindIndexByProperty _
+        Dim indexLastUsedMaterial = Section.ParametersData.Materials.GetMaterialsNonReinforcement().FindIndexByProperty _
             (TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), lastMaterialused)
 
-        If tmp > -1 Then
-            InputFormRectangleForm.ComboBox1.SelectedIndex = tmp
+        If indexLastUsedMaterial > -1 Then
+            InputFormRectangleForm.ComboBox1.SelectedIndex = indexLastUsedMaterial
         End If
 
     End Sub
@@ -358,13 +358,13 @@ Partial Public Class Control
                     ' Overlaps are checked right after the add and before sorting; an overlapping
                     ' rectangle stays in the list and only InvalidPolygonInserted reports it.
                     Dim intersectionPts = IntersectionCheckBetweenPolygons(Section.GeometricData.Figures)
-                    Dim areTheyIssues = intersectionPts.Count > 0
+                    Dim invalidGeometryCreated = intersectionPts.Count > 0
 
                     PolygonBeingInserted = Nothing
                     FillAdditionalSnapPointsAndMidPointsToSnap()
                     SortFigures(Section.GeometricData.Figures)
 
-                    If areTheyIssues = True Then
+                    If invalidGeometryCreated = True Then
                         RaiseEvent InvalidPolygonInserted()
                     End If
                 End If
@@ -409,11 +409,11 @@ Partial Public Class Control
 
         AddInputFormRectangle2FormDataBindings()
 
-        Dim tmp = Section.ParametersData.Materials.GetMaterialsNonReinforcement().FindIndexByProperty _
+        Dim indexLastUsedMaterial = Section.ParametersData.Materials.GetMaterialsNonReinforcement().FindIndexByProperty _
             (TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), lastMaterialused)
 
-        If tmp > -1 Then
-            InputFormRectangle2Form.ComboBox1.SelectedIndex = tmp
+        If indexLastUsedMaterial > -1 Then
+            InputFormRectangle2Form.ComboBox1.SelectedIndex = indexLastUsedMaterial
         End If
 
     End Sub
@@ -484,7 +484,7 @@ Partial Public Class Control
         ' π/2.
         Dim ang As Double = 2.0 * Math.PI / sides
         Dim vPts As New BindingList(Of Point)
-        Dim cord As Double, orientation As Double
+        Dim radius As Double, orientation As Double
         Dim pt As New Point
         Dim auxPt As New Point
 
@@ -495,12 +495,12 @@ Partial Public Class Control
         vPts.Add(auxPt)
 
         For ctr = 1 To sides - 1
-            ' cord is the distance from the centre to the picked point and orientation is that
+            ' radius is the distance from the centre to the picked point and orientation is that
             ' point's angle about the centre; both are the same on every pass. Centre (0,0) and
-            ' point (0,3) give cord = 3 and orientation = π/2.
-            cord = DistanceBetweenPoints(center, otherPoint)
+            ' point (0,3) give radius = 3 and orientation = π/2.
+            radius = DistanceBetweenPoints(center, otherPoint)
             orientation = (Math.Atan2(otherPoint.y - center.y, otherPoint.x - center.x))
-            pt = New Point(cord, 0.0).RotateSystem(-orientation).RotateSystem(-ctr * ang).TranslateOrigin(-center.x, -center.y).Clone
+            pt = New Point(radius, 0.0).RotateSystem(-orientation).RotateSystem(-ctr * ang).TranslateOrigin(-center.x, -center.y).Clone
             vPts.Add(pt)
             auxPt = pt.Clone()
         Next

@@ -216,9 +216,9 @@ Partial Public Class Control
         InputFormCircleForm.ComboBox1.DisplayMember = "NameUI"
         ' This requires at least one concrete material. Its NameUI sets the default combo
         ' selection.
-        Dim indCMat As String = Section.ParametersData.Materials.ConcreteMaterials(0).NameUI
+        Dim concreteMaterialName As String = Section.ParametersData.Materials.ConcreteMaterials(0).NameUI
         Dim indexMat As Integer = Section.ParametersData.Materials.GetMaterialsNonReinforcement.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"),
-                                                                                                                    indCMat)
+                                                                                                                    concreteMaterialName)
         InputFormCircleForm.ComboBox1.SelectedIndex = indexMat
     End Sub
 
@@ -406,9 +406,9 @@ Partial Public Class Control
         ' list.
         InputFormArcForm.ComboBox1.DataSource = Section.ParametersData.Materials.GetMaterialsNonReinforcement
         InputFormArcForm.ComboBox1.DisplayMember = "NameUI"
-        Dim indCMat As String = Section.ParametersData.Materials.ConcreteMaterials(0).NameUI
+        Dim concreteMaterialName As String = Section.ParametersData.Materials.ConcreteMaterials(0).NameUI
         Dim indexMat As Integer = Section.ParametersData.Materials.GetMaterialsNonReinforcement.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"),
-                                                                                                                    indCMat)
+                                                                                                                    concreteMaterialName)
         InputFormArcForm.ComboBox1.SelectedIndex = indexMat
     End Sub
 

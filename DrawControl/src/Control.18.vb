@@ -159,12 +159,12 @@ Partial Public Class Control
         AddInputFormArcFormDataBindings()
 
         'Index of last material used
-        Dim counter As Integer = Section.ParametersData.Materials.GetMaterialsNonReinforcement.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), lastMaterialused)
+        Dim indexLastUsedMaterial As Integer = Section.ParametersData.Materials.GetMaterialsNonReinforcement.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), lastMaterialused)
 
         ' FindIndexByProperty gives -1 when the name is not found (e.g. no material used yet), and
         ' then the selection made by the bindings is kept.
-        If counter > -1 Then
-            InputFormArcForm.ComboBox1.SelectedIndex = counter
+        If indexLastUsedMaterial > -1 Then
+            InputFormArcForm.ComboBox1.SelectedIndex = indexLastUsedMaterial
         End If
 
     End Sub
@@ -535,12 +535,12 @@ Partial Public Class Control
         AddInputFormDoubleArcFormDataBindings()
 
         'Index of last material used
-        Dim counter As Integer = Section.ParametersData.Materials.GetMaterialsNonReinforcement.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), lastMaterialused)
+        Dim indexLastUsedMaterial As Integer = Section.ParametersData.Materials.GetMaterialsNonReinforcement.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), lastMaterialused)
 
         ' Overrides the default concrete material set in the bindings when a last-used material
         ' exists in the list.
-        If counter > -1 Then
-            InputFormDoubleArcForm.ComboBox1.SelectedIndex = counter
+        If indexLastUsedMaterial > -1 Then
+            InputFormDoubleArcForm.ComboBox1.SelectedIndex = indexLastUsedMaterial
         End If
 
     End Sub

@@ -496,7 +496,7 @@ Partial Public Class Control
         ' Any exception leaves the loop silently, so figures after the one that failed are not
         ' drawn in this paint.
         Try
-            Dim ii As Int32
+            Dim fillAlpha As Int32
             Dim c As Color
             Dim br As System.Drawing.Brush
 
@@ -525,13 +525,13 @@ Partial Public Class Control
 
 
                 ' transparency of fill color determined by cover or not cover
-                ii = 255
+                fillAlpha = 255
                 ' Fill alpha is 255, or 130 when Transparent is set. Material colours below use
                 ' 150 instead.
                 If Me.Transparent = True Then
-                    ii = 130
+                    fillAlpha = 130
                 End If
-                c = Color.FromArgb(ii, Color.AliceBlue)
+                c = Color.FromArgb(fillAlpha, Color.AliceBlue)
 
                 'if chosen all polygons color then the same for all
                 If Me.Parameters.UseSpecificColorForAllPolygons Then
@@ -541,17 +541,17 @@ Partial Public Class Control
                 ElseIf Me.Section.ParametersData.Materials.GetAllMaterials.Count > 0 Then
                     ' Color all polygons according to their respective materials
                     ' or using a wrapping schema of colors if no material is specified to them
-                    Dim tr As Int32 = 255
+                    Dim materialAlpha As Int32 = 255
                     If Me.Transparent = True Then
-                        tr = 150
+                        materialAlpha = 150
                     End If
                     ' An index of -1 means no material, and any other value indexes
                     ' GetAllMaterials directly. When the material list is empty, the AliceBlue
                     ' default stays even for polygons that have an index.
                     If Polygon.MaterialIndexProperty > -1 Then
-                        c = Color.FromArgb(tr, Me.Section.ParametersData.Materials.GetAllMaterials(Polygon.MaterialIndexProperty).Color)
+                        c = Color.FromArgb(materialAlpha, Me.Section.ParametersData.Materials.GetAllMaterials(Polygon.MaterialIndexProperty).Color)
                     Else
-                        c = Color.FromArgb(tr, Color.WhiteSmoke)
+                        c = Color.FromArgb(materialAlpha, Color.WhiteSmoke)
                     End If
                 End If
 
