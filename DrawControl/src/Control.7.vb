@@ -542,15 +542,10 @@ Partial Public Class Control
     screenTrans.Translate(CSng(VO.xmin), CSng(VO.ymax))
     screenTrans.Scale(CSng(1 / sx), CSng(-1 / sy))
 
-    Dim pTemp As New PointF
-    pTemp.X = p.X
-    pTemp.Y = p.Y
-
-    Dim arregoDePuntos As PointF() = {pTemp}
+    Dim arregoDePuntos As PointF() = {p}
     screenTrans.TransformPoints(arregoDePuntos)
-    Dim pRes As New PointF(arregoDePuntos(0).X, arregoDePuntos(0).Y)
 
-    TransformToWorld = pRes
+    TransformToWorld = arregoDePuntos(0)
 
   End Function
 
@@ -568,11 +563,7 @@ Partial Public Class Control
     screenTrans.Scale(CSng(sx), CSng(-sy))
     screenTrans.Translate(CSng(-VO.xmin), CSng(-VO.ymax))
 
-    Dim pTemp As New PointF
-    pTemp.X = p.X
-    pTemp.Y = p.Y
-
-    Dim arregoDePuntos As PointF() = {pTemp}
+    Dim arregoDePuntos As PointF() = {p}
     screenTrans.TransformPoints(arregoDePuntos)
 
     Dim pointResult As System.Drawing.Point
