@@ -197,11 +197,10 @@ Public Class ReinforcementLine
             ' the last at s2 from the end. Example: length 1.0, s1 = s2 = 0.05 and RebarNr = 4
             ' give (1.0 - 0.1) / 3 = 0.3, so bars sit at 0.05, 0.35, 0.65 and 0.95.
             Dim sCalc As Double = (length - _s1Distance - _s2Distance) / (_RebarNr - 1)
-            Dim s1 As Double = _s1Distance
             For i As Integer = 1 To _RebarNr
                 ' r is a fraction of the Point1-Point2 length. It is applied between the ends
                 ' of the offset segment.
-                Dim r As Double = (s1 + (i - 1) * sCalc) / length
+                Dim r As Double = (_s1Distance + (i - 1) * sCalc) / length
                 Dim P As New Point((1 - r) * _ParallelSegment.Seg.P1.x + r * _ParallelSegment.Seg.P2.x, (1 - r) * _ParallelSegment.Seg.P1.y + r * _ParallelSegment.Seg.P2.y)
                 Dim c As New Circle(P, DiameterInNewUnits, Units)
                 ' Each circle takes the line's material, rebar and design settings, so it is
@@ -219,12 +218,12 @@ Public Class ReinforcementLine
             ' A spacing of zero or less places no bars, which keeps the loop below from
             ' running forever.
             If _RebarDistance > 0.0# Then
-                Dim s1 As Double = _s1Distance
+                Dim position As Double = _s1Distance
                 ' ZeroDist keeps a bar that lands exactly on length - s2 after summing the
                 ' spacing in floating point. With length 1.0, s1 = s2 = 0.05 and spacing 0.3,
                 ' the fourth step may give 0.9500000001 instead of 0.95.
-                While s1 <= length - _s2Distance + ZeroDist
-                    Dim r As Double = s1 / length
+                While position <= length - _s2Distance + ZeroDist
+                    Dim r As Double = position / length
                     Dim P As New Point((1 - r) * _ParallelSegment.Seg.P1.x + r * _ParallelSegment.Seg.P2.x, (1 - r) * _ParallelSegment.Seg.P1.y + r * _ParallelSegment.Seg.P2.y)
                     Dim c As New Circle(P, DiameterInNewUnits, Units)
                     c.MaterialIndexProperty = MaterialIndexProperty
@@ -235,7 +234,7 @@ Public Class ReinforcementLine
                     c.KeepConstantDuringDesign = KeepConstantDuringDesign
                     c.GrowFactor = GrowFactor
                     _Circles.Add(c)
-                    s1 += _RebarDistance
+                    position += _RebarDistance
                 End While
             End If
 
