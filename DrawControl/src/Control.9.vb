@@ -364,33 +364,32 @@ Partial Public Class Control
 
             ' ====================== draw dims force T and C =======================
             Dim xDimForces As Double = Me.x_end_StrainDiagram + VO.gap
-            Dim fT, yT, fC, yC As Double
-            ' fT and yT hold whichever resultant has the larger z, and fC and yC hold the other,
-            ' so the names mark position, not sign. The arrow direction below comes from the sign
-            ' of each force.
+            Dim fUpper, yUpper, fLower, yLower As Double
+            ' fUpper and yUpper hold whichever resultant has the larger z, and fLower and yLower
+            ' hold the other. The arrow direction below comes from the sign of each force.
             If R.NeutralAxisInfo.z_T > R.NeutralAxisInfo.z_C Then
-                fT = R.NeutralAxisInfo.Force_T
-                yT = R.NeutralAxisInfo.z_T
-                fC = R.NeutralAxisInfo.Force_C
-                yC = R.NeutralAxisInfo.z_C
+                fUpper = R.NeutralAxisInfo.Force_T
+                yUpper = R.NeutralAxisInfo.z_T
+                fLower = R.NeutralAxisInfo.Force_C
+                yLower = R.NeutralAxisInfo.z_C
             Else
-                fT = R.NeutralAxisInfo.Force_C
-                yT = R.NeutralAxisInfo.z_C
-                fC = R.NeutralAxisInfo.Force_T
-                yC = R.NeutralAxisInfo.z_T
+                fUpper = R.NeutralAxisInfo.Force_C
+                yUpper = R.NeutralAxisInfo.z_C
+                fLower = R.NeutralAxisInfo.Force_T
+                yLower = R.NeutralAxisInfo.z_T
             End If
 
             ' A zero resultant draws nothing. The arrowheads show the sign: an end arrow for
             ' positive, a start arrow for negative.
-            If fT <> 0 Then
+            If fUpper <> 0 Then
                 Dim newFontDimensionsCForces As New Font("Tahoma", 8)
 
-                Dim dim_line_T As New DimensionLine(xDimForces, yT, xDimForces + Me.LengthResultandsArrow, yT, _
-                        NumberFormatter.Number.ConvertToString(Abs(fT)) & " " & Me.Section.Units.Force_string, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, 1, newFontDimensionsCForces, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, _
+                Dim dim_line_upper As New DimensionLine(xDimForces, yUpper, xDimForces + Me.LengthResultandsArrow, yUpper, _
+                        NumberFormatter.Number.ConvertToString(Abs(fUpper)) & " " & Me.Section.Units.Force_string, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, 1, newFontDimensionsCForces, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, _
                         False, 0, 0, 4)
-                dim_line_T.showStartArrow = (fT < 0)
-                dim_line_T.showEndArrow = (fT > 0)
-                dim_line_T.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
+                dim_line_upper.showStartArrow = (fUpper < 0)
+                dim_line_upper.showEndArrow = (fUpper > 0)
+                dim_line_upper.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
 
                 ' With no axis inside the section, short ticks mark the top and bottom limits and
                 ' the resultant is dimensioned from both edges.
@@ -402,20 +401,20 @@ Partial Public Class Control
                            CType(xDimForces + VO.gap / 2, Single), CType(max_yNA, Single))
 
                     Dim newFontDimensionsCStress As New Font("Tahoma", 7.5)
-                    Dim dim_line_A As New DimensionLine(xDimForces, min_yNA, xDimForces, yT, NumberFormatter.Number.ConvertToString(Abs(yT - min_yNA)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStress, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
+                    Dim dim_line_A As New DimensionLine(xDimForces, min_yNA, xDimForces, yUpper, NumberFormatter.Number.ConvertToString(Abs(yUpper - min_yNA)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStress, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
 
                     dim_line_A.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
 
-                    Dim dim_line_B As New DimensionLine(xDimForces, yT, xDimForces, max_yNA, NumberFormatter.Number.ConvertToString(Abs(yT - max_yNA)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStress, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
+                    Dim dim_line_B As New DimensionLine(xDimForces, yUpper, xDimForces, max_yNA, NumberFormatter.Number.ConvertToString(Abs(yUpper - max_yNA)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStress, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                     dim_line_B.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
 
                 Else
                     ' This is skipped when the resultant lies exactly on the axis, since the
                     ' dimension would have zero length.
-                    If Abs(yT - yna) > 0 Then
+                    If Abs(yUpper - yna) > 0 Then
                         Dim newFontDimensionsCStressyna As New Font("Tahoma", 7.5)
                         Dim dim_line_yna1 As New DimensionLine(xDimForces + Me.LengthResultandsArrow / 2, yna, xDimForces + Me.LengthResultandsArrow / 2, _
-                                    yT, NumberFormatter.Number.ConvertToString(Abs(yT - yna)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, _
+                                    yUpper, NumberFormatter.Number.ConvertToString(Abs(yUpper - yna)) & " " & Me.Section.Units.Length_string, ResultsDims3LineColor, ResultsDims3TextColor, _
                                     ResultsDims3LineColor, ResultsDims3TextColor, 1, newFontDimensionsCStressyna, 4, DimensionLine.DimensionLineType.Linear, _
                                     DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
 
@@ -426,13 +425,13 @@ Partial Public Class Control
                
             End If
 
-            If fC <> 0 Then
+            If fLower <> 0 Then
                 Dim newFontDimensionsCForces As New Font("Tahoma", 8)
-                Dim dim_line_C As New DimensionLine(xDimForces, yC, xDimForces + Me.LengthResultandsArrow, yC, NumberFormatter.Number.ConvertToString(Abs(fC)) & " " & Me.Section.Units.Force_string, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, 1, newFontDimensionsCForces, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, _
+                Dim dim_line_lower As New DimensionLine(xDimForces, yLower, xDimForces + Me.LengthResultandsArrow, yLower, NumberFormatter.Number.ConvertToString(Abs(fLower)) & " " & Me.Section.Units.Force_string, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, Me.ResultantsColor, 1, newFontDimensionsCForces, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine, _
                         False, 0, 0, 4)
-                dim_line_C.showStartArrow = (fC < 0)
-                dim_line_C.showEndArrow = (fC > 0)
-                dim_line_C.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
+                dim_line_lower.showStartArrow = (fLower < 0)
+                dim_line_lower.showEndArrow = (fLower > 0)
+                dim_line_lower.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
 
                 If NA_OutsideOfSection = True Then
                     g.DrawLine(pNA, CType(xDimForces - VO.gap / 2, Single), CType(min_yNA, Single), _
@@ -442,15 +441,15 @@ Partial Public Class Control
                              CType(xDimForces + VO.gap / 2, Single), CType(max_yNA, Single))
 
                     Dim newFontDimensionsCStressC As New Font("Tahoma", 7.5)
-                    Dim dim_line_A As New DimensionLine(xDimForces, min_yNA, xDimForces, yC, NumberFormatter.Number.ConvertToString(Abs(yC - min_yNA)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
+                    Dim dim_line_A As New DimensionLine(xDimForces, min_yNA, xDimForces, yLower, NumberFormatter.Number.ConvertToString(Abs(yLower - min_yNA)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                     dim_line_A.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
-                    Dim dim_line_B As New DimensionLine(xDimForces, yC, xDimForces, max_yNA, NumberFormatter.Number.ConvertToString(Abs(yC - max_yNA)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
+                    Dim dim_line_B As New DimensionLine(xDimForces, yLower, xDimForces, max_yNA, NumberFormatter.Number.ConvertToString(Abs(yLower - max_yNA)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.Linear, DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                     dim_line_B.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
 
-                ElseIf Abs(yC - yna) > 0 And NA_OutsideOfSection = False Then
+                ElseIf Abs(yLower - yna) > 0 And NA_OutsideOfSection = False Then
                     Dim newFontDimensionsCStressC As New Font("Tahoma", 7.5)
-                    Dim dim_line_yna1 As New DimensionLine(xDimForces + Me.LengthResultandsArrow / 2, yC, xDimForces + Me.LengthResultandsArrow / 2, _
-                                yna, NumberFormatter.Number.ConvertToString(Abs(yC - yna)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, _
+                    Dim dim_line_yna1 As New DimensionLine(xDimForces + Me.LengthResultandsArrow / 2, yLower, xDimForces + Me.LengthResultandsArrow / 2, _
+                                yna, NumberFormatter.Number.ConvertToString(Abs(yLower - yna)) & " " & Me.Section.Units.Length_string, Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, _
                                 Me.ResultsDims3LineColor, Me.ResultsDims3TextColor, 1, newFontDimensionsCStressC, 4, DimensionLine.DimensionLineType.Linear, _
                                 DimensionLine.TextPlacement.OverDimLine, DimensionLine.TextRotation.AlignWithDimLine)
                     dim_line_yna1.Draw(g, 180 * R.NeutralAxisInfo.theta / Math.PI)
