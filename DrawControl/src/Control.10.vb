@@ -433,8 +433,7 @@ Partial Public Class Control
         ' counts as a duplicate is whatever Equals the figure types define. coincidentFigures must
         ' be created before this call.
         For Each fig In Me.Section.GeometricData.Figures
-            Dim hh = fig
-            If Me.Section.GeometricData.Figures.FindAll(Function(figg) figg.Equals(hh)).Count > 1 Then
+            If Me.Section.GeometricData.Figures.FindAll(Function(figg) figg.Equals(fig)).Count > 1 Then
                 Me.coincidentFigures.Add(fig)
             End If
         Next
