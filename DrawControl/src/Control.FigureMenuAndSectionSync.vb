@@ -79,7 +79,7 @@ Partial Public Class Control
             If SelectedPolygonIndeces.Count > 0 Then
                 ' Unlike the other commands, deletion runs at once instead of setting a flag for a
                 ' later step.
-                DeleteSelected(False) '2.1.* 'Quick
+                DeleteSelected(False)
             End If
         End Sub
 
@@ -108,9 +108,6 @@ Partial Public Class Control
         End Sub
 
 
-        ''' <summary>
-        ''' 1.0.6
-        ''' </summary>
         Private Sub ToolStripMenuItem37_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem37.Click
             ' Breaks the reinforcement group under the context menu into single bars.
             ' PolygonIndexProperties must point at an existing figure here, because this handler
@@ -120,18 +117,18 @@ Partial Public Class Control
                 For Each circle As GeometricEntities.Circle In DirectCast(fig, GeometricEntities.ReinforcementLine).Circles
                     ' Each single bar takes the material of the group it came from, so material
                     ' assignment is kept after the split.
-                    DirectCast(circle, GeometricEntities.IFigure).MaterialIndexProperty = fig.MaterialIndexProperty
-                    Section.GeometricData.Figures.Add(DirectCast(circle, GeometricEntities.IFigure))
+                    circle.MaterialIndexProperty = fig.MaterialIndexProperty
+                    Section.GeometricData.Figures.Add(circle)
                 Next
             ElseIf TypeOf fig Is GeometricEntities.ReinforcementCircle Then
                 For Each circle As GeometricEntities.Circle In DirectCast(fig, GeometricEntities.ReinforcementCircle).Circles
-                    DirectCast(circle, GeometricEntities.IFigure).MaterialIndexProperty = fig.MaterialIndexProperty
-                    Section.GeometricData.Figures.Add(DirectCast(circle, GeometricEntities.IFigure))
+                    circle.MaterialIndexProperty = fig.MaterialIndexProperty
+                    Section.GeometricData.Figures.Add(circle)
                 Next
             ElseIf TypeOf fig Is GeometricEntities.ReinforcementRectangle Then
                 For Each circle As GeometricEntities.Circle In DirectCast(fig, GeometricEntities.ReinforcementRectangle).Circles
-                    DirectCast(circle, GeometricEntities.IFigure).MaterialIndexProperty = fig.MaterialIndexProperty
-                    Section.GeometricData.Figures.Add(DirectCast(circle, GeometricEntities.IFigure))
+                    circle.MaterialIndexProperty = fig.MaterialIndexProperty
+                    Section.GeometricData.Figures.Add(circle)
                 Next
             End If
             ' The bars were appended at the end of Figures, so the group still sits at
