@@ -127,6 +127,8 @@ Public Class UserViewOptions
         ' notification for these two lines.
         Me.AxesConvention.HorizontalAxisName = AxesConvention.AxisName.X
         Me.AxesConvention.VerticalAxisName = AxesConvention.AxisName.Y
+        Me.GridDistance = 0.05
+        Me.ReinfLinesCover = 0.05
         Me.UnscaledReinforcementDiameterPixels = 10
         Me.ShowReinforcementWithScale = True
         Me.SnapCircleRadiusPixels = 4
