@@ -15,7 +15,10 @@ Public Class InertiaDataResultsForm
     ''' </summary>
     Public isDemo As Boolean ' flag which specifies if the form is in demo mode
 
+    Private copyToolTip As New ToolTip
+
     Private Sub Form_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        copyToolTip.Dispose()
     End Sub
 
     Private Sub InertiaDataResultsForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -113,7 +116,9 @@ Public Class InertiaDataResultsForm
         r = Nothing
 
         ' repaints the drawing
-        Control1.Repaint(Control1.CreateGraphics())
+        Using g As System.Drawing.Graphics = Control1.CreateGraphics()
+            Control1.Repaint(g)
+        End Using
 
         ' redraw if the Control as already been drawn
         Control1.Refresh()
@@ -226,13 +231,11 @@ Public Class InertiaDataResultsForm
     End Sub
 
     Private Sub Button6_MouseHover(sender As Object, e As EventArgs) Handles Button6.MouseHover
-        Dim t As New ToolTip
-        t.SetToolTip(CType(sender, Button), "Copy selected values")
+        copyToolTip.SetToolTip(CType(sender, Button), "Copy selected values")
     End Sub
 
     Private Sub Button2_MouseHover(sender As Object, e As EventArgs) Handles Button2.MouseHover
-        Dim t As New ToolTip
-        t.SetToolTip(CType(sender, Button), "Copy all values")
+        copyToolTip.SetToolTip(CType(sender, Button), "Copy all values")
     End Sub
 
     Private Sub InertiaDataResultsForm_HelpButtonClicked(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.HelpButtonClicked
