@@ -509,7 +509,7 @@ Public Class InteractionResultsForm
 
             Try
                 Dim fileName As String = SaveFileDialog1.FileName
-                Dim sw As New System.IO.StreamWriter(fileName)
+                Using sw As New System.IO.StreamWriter(fileName)
                 If CurrentResults.Type = InteractionType.MyMz Then
                     ' One line per point, My then Mz, each padded to 15 characters.
                     For i As Integer = 1 To CurrentResults.valuesMM(indexToDraw_values).InteractionList.My_values.Count
@@ -538,7 +538,7 @@ Public Class InteractionResultsForm
                         sw.WriteLine(ConvertToString(M).PadRight(15, " ") & ConvertToString(N).PadRight(15, " "))
                     Next
                 End If
-                sw.Close()
+                End Using
 
             Catch ex As Exception
                 MessageBox.Show("Error creating text file! " & ex.Message, "Error writing to file", MessageBoxButtons.OK, MessageBoxIcon.Error)
