@@ -122,6 +122,8 @@ Public Class RCC_None
         ' The initializer runs after the constructor, so the copied Regulation overwrites the one
         ' the constructor set.
         Return New RCC_None With {.Regulation = Regulation,
+                                .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+                                .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
                                 .ReinforcementRatioLimitsType = ReinforcementRatioLimitsType,
                                 .UserDefined_MaxReinfRatio = UserDefined_MaxReinfRatio,
                                 .UserDefined_MinReinfRatio = UserDefined_MinReinfRatio}
@@ -199,6 +201,8 @@ Public Class RCC_AASHTO_LRFD_2017
         ' The constructor first builds fresh ULS and SLS sets for the new object. The initializer
         ' then replaces them with clones of this object's sets.
         Return New RCC_AASHTO_LRFD_2017 With {.Regulation = Regulation,
+                                            .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+                                            .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
                                             .AnalysisParams_ULS = AnalysisParams_ULS.Clone,
                                             .AnalysisParams_SLS = AnalysisParams_SLS.Clone,
                                             .DesignSituation = DesignSituation,
@@ -274,6 +278,8 @@ Public Class RCC_UBC97
     Public Overrides Function Clone() As ReinforcedConcreteRegulation
         Return New RCC_UBC97 With {
             .Regulation = Regulation,
+            .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+            .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
             .AnalysisParams_ULS = AnalysisParams_ULS.Clone,
             .AnalysisParams_SLS = AnalysisParams_SLS.Clone,
             .StirrupType = StirrupType,
@@ -335,6 +341,8 @@ Public Class RCC_AS_3600_18
     Public Overrides Function Clone() As ReinforcedConcreteRegulation
         Return New RCC_AS_3600_18 With {
             .Regulation = Regulation,
+            .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+            .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
             .AnalysisParams_ULS = AnalysisParams_ULS.Clone,
             .AnalysisParams_SLS = AnalysisParams_SLS.Clone,
             .ReinforcementDuctilityClass = ReinforcementDuctilityClass,
@@ -389,6 +397,8 @@ Public Class RCC_IS_456_2000
     Public Overrides Function Clone() As ReinforcedConcreteRegulation
         Return New RCC_IS_456_2000 With {
             .Regulation = Regulation,
+            .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+            .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
             .AnalysisParams_ULS = AnalysisParams_ULS.Clone,
             .AnalysisParams_SLS = AnalysisParams_SLS.Clone,
             .StirrupType = StirrupType,
