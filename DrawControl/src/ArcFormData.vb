@@ -14,6 +14,7 @@ Public Class ArcFormData : Implements INotifyPropertyChanged
         Set(value As Boolean)
             _CounterClockWise = value
             OnPropertyChanged("CounterClockWise")
+            OnPropertyChanged("NotCounterClockWise")
         End Set
     End Property
     Public Property NotCounterClockWise() As Boolean
@@ -22,8 +23,9 @@ Public Class ArcFormData : Implements INotifyPropertyChanged
         End Get
         Set(value As Boolean)
             _CounterClockWise = Not value
-            ' Only the shared flag's name is raised here.
+            ' Both names are raised because both share one field.
             OnPropertyChanged("CounterClockWise")
+            OnPropertyChanged("NotCounterClockWise")
         End Set
     End Property
     Private _ArcTypeIsCircleSegment As Boolean = False
@@ -34,6 +36,7 @@ Public Class ArcFormData : Implements INotifyPropertyChanged
         Set(value As Boolean)
             _ArcTypeIsCircleSegment = value
             OnPropertyChanged("ArcTypeIsCircleSegment")
+            OnPropertyChanged("NotArcTypeIsCircleSegment")
         End Set
     End Property
     Public Property NotArcTypeIsCircleSegment() As Boolean
@@ -43,6 +46,7 @@ Public Class ArcFormData : Implements INotifyPropertyChanged
         Set(value As Boolean)
             _ArcTypeIsCircleSegment = Not value
             OnPropertyChanged("ArcTypeIsCircleSegment")
+            OnPropertyChanged("NotArcTypeIsCircleSegment")
         End Set
     End Property
     ''' <summary>
