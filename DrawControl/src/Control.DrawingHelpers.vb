@@ -54,7 +54,9 @@ Partial Public Class Control
         For Each pc In PointsToCheck
             ' Each centre is marked with a filled dot of 2 pixels radius, given in world
             ' coordinates.
-            Me.DrawCircleAroundPoint(g, pc, New Pen(Me.ArcDotsColor, 1.0F), 2, True, True, New SolidBrush(Me.ArcDotsColor))
+            Using dotPen As New Pen(Me.ArcDotsColor, 1.0F), dotBrush As New SolidBrush(Me.ArcDotsColor)
+                Me.DrawCircleAroundPoint(g, pc, dotPen, 2, True, True, dotBrush)
+            End Using
         Next
     End Sub
     Private Sub DrawReinforcementHelpLines(ByVal g As Graphics)
@@ -63,7 +65,7 @@ Partial Public Class Control
 
             SnapPointsReinforcementHelpLines.Clear()
             Dim point_cover As Double = VO.ReinforcementHelpLinesCover
-            Dim HelpCrossPen As New Pen(ReinforcementHelpLinesColor, 1)
+            Using HelpCrossPen As New Pen(ReinforcementHelpLinesColor, 1)
             HelpCrossPen.DashStyle = Drawing2D.DashStyle.Dot
             For Each fig In Section.GeometricData.Figures
                 Dim SnapPoints As New List(Of Point)
@@ -255,6 +257,7 @@ Partial Public Class Control
                     Me.SnapPointsReinforcementHelpLines.AddRange(SnapPoints)
                 End If
             Next
+            End Using
         Catch ex As Exception
             Dim tempBreak As Int16 = 0
         End Try
@@ -268,7 +271,7 @@ Partial Public Class Control
                         }
         For Each a In CLPols
             counter += 1
-            If counter = 2 Then
+            If counter > 0 Then
                 Dim graphicsPath1 As Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath
                 Dim pt(3) As PointF
                 Dim angle_torad As Double = 0 * Math.PI / 180
@@ -344,8 +347,12 @@ Partial Public Class Control
                 ' The hatch is filled after the outline and its background is transparent, so
                 ' shapes beneath stay visible between the hatch marks.
                 g.FillPath(hatchBrush1, graphicsPath1)
+                hatchBrush1.Dispose()
+                graphicsPath1.Dispose()
             End If
         Next
+        pen1.Dispose()
+        arrow.Dispose()
     End Sub
     Private Sub DrawCircleAroundPoint(ByVal g As Graphics, ByVal p As Geometry.Point, ByVal Pen As Pen, ByVal radius_pixels As Integer, Optional ByVal PointIsGivenInWorldSys As Boolean = True, Optional ByVal Fill As Boolean = False, Optional ByVal fillBrush As Brush = Nothing)
         Dim graphicState_temp As Drawing2D.GraphicsState
