@@ -14,6 +14,8 @@ Partial Public Class Control
 
 #Region "Fields"
 
+    Private Shared ReadOnly reinfDimLineFont As New Font("Arial", 9.0F)
+
 #End Region 'Fields
 #Region "Events"
 
@@ -334,7 +336,7 @@ Partial Public Class Control
                                 Color.Orange, Color.OrangeRed,
                                 Color.Orange, Color.OrangeRed,
                                 1.0,
-                                New Font("Arial", 9.0F),
+                                reinfDimLineFont,
                                 3, DimensionLine.DimensionLineType.Linear,
                                 DimensionLine.TextPlacement.OverDimLine,
                                 DimensionLine.TextRotation.AlwaysHorizontal,
@@ -355,7 +357,7 @@ Partial Public Class Control
                                 Color.Orange, Color.OrangeRed,
                                 Color.Orange, Color.OrangeRed,
                                 1.0,
-                                New Font("Arial", 9.0F),
+                                reinfDimLineFont,
                                 3, DimensionLine.DimensionLineType.Linear,
                                 DimensionLine.TextPlacement.OverDimLine,
                                 DimensionLine.TextRotation.AlwaysHorizontal,
@@ -373,7 +375,7 @@ Partial Public Class Control
                                     Color.Orange, Color.OrangeRed,
                                     Color.Orange, Color.OrangeRed,
                                     1.0,
-                                    New Font("Arial", 9.0F),
+                                    reinfDimLineFont,
                                     3, DimensionLine.DimensionLineType.Linear,
                                     DimensionLine.TextPlacement.OverDimLine,
                                     DimensionLine.TextRotation.AlwaysHorizontal,
@@ -402,7 +404,7 @@ Partial Public Class Control
                                 Color.Orange, Color.OrangeRed,
                                 Color.Orange, Color.OrangeRed,
                                 1.0,
-                                New Font("Arial", 9.0F),
+                                reinfDimLineFont,
                                 3, DimensionLine.DimensionLineType.Linear,
                                 DimensionLine.TextPlacement.OverDimLine,
                                 DimensionLine.TextRotation.AlwaysHorizontal,
@@ -420,7 +422,7 @@ Partial Public Class Control
                                 Color.Orange, Color.OrangeRed,
                                 Color.Orange, Color.OrangeRed,
                                 1.0,
-                                New Font("Arial", 9.0F),
+                                reinfDimLineFont,
                                 3, DimensionLine.DimensionLineType.Linear,
                                 DimensionLine.TextPlacement.OverDimLine,
                                 DimensionLine.TextRotation.AlwaysHorizontal,
@@ -437,7 +439,7 @@ Partial Public Class Control
                                     Color.Orange, Color.OrangeRed,
                                     Color.Orange, Color.OrangeRed,
                                     1.0,
-                                    New Font("Arial", 9.0F),
+                                    reinfDimLineFont,
                                     3, DimensionLine.DimensionLineType.Linear,
                                     DimensionLine.TextPlacement.OverDimLine,
                                     DimensionLine.TextRotation.AlwaysHorizontal,
@@ -501,7 +503,7 @@ Partial Public Class Control
                             Color.Orange, Color.OrangeRed,
                             Color.Orange, Color.OrangeRed,
                             1.0,
-                            New Font("Arial", 9.0F),
+                            reinfDimLineFont,
                             3, DimensionLine.DimensionLineType.Linear,
                             DimensionLine.TextPlacement.OverDimLine,
                             DimensionLine.TextRotation.AlwaysHorizontal,
@@ -510,6 +512,7 @@ Partial Public Class Control
                         d.Draw(g, 0.0)
                     End If
                 End If
+                dPen.Dispose()
             End If
         End With
 
