@@ -198,9 +198,9 @@ Partial Public Class Control
                 Case Windows.Forms.DialogResult.OK
                     Dim rect As ReinforcementRectangle = FigureBeingModified
                     rect.Units = Section.Units.Clone
-                    ' rect and FigureBeingModified are the same object, so the corners checked
-                    ' here are the figure's own.
-                    If DistanceBetweenPoints(rect.Point1, rect.Point2) < GeometricParameters.ZeroDist Then
+                    ' The corners checked here are the edited Point1 and Point2, which are
+                    ' assigned to the figure further down.
+                    If DistanceBetweenPoints(Point1, Point2) < GeometricParameters.ZeroDist Then
                         MessageBox.Show("Opposite corners are coincident!",
                         "Action needed",
                         MessageBoxButtons.OK,
