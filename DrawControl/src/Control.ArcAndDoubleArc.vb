@@ -36,9 +36,9 @@ Partial Public Class Control
 
             If InputFormArcForm.DialogResult = Windows.Forms.DialogResult.OK Then
 
-                ' A zero-radius arc is rejected: the figure is restored from the snapshot and
-                ' e.Cancel keeps the form open so the user can correct the values.
-                If DistanceBetweenPoints(centerPoint, Point1) < GeometricParameters.ZeroDist Then
+                ' An arc with either point on the centre is rejected: the figure is restored from
+                ' the snapshot and e.Cancel keeps the form open so the user can correct the values.
+                If DistanceBetweenPoints(centerPoint, Point1) < GeometricParameters.ZeroDist OrElse DistanceBetweenPoints(centerPoint, Point2) < GeometricParameters.ZeroDist Then
                     MessageBox.Show("Circle radius should be greater than zero, please check!", "Arc definition", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     e.Cancel = True
 
@@ -452,8 +452,8 @@ Partial Public Class Control
                     CType(FigureBeingModified, DoubleArcPolygon).DoubleArcPointA = CalculateP2Arc(Point2, Point1, centerPoint)
 
                     rad = DistanceBetweenPoints(centerPoint, Point3)
-                    scaleFact = rad / DistanceBetweenPoints(centerPoint, Point1)
-                    c = FindNewP2AfterScale(centerPoint, Point1, scaleFact)
+                    scaleFact = rad / DistanceBetweenPoints(centerPoint, CType(FigureBeingModified, DoubleArcPolygon).DoubleArcPointA)
+                    c = FindNewP2AfterScale(centerPoint, CType(FigureBeingModified, DoubleArcPolygon).DoubleArcPointA, scaleFact)
 
                     Point3.x = c.x
                     Point3.y = c.y
