@@ -90,11 +90,12 @@ Partial Public Class Control
                 jPoint = 0
                 For Each p2 In MyPolygon.Pts
                     ' Each point always matches itself once, so a sum above 1 means a second equal
-                    ' point. The pair formed by the first and last point is excluded, so a closed
+                    ' point. With more than two points, the pair formed by the first and last point
+                    ' is excluded, so a closed
                     ' outline may repeat its start at its end. Example: A, B, A gives A a sum of 1
                     ' and passes; A, B, B gives B a sum of 2 and is rejected.
-                    If p1.Equals(p2) And Not ((iPoint = 0 And jPoint = MyPolygon.Pts.Count - 1) Or
-                                              (jPoint = 0 And iPoint = MyPolygon.Pts.Count - 1)) Then sum = sum + 1
+                    If p1.Equals(p2) And Not (MyPolygon.Pts.Count > 2 And ((iPoint = 0 And jPoint = MyPolygon.Pts.Count - 1) Or
+                                              (jPoint = 0 And iPoint = MyPolygon.Pts.Count - 1))) Then sum = sum + 1
                     jPoint = jPoint + 1
                 Next
                 If sum > 1 Then
