@@ -231,7 +231,7 @@ Partial Public Class Control
             If Flags.ModifyDimLine Then
                 Dim dimLineIndex As Integer = Me.Section.GeometricData.HitTestDimensionLine(New Point(CurrentPoint.X, CurrentPoint.Y), PixelsToWorldHorizontal(10.0F))
 
-                If dimLineIndex > -1 Then
+                If dimLineIndex > -1 AndAlso e.Button = MouseButtons.Left Then
                     'Modify Dimension Line
 
                     DimensionLineBeingModified = Me.Section.GeometricData.DimensionLines(dimLineIndex)
@@ -836,6 +836,7 @@ Partial Public Class Control
                         Refresh()
                         RaiseEvent PossibleModelChange()
                     End If
+                    inputForm.Dispose()
 
                     FirstPointSpecified_label = False
                     Flags.InsertLabel = False
