@@ -285,7 +285,7 @@ Partial Public Class Control
             VO.xmin = VO.xmin - PixelsToWorldHorizontal(ZoomStep_pixels)
             VO.xmax = VO.xmax + PixelsToWorldHorizontal(ZoomStep_pixels)
             VO.ymax = VO.ymax + PixelsToWorldVertical(ZoomStep_pixels) * (sx / sy)
-            VO.ymin = VO.ymin - PixelsToWorldVertical(ZoomStep_pixels) / (sx / sy)
+            VO.ymin = VO.ymin - PixelsToWorldVertical(ZoomStep_pixels) * (sx / sy)
 
             Me.Refresh()
         End If
