@@ -78,6 +78,7 @@ Partial Public Class Control
         g.InterpolationMode = InterpolationMode.HighQualityBicubic
 
         Me.RePaint(g)
+        g.Dispose()
 
         Dim bmpFormat As System.Drawing.Imaging.ImageFormat
 
@@ -99,6 +100,7 @@ Partial Public Class Control
         Catch ex As Exception
             MessageBox.Show("Error saving picture to file! " & ex.Message, "Error saving picture", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
+        bmp.Dispose()
 
         ' Restore graphics parameters after taking the snapshot
         Me.Parameters = ParTemp.Clone
@@ -264,15 +266,6 @@ Partial Public Class Control
                 dim_lineyna2.Draw(g, R.NeutralAxisInfo.theta / PI * 180.0#)
 
             End If
-            If Not NA_OutsideOfSection Then
-                ' x_end_StrainDiagram is only assigned further down, so this line ends where the
-                ' previous call's diagram ended (zero on the first call); moving that assignment
-                ' changes where the axis stops.
-                g.DrawLine(New Pen(Me.NAColor, Me.PixelsToWorldVertical(2)), _
-                        CType(max_xNA + VO.c1 + VO.c2 / 2, Single), CType(Me.yna, Single), _
-                        CType(Me.x_end_StrainDiagram + VO.gap + LengthResultandsArrow / 2 + VO.gap, Single), CType(yna, Single))
-            End If
-
             '--------------------------print strains values and tension or compression text -----------------------------
             ' Each label is centred on the middle of its stroke, turned with the neutral axis: the
             ' bottom label hangs below the bottom stroke and the top label sits above the top
@@ -308,6 +301,14 @@ Partial Public Class Control
             Else
                 x_end_StrainDiagram = Max(max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * Max(BotStrain, topStrain), _
                        max_xNA + VO.c1 + VO.c2 + VO.gap + scaleNA * Max(BotStrain / 2, topStrain / 2) + stringSizeTop.Width / 2)
+            End If
+
+            If Not NA_OutsideOfSection Then
+                ' x_end_StrainDiagram is assigned just above, so this line ends relative to the
+                ' diagram drawn in this call.
+                g.DrawLine(New Pen(Me.NAColor, Me.PixelsToWorldVertical(2)), _
+                        CType(max_xNA + VO.c1 + VO.c2 / 2, Single), CType(Me.yna, Single), _
+                        CType(Me.x_end_StrainDiagram + VO.gap + LengthResultandsArrow / 2 + VO.gap, Single), CType(yna, Single))
             End If
 
             'print 3 lines of StrainDiagramColor
@@ -595,6 +596,7 @@ Partial Public Class Control
 
                     Polygon.Draw(g, PenPolygonEdge, br)
                 End If
+                br.Dispose()
 
 
             Next
