@@ -27,9 +27,9 @@ Public Class SegmentFromPolylineFormData
         Set(value As Boolean)
             ' Setting True clears Center and Down; the property's own flag is stored and announced
             ' last.
-            _Center = Not value
+            _Center = _Center AndAlso Not value
             OnPropertyChanged("Center")
-            _Down = Not value
+            _Down = _Down AndAlso Not value
             OnPropertyChanged("Down")
             _Up = value
             OnPropertyChanged("Up")
@@ -40,9 +40,9 @@ Public Class SegmentFromPolylineFormData
             Return _Center
         End Get
         Set(value As Boolean)
-            _Up = Not value
+            _Up = _Up AndAlso Not value
             OnPropertyChanged("Up")
-            _Down = Not value
+            _Down = _Down AndAlso Not value
             OnPropertyChanged("Down")
             _Center = value
             OnPropertyChanged("Center")
@@ -53,9 +53,9 @@ Public Class SegmentFromPolylineFormData
             Return _Down
         End Get
         Set(value As Boolean)
-            _Up = Not value
+            _Up = _Up AndAlso Not value
             OnPropertyChanged("Up")
-            _Center = Not value
+            _Center = _Center AndAlso Not value
             OnPropertyChanged("Center")
             _Down = value
             OnPropertyChanged("Down")
