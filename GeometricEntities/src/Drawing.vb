@@ -318,9 +318,9 @@ Public Class CHSPolygon
             Return _D
         End Get
         Set(value As Double)
-            ' Changing D or t rebuilds from the existing Points, which FillPoints computed
-            ' when the shape was constructed.
+            ' Changing D or t refills Points where the section now lies before rebuilding.
             _D = value
+            RefillPoints(Points, AddressOf FillPoints, 2, 3, 4)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -332,6 +332,7 @@ Public Class CHSPolygon
         End Get
         Set(value As Double)
             _t = value
+            RefillPoints(Points, AddressOf FillPoints, 2, 3, 4)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -478,6 +479,7 @@ Public Class CHSPolygon
                 Dim radiusPixels As Double = Math.Sqrt(Math.Pow(Points(2).X - Points(0).X, 2) + Math.Pow(Points(2).Y - Points(0).Y, 2))
                 Dim rectF As New RectangleF(Points(1).X, Points(1).Y, 2 * radiusPixels, 2 * radiusPixels)
                 .AddArc(rectF, 0, 360)
+                .StartFigure()
 
                 'the points inner
                 Dim innerRimPoint As New PointF(Me.Points(1).x, Me.Points(1).y)

@@ -77,6 +77,31 @@ Imports Geometry
         Next
     End Sub
 
+    ''' <summary>
+    ''' Refills the points of a profile figure after a dimension changed, where the figure was
+    ''' moved, turned or mirrored to: the local origin o stays put and the side from a to b
+    ''' keeps its direction. o must lie off that side.
+    ''' </summary>
+    Protected Shared Sub RefillPoints(ByVal pts As List(Of Geometry.Point), ByVal fill As Action, ByVal o As Integer, ByVal a As Integer, ByVal b As Integer)
+        Dim old As New List(Of Geometry.Point)(pts)
+        pts.Clear()
+        fill()
+        If old.Count <> pts.Count Then Return
+        Dim l0 As Double = Geometry.Tools.DistanceBetweenPoints(old(a), old(b))
+        Dim l1 As Double = Geometry.Tools.DistanceBetweenPoints(pts(a), pts(b))
+        If l0 = 0 OrElse l1 = 0 Then Return
+        Dim ox As Double = (old(b).x - old(a).x) / l0, oy As Double = (old(b).y - old(a).y) / l0
+        Dim nx As Double = (pts(b).x - pts(a).x) / l1, ny As Double = (pts(b).y - pts(a).y) / l1
+        ' A mirror puts o on the other side of a-b.
+        Dim sg As Double = If(((old(o).y - old(a).y) * ox - (old(o).x - old(a).x) * oy) * ((pts(o).y - pts(a).y) * nx - (pts(o).x - pts(a).x) * ny) < 0, -1.0, 1.0)
+        Dim c0 As Geometry.Point = old(o), c1 As Geometry.Point = pts(o)
+        For i As Integer = 0 To pts.Count - 1
+            Dim dx As Double = pts(i).x - c1.x, dy As Double = pts(i).y - c1.y
+            Dim u As Double = dx * nx + dy * ny, v As Double = -dx * ny + dy * nx
+            pts(i) = New Geometry.Point(c0.x + u * ox - sg * v * oy, c0.y + u * oy + sg * v * ox)
+        Next
+    End Sub
+
     Public MustOverride Function Clone() As Object Implements ICloneable.Clone
 
 #End Region
