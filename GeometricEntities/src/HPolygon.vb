@@ -54,6 +54,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
     Public Property h As Double
         Set(value As Double)
             _h = value
+            RefillPoints(Points, AddressOf FillPoints, 31, 0, 11)
             CreateSegmentsAndPolygons()
         End Set
         Get
@@ -65,6 +66,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
     Public Property b As Double
         Set(value As Double)
             _b = value
+            RefillPoints(Points, AddressOf FillPoints, 31, 0, 11)
             CreateSegmentsAndPolygons()
         End Set
         Get
@@ -76,6 +78,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
     Public Property tf As Double
         Set(value As Double)
             _tf = value
+            RefillPoints(Points, AddressOf FillPoints, 31, 0, 11)
             CreateSegmentsAndPolygons()
         End Set
         Get
@@ -87,6 +90,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
     Public Property tw As Double
         Set(value As Double)
             _tw = value
+            RefillPoints(Points, AddressOf FillPoints, 31, 0, 11)
             CreateSegmentsAndPolygons()
         End Set
         Get
@@ -98,6 +102,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
     Public Property r As Double
         Set(value As Double)
             _r = value
+            RefillPoints(Points, AddressOf FillPoints, 31, 0, 11)
             CreateSegmentsAndPolygons()
         End Set
         Get
@@ -482,7 +487,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
 
             Dim pts2F(2) As PointF
 
-            Dim G_Path As New System.Drawing.Drawing2D.GraphicsPath()
+            Using G_Path As New System.Drawing.Drawing2D.GraphicsPath()
             With G_Path
                 'creamos los arcs 
                 Dim pts2(15) As PointF
@@ -623,6 +628,7 @@ Imports Drawing2D = System.Drawing.Drawing2D
             g.DrawPath(Pen, G_Path)
             g.FillPath(Brush, G_Path)
             g.Restore(grPathState)
+            End Using
 
         Catch
 
