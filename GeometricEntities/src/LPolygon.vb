@@ -320,7 +320,7 @@ Public Class LPolygon
             Dim SquareAroundCircle As Drawing.RectangleF
             Dim Radius As Single
 
-            Dim GP As New System.Drawing.Drawing2D.GraphicsPath
+            Using GP As New System.Drawing.Drawing2D.GraphicsPath
 
             Dim GS As System.Drawing.Drawing2D.GraphicsState
 
@@ -375,6 +375,7 @@ Public Class LPolygon
             g.DrawPath(Pen, GP)
             g.FillPath(Brush, GP)
             g.Restore(GS)
+            End Using
 
         Catch
         End Try
