@@ -165,8 +165,10 @@
                 path.AddLine(devPts(Pts.Count - 2), devPts(Pts.Count - 1))
                 path.AddLine(devPts(Pts.Count - 1), devPts(0))
             End If
-            path.CloseFigure()
-            pathD.CloseFigure()
+            If Not DrawLastSegmentsWithDash Then
+                path.CloseFigure()
+                pathD.CloseFigure()
+            End If
             Dim gstate = g.Save
             g.ResetTransform()
             g.DrawPath(Pen, path)
@@ -174,10 +176,13 @@
                 Dim Duplicate As New System.Drawing.Pen(Pen.Color, Pen.Width)
                 Duplicate.DashStyle = Drawing2D.DashStyle.Dash
                 g.DrawPath(Duplicate, pathD)
+                Duplicate.Dispose()
             Else
                 g.FillPath(Brush, path)
             End If
             g.Restore(gstate)
+            path.Dispose()
+            pathD.Dispose()
         Catch ex As Exception
 
         End Try
