@@ -9,9 +9,10 @@ Partial Public Class RHSPolygon
             Return _h
         End Get
         Set(value As Double)
-            ' Like the other dimension setters, this rebuilds segments and polygons from the
-            ' existing Points only; FillPoints is not called.
+            ' Like the other dimension setters, this regenerates Points from the dimensions while
+            ' keeping the section's current placement, then rebuilds segments and polygons.
             _h = value
+            RefillPoints(Points, AddressOf FillPoints, 32, 0, 3)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -22,6 +23,7 @@ Partial Public Class RHSPolygon
         End Get
         Set(value As Double)
             _b = value
+            RefillPoints(Points, AddressOf FillPoints, 32, 0, 3)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -32,6 +34,7 @@ Partial Public Class RHSPolygon
         End Get
         Set(value As Double)
             _t = value
+            RefillPoints(Points, AddressOf FillPoints, 32, 0, 3)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -42,6 +45,7 @@ Partial Public Class RHSPolygon
         End Get
         Set(value As Double)
             _r1 = value
+            RefillPoints(Points, AddressOf FillPoints, 32, 0, 3)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -52,6 +56,7 @@ Partial Public Class RHSPolygon
         End Get
         Set(value As Double)
             _r2 = value
+            RefillPoints(Points, AddressOf FillPoints, 32, 0, 3)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -547,7 +552,7 @@ Partial Public Class RHSPolygon
         Try
             ReDim ar(2)
 
-            Dim myGraphicsPath As New System.Drawing.Drawing2D.GraphicsPath()
+            Using myGraphicsPath As New System.Drawing.Drawing2D.GraphicsPath()
             With myGraphicsPath
 
                 Dim pfa(15) As System.Drawing.PointF
@@ -749,6 +754,7 @@ Partial Public Class RHSPolygon
             ' stroke.
             g.FillPath(Brush, myGraphicsPath)
             g.Restore(g2)
+            End Using
         Catch ex As Exception
 
         End Try
