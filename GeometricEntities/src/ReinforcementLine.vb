@@ -196,7 +196,7 @@ Public Class ReinforcementLine
             ' Spacing when the bar count is given. The first bar sits at s1 from the start and
             ' the last at s2 from the end. Example: length 1.0, s1 = s2 = 0.05 and RebarNr = 4
             ' give (1.0 - 0.1) / 3 = 0.3, so bars sit at 0.05, 0.35, 0.65 and 0.95.
-            Dim sCalc As Double = (length - _s1Distance - _s2Distance) / (_RebarNr - 1)
+            Dim sCalc As Double = If(_RebarNr > 1, (length - _s1Distance - _s2Distance) / (_RebarNr - 1), 0.0#)
             For i As Integer = 1 To _RebarNr
                 ' r is a fraction of the Point1-Point2 length. It is applied between the ends
                 ' of the offset segment.
