@@ -23,6 +23,7 @@ Public Class SingleSegment
     ''' rectangle.
     ''' </summary>
     Public Sub Draw(ByVal g As Graphics, ByVal Pen As Pen)
+        Dim GS As System.Drawing.Drawing2D.GraphicsState = Nothing
         Try
             If Me.Seg.Type = SegmentType.CircleArc AndAlso Me.Seg.Radius < Geometry.GeometricParameters.ZeroDist Then
                 Exit Sub
@@ -46,7 +47,6 @@ Public Class SingleSegment
 
             g.Transform.TransformPoints(args)
 
-            Dim GS As System.Drawing.Drawing2D.GraphicsState
             GS = g.Save()
             g.ResetTransform()
 
@@ -68,9 +68,12 @@ Public Class SingleSegment
                 End If
             End If
 
-            g.Restore(GS)
         Catch
 
+        Finally
+            If GS IsNot Nothing Then
+                g.Restore(GS)
+            End If
         End Try
 
     End Sub
