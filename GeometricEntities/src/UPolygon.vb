@@ -318,7 +318,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
         ' 18 entries.
         Try
             Dim limits(2) As PointF
-            Dim path As New GraphicsPath
+            Using path As New GraphicsPath
             With path
                 ' Outline order is 1-2-3-4-9, first arc, 15-16, second arc, 13-7-8. With r = 0
                 ' the arcs are skipped and the lines meet at the sharp inner corners.
@@ -398,11 +398,11 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             ' The path already holds device coordinates from TransformPoints, so the world
             ' transform is cleared to keep it from being applied twice; Restore puts it back.
             g.ResetTransform()
-            ' The fill is painted after the outline, so it covers the inner half of the
-            ' stroke.
-            g.DrawPath(Pen, path)
+            ' The fill is painted before the outline, so the whole stroke stays visible.
             g.FillPath(Brush, path)
+            g.DrawPath(Pen, path)
             g.Restore(gs)
+            End Using
         Catch
         End Try
 
