@@ -39,8 +39,10 @@ Public Class InteractionDataCreator
 
         ' Tick labels pass through the same number formatter as the curve labels, so both read
         ' alike.
-        AddHandler ZedGraphCext.GraphPane.XAxis.ScaleFormatEvent, AddressOf Me.XScaleFormatEvent
-        AddHandler ZedGraphCext.GraphPane.YAxis.ScaleFormatEvent, AddressOf Me.YScaleFormatEvent
+        RemoveHandler ZedGraphCext.GraphPane.XAxis.ScaleFormatEvent, AddressOf XScaleFormatEvent
+        RemoveHandler ZedGraphCext.GraphPane.YAxis.ScaleFormatEvent, AddressOf YScaleFormatEvent
+        AddHandler ZedGraphCext.GraphPane.XAxis.ScaleFormatEvent, AddressOf XScaleFormatEvent
+        AddHandler ZedGraphCext.GraphPane.YAxis.ScaleFormatEvent, AddressOf YScaleFormatEvent
 
         With ZedGraphCext.GraphPane
             ' The on-screen control is reused between calls, so old curves are removed before new
@@ -103,7 +105,7 @@ Public Class InteractionDataCreator
                         additionalTitleSegmentM = " (φMn," + Section.UserViewOptions.AxesConvention.getHorAxisName() + ")"
                         additionalTitleSegmentP = " (φMn," + Section.UserViewOptions.AxesConvention.getVerAxisName() + ")"
                     Else
-                        additionalTitleSegmentPMM = " (Mrd," + Section.UserViewOptions.AxesConvention.getHorAxisName() + " - Mrd" + Section.UserViewOptions.AxesConvention.getVerAxisName() + " as per " + RCCode.name() + ")"
+                        additionalTitleSegmentPMM = " (Mrd," + Section.UserViewOptions.AxesConvention.getHorAxisName() + " - Mrd," + Section.UserViewOptions.AxesConvention.getVerAxisName() + " as per " + RCCode.name() + ")"
                         additionalTitleSegmentM = " (Mrd," + Section.UserViewOptions.AxesConvention.getHorAxisName() + ")"
                         additionalTitleSegmentP = " (Mrd," + Section.UserViewOptions.AxesConvention.getVerAxisName() + ")"
                     End If
@@ -313,16 +315,19 @@ Public Class InteractionDataCreator
 
         If forReport Then
             ' The image is written as JPEG to the given path and only in report mode.
-            ZedGraphCext.GetImage.Save(imageFileNameReport, System.Drawing.Imaging.ImageFormat.Jpeg)
+            Using reportImage = ZedGraphCext.GetImage
+                reportImage.Save(imageFileNameReport, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
+            ZedGraphCext.Dispose()
         End If
 
     End Sub
 
-    Private Function XScaleFormatEvent(ByVal pane As GraphPane, ByVal axis As Axis, ByVal val As Double, ByVal index As Integer) As String
+    Private Shared Function XScaleFormatEvent(ByVal pane As GraphPane, ByVal axis As Axis, ByVal val As Double, ByVal index As Integer) As String
         Return NumberFormatter.Number.ConvertToString(val)
     End Function
 
-    Private Function YScaleFormatEvent(ByVal pane As GraphPane, ByVal axis As Axis, ByVal val As Double, ByVal index As Integer) As String
+    Private Shared Function YScaleFormatEvent(ByVal pane As GraphPane, ByVal axis As Axis, ByVal val As Double, ByVal index As Integer) As String
         Return NumberFormatter.Number.ConvertToString(val)
     End Function
 
