@@ -276,7 +276,7 @@ Partial Public Class MainForm
         baseParams.ShowStressStrainContour = False
         baseParams.ShowCurrentStrainStress = False
 
-        ' The creators draw on copies: the model image turns the background of its section white.
+        ' The creators draw on copies of the section.
         Dim model As New UIDataCreator.ModelDataCreator(s.Clone) With {.MainFormParameters = baseParams.Clone}
         model.Model(False, True, True, name("Model"), W, H)
 

@@ -31,17 +31,19 @@ Public Class ModelDataCreator
         _control.Parameters.highliteSelected = False
         _control.Parameters.canSelect = False
 
-        ' Unlike the other creators, white is set on the caller's section itself, so the change
-        ' outlives this call. These lines must stay ahead of the Clone for the control's section
-        ' to carry white.
-        Me.Section.UserViewOptions.BackgroundColor1 = Color.White
-        Me.Section.UserViewOptions.BackgroundColor2 = Color.White
+        ' As in the other creators, white is set on the Section held by the control, not on
+        ' Me.Section.
         _control.Section = Me.Section.Clone()
-        _control.RePaint(_control.CreateGraphics())
+        _control.Section.UserViewOptions.BackgroundColor1 = Color.White
+        _control.Section.UserViewOptions.BackgroundColor2 = Color.White
+        Using g As Graphics = _control.CreateGraphics()
+            _control.RePaint(g)
+        End Using
         _control.Refresh()
         _control.FullZoom(True, includeAxesStartPoint)
 
         _control.CreateSnapShot(imageFileNameReport, True, 1)
+        _control.Dispose()
     End Sub
 End Class
 
