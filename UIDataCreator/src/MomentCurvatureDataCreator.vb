@@ -255,7 +255,10 @@ Public Class MomentCurvatureDataCreator
         ' If we are to save the current content to file
         If forReport = True Then
             'Save to file
-            theZedGraphControl.GetImage().Save(imageFileNameReport, ImageFormat.Jpeg)
+            Using reportImage As Image = theZedGraphControl.GetImage()
+                reportImage.Save(imageFileNameReport, ImageFormat.Jpeg)
+            End Using
+            theZedGraphControl.Dispose()
         End If
 
     End Sub
