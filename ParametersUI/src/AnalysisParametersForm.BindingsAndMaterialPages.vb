@@ -389,7 +389,7 @@ Partial Public Class AnalysisParametersForm
     ''' </summary>
     Private Sub CheckBox4_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox4.CheckedChanged
 
-        Me.TextBox6.Enabled = Me.CheckBox4.Checked
+        Me.TextBox6.Enabled = Me.CheckBox4.Checked And Not Locked
 
         Me.GetErrors()
     End Sub
@@ -398,29 +398,29 @@ Partial Public Class AnalysisParametersForm
     ''' TextBox7 is enabled only while the tension strain limit is applied.
     ''' </summary>
     Private Sub CheckBox5_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox5.CheckedChanged
-        Me.TextBox7.Enabled = Me.CheckBox5.Checked
+        Me.TextBox7.Enabled = Me.CheckBox5.Checked And Not Locked
 
         Me.GetErrors()
     End Sub
 
     ''' <summary>
-    ''' TextBox5 follows CheckBox1 alone here. CheckBox3_CheckedChanged is where CheckBox3 and
-    ''' Locked are also taken into account.
+    ''' TextBox5 follows CheckBox1, CheckBox3 and Locked here, with the same rule as
+    ''' CheckBox3_CheckedChanged.
     ''' </summary>
     Private Sub CheckBox1_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox1.CheckedChanged
 
-        Me.TextBox5.Enabled = Me.CheckBox1.Checked
+        Me.TextBox5.Enabled = Not Me.CheckBox3.Checked And Me.CheckBox1.Checked And Not Locked
 
         Me.GetErrors()
     End Sub
 
     ''' <summary>
-    ''' TextBox4 follows CheckBox2 alone here. CheckBox3_CheckedChanged is where CheckBox3 and
-    ''' Locked are also taken into account.
+    ''' TextBox4 follows CheckBox2, CheckBox3 and Locked here, with the same rule as
+    ''' CheckBox3_CheckedChanged.
     ''' </summary>
     Private Sub CheckBox2_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CheckBox2.CheckedChanged
 
-        Me.TextBox4.Enabled = Me.CheckBox2.Checked
+        Me.TextBox4.Enabled = Not Me.CheckBox3.Checked And Me.CheckBox2.Checked And Not Locked
 
         Me.GetErrors()
     End Sub
@@ -444,6 +444,7 @@ Partial Public Class AnalysisParametersForm
     ''' </summary>
     Private Sub ListBox1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
         Dim otherMaterial As Parameters.AnalysisParametersOtherMaterial = CType(Me.ListBox1.SelectedItem, Parameters.AnalysisParametersOtherMaterial)
+        If otherMaterial Is Nothing Then Exit Sub
 
         Dim binding1 As New Binding("Text", otherMaterial, "PartialSafetyFactor", True, DataSourceUpdateMode.OnPropertyChanged)
         AddHandler binding1.Format, AddressOf FormatDoubleValue
@@ -472,9 +473,9 @@ Partial Public Class AnalysisParametersForm
         ' Positive and negative stress stops, strain stops and defined-point limits each have
         ' their own property. TextBox32, 35, 39, 37, 38, 36, 34 and 33 map one-to-one to them.
         Dim binding2 As New Binding("Text", otherMaterial, "PositiveStressValueToStop", True, DataSourceUpdateMode.OnPropertyChanged)
+        AddHandler binding2.Format, AddressOf FormatDoubleValue
         Me.TextBox32.DataBindings.Clear()
         Me.TextBox32.DataBindings.Add(binding2)
-        AddHandler binding2.Format, AddressOf FormatDoubleValue
 
         Dim binding3 As New Binding("Text", otherMaterial, "NegativeStressValueToStop", True, DataSourceUpdateMode.OnPropertyChanged)
         AddHandler binding3.Format, AddressOf FormatDoubleValue
