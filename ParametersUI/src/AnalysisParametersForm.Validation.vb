@@ -377,7 +377,7 @@ Partial Public Class AnalysisParametersForm
 
     Private Sub Button5_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button5.MouseHover
         RCCRegulation.name()
-        Dim hoverToolTip As New ToolTip
+        Static hoverToolTip As New ToolTip(components)
         hoverToolTip.SetToolTip(Me.Button5, "The default values according to " & RCCRegulation.name() & " are applied. Stress-strain curve types are not changed. Reduction/Partial safety factors are set to 1.0 in case of SLS Analysis Parameters set.")
     End Sub
 
