@@ -156,7 +156,9 @@ Public Class ConcreteForm
             ' A selected row is repainted with the normal background, so this reference list never
             ' shows a selection.
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-                e.Graphics.FillRectangle(New SolidBrush(ListBox2.BackColor), e.Bounds)
+                Using bg As New SolidBrush(ListBox2.BackColor)
+                    e.Graphics.FillRectangle(bg, e.Bounds)
+                End Using
             End If
             Using br As New SolidBrush(Color.Black)
                 e.Graphics.DrawString(ListBox2.GetItemText(ListBox2.Items(e.Index)), e.Font, br, e.Bounds)
@@ -315,10 +317,6 @@ Public Class ConcreteForm
     Private Sub Button6_Click(sender As Object, e As EventArgs) Handles Button6.Click
         Dim library As New ConcreteLibraryForm
         library.Units = Me.Units
-        Dim lstMatNames As New List(Of String)
-        For Each mat In Me.concreteList
-            lstMatNames.Add(mat.NameUI)
-        Next
 
         If library.ShowDialog() = DialogResult.OK Then
             Dim lastSelectedMaterial As String = ""
@@ -326,10 +324,10 @@ Public Class ConcreteForm
                 For Each mat In library.currentList.concMats
                     Dim matClone As ConcreteMaterial = mat.Clone
 
-                    ' A name already used by a concrete gets a "-" suffix; only concrete names are
+                    ' A name already used by any material gets a "-" suffix; all material names are
                     ' checked here.
-                    If Me.concreteList.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(ConcreteMaterial)).Find("NameUI", False), matClone.NameUI) > -1 Then
-                        matClone.NameUI = Tools.FindNextAvailableName(lstMatNames, matClone.NameUI & "-")
+                    If materialNames().Contains(matClone.NameUI) Then
+                        matClone.NameUI = Tools.FindNextAvailableName(materialNames(), matClone.NameUI & "-")
                     End If
                     lastSelectedMaterial = matClone.NameUI
                     Me.concreteList.Add(matClone)
@@ -343,7 +341,7 @@ Public Class ConcreteForm
                     If row.Selected Then
                         Dim matClone As ConcreteMaterial = library.currentList.concMats(counter).Clone
 
-                        If Me.concreteList.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(ConcreteMaterial)).Find("NameUI", False), matClone.NameUI) > -1 Then matClone.NameUI = Tools.FindNextAvailableName(lstMatNames, matClone.NameUI & "-")
+                        If materialNames().Contains(matClone.NameUI) Then matClone.NameUI = Tools.FindNextAvailableName(materialNames(), matClone.NameUI & "-")
                         lastSelectedMaterial = matClone.NameUI
                         Me.concreteList.Add(matClone)
                         Me.allMaterialsList.Add(matClone)
