@@ -17,6 +17,7 @@ Public Class ConcreteLibraryForm
     Public currentList As ConcreteSet
     Public insertAllConcreteMaterials As Boolean = False
     Public insertSelectedMaterials As Boolean = False
+    Private oToolTip As New ToolTip
 
     'Fills out the default concrete material sets
     Public Sub addDefaultSets()
@@ -574,8 +575,11 @@ Public Class ConcreteLibraryForm
             concreteCode = "Indian"
         End If
 
-        Dim oToolTip As New ToolTip
         oToolTip.SetToolTip(sender, concreteCode + " concrete strength corresponds to cubic resistance. Please make sure that the reinforced concrete code is set to IS 456 2000, BS 8110 97 or CP 65 1999, as only these codes accept cubic concrete strength!")
+    End Sub
+
+    Private Sub ConcreteLibraryForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        oToolTip.Dispose()
     End Sub
 
 End Class
