@@ -20,6 +20,7 @@ Public Class LoadCasesInteractionForm
     Public LoadCases As SortableBindingList(Of LoadCaseInteraction)
     Public AnalysisParams As SortableBindingList(Of AnalysisParameters)
     Public LoadsApplicationPoint As Loads_Application_Point
+    Private ReadOnly buttonsToolTip As New ToolTip()
 
     ''' <summary>
     ''' A new list is built on every read; its order follows LoadCases.
@@ -35,33 +36,37 @@ Public Class LoadCasesInteractionForm
     End Property
 
     Private Sub Button1_MouseHover(sender As Object, e As EventArgs) Handles Button1.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Dim toolTip1 As ToolTip = buttonsToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Add new load case")
     End Sub
 
     Private Sub Button2_MouseHover(sender As Object, e As EventArgs) Handles Button2.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Dim toolTip1 As ToolTip = buttonsToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Delete current load case")
     End Sub
 
     Private Sub Button8_MouseHover(sender As Object, e As EventArgs) Handles Button8.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Dim toolTip1 As ToolTip = buttonsToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Assign Analysis Parameters to multiple load cases")
     End Sub
 
     Private Sub Button6_MouseHover(sender As Object, e As EventArgs) Handles Button6.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Dim toolTip1 As ToolTip = buttonsToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Copy selected values")
     End Sub
 
     Private Sub Button7_MouseHover(sender As Object, e As EventArgs) Handles Button7.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Dim toolTip1 As ToolTip = buttonsToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Copy all values")
     End Sub
 
     Private Sub Button5_MouseHover(sender As Object, e As EventArgs) Handles Button5.MouseHover
-        Dim toolTip1 As New ToolTip()
+        Dim toolTip1 As ToolTip = buttonsToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Paste values")
+    End Sub
+
+    Private Sub LoadCasesInteractionForm_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        buttonsToolTip.Dispose()
     End Sub
 
     Private Sub LoadCasesInteractionForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
@@ -403,7 +408,7 @@ Public Class LoadCasesInteractionForm
 
         Dim valuesStringList As New List(Of String)
         For Each line As String In lines
-            If line(line.Length - 1) = Chr(13) Then ' return symbol
+            If line.Length > 0 AndAlso line(line.Length - 1) = Chr(13) Then ' return symbol
                 ' This strips the CR of a CRLF line ending.
                 valuesStringList.Add(line.Remove(line.Length - 1, 1))
             Else
@@ -426,7 +431,7 @@ Public Class LoadCasesInteractionForm
         ' In-place paste needs the clipboard block to match the selection size exactly. For
         ' example, 2 rows by 3 columns selected needs 2 lines of 3 tab-separated values. Only the
         ' first line's width is compared.
-        If Me.LoadCasesDataGridView.SelectedCells.Count > 0 AndAlso allValuesList.Count > 0 AndAlso (maxRow - minRow + 1 = allValuesList.Count) And (maxCol - minCol + 1 = allValuesList(0).Count) Then
+        If Me.LoadCasesDataGridView.SelectedCells.Count > 0 AndAlso allValuesList.Count > 0 AndAlso (maxRow - minRow + 1 = allValuesList.Count) AndAlso (maxCol - minCol + 1 = allValuesList(0).Count) Then
             Dim r As Integer = minRow
             For Each line As List(Of String) In allValuesList
                 Dim c As Integer = minCol
