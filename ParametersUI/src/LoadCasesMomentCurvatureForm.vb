@@ -15,6 +15,8 @@ Public Class LoadCasesMomentCurvatureForm
     Public hasConcreteAndConcreteRegDefined As Boolean = False
     Public LoadsApplicationPoint As Parameters.CalculationParameters.Loads_Application_Point
 
+    Private ReadOnly hoverToolTip As New ToolTip()
+
     Private ReadOnly Property GetLoadCaseNames As List(Of String)
         Get
             Dim names As New List(Of String)
@@ -27,37 +29,41 @@ Public Class LoadCasesMomentCurvatureForm
 
 #Region "form mouse Hovering Events"
     Private Sub Button1_MouseHover(sender As Object, e As EventArgs) Handles Button1.MouseHover
-        Dim toolTip1 = New ToolTip()
+        Dim toolTip1 = hoverToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Add new load case")
     End Sub
 
     Private Sub Button2_MouseHover(sender As Object, e As EventArgs) Handles Button2.MouseHover
-        Dim toolTip1 = New ToolTip()
+        Dim toolTip1 = hoverToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Delete current load case")
     End Sub
 
     Private Sub Button8_MouseHover(sender As Object, e As EventArgs) Handles Button8.MouseHover
-        Dim toolTip1 = New ToolTip()
+        Dim toolTip1 = hoverToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Assign Analysis Parameters to multiple load cases")
     End Sub
 
     Private Sub Button6_MouseHover(sender As Object, e As EventArgs) Handles Button6.MouseHover
-        Dim toolTip1 = New ToolTip()
+        Dim toolTip1 = hoverToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Copy selected values")
     End Sub
 
     Private Sub Button7_MouseHover(sender As Object, e As EventArgs) Handles Button7.MouseHover
-        Dim toolTip1 = New ToolTip()
+        Dim toolTip1 = hoverToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Copy all values")
     End Sub
 
     Private Sub Button5_MouseHover(sender As Object, e As EventArgs) Handles Button5.MouseHover
-        Dim toolTip1 = New ToolTip()
+        Dim toolTip1 = hoverToolTip
         toolTip1.SetToolTip(CType(sender, Button), "Paste values")
     End Sub
 #End Region
 
 #Region "form events"
+
+    Private Sub LoadCasesMomentCurvatureForm_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        hoverToolTip.Dispose()
+    End Sub
 
     Private Sub LoadCasesMomentCurvatureForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' A form closed with the title-bar button has no DialogResult yet; treating it as Cancel
@@ -437,7 +443,7 @@ Public Class LoadCasesMomentCurvatureForm
         Dim clipboardRows As New List(Of String)
         For Each line As String In clipboardArray
             ' Splitting on LF leaves the CR of CRLF line endings on each row, so it is removed.
-            If line(line.Length - 1) = vbCr Then
+            If line.Length > 0 AndAlso line(line.Length - 1) = vbCr Then
                 clipboardRows.Add(line.Remove(line.Length - 1, 1))
             Else
                 clipboardRows.Add(line)
