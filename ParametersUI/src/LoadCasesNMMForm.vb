@@ -51,6 +51,7 @@ Public Class LoadCasesNMMForm
     ''' </summary>
     ''' <remarks></remarks>
     Public LoadsApplicationPoint As Parameters.CalculationParameters.Loads_Application_Point
+    Private ReadOnly hoverToolTip As New ToolTip()
     Private ReadOnly Property GetLoadCaseNames() As List(Of String)
         Get
             ' Current names, used for the duplicate check and for generating new names.
@@ -63,28 +64,32 @@ Public Class LoadCasesNMMForm
     End Property
 
     Private Sub Button1_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.MouseHover
-        Dim ToolTip1 As New ToolTip()
+        Dim ToolTip1 As ToolTip = Me.hoverToolTip
         ToolTip1.SetToolTip(CType(sender, Button), "Add new load case")
     End Sub
     Private Sub Button2_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.MouseHover
-        Dim ToolTip1 As New ToolTip()
+        Dim ToolTip1 As ToolTip = Me.hoverToolTip
         ToolTip1.SetToolTip(CType(sender, Button), "Delete current load case")
     End Sub
     Private Sub Button8_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button8.MouseHover
-        Dim ToolTip1 As New ToolTip()
+        Dim ToolTip1 As ToolTip = Me.hoverToolTip
         ToolTip1.SetToolTip(CType(sender, Button), "Assign Analysis Parameters to multiple load cases")
     End Sub
     Private Sub Button6_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button6.MouseHover
-        Dim ToolTip1 As New ToolTip()
+        Dim ToolTip1 As ToolTip = Me.hoverToolTip
         ToolTip1.SetToolTip(CType(sender, Button), "Copy selected values")
     End Sub
     Private Sub Button7_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button7.MouseHover
-        Dim ToolTip1 As New ToolTip()
+        Dim ToolTip1 As ToolTip = Me.hoverToolTip
         ToolTip1.SetToolTip(CType(sender, Button), "Copy all values")
     End Sub
     Private Sub Button5_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button5.MouseHover
-        Dim ToolTip1 As New ToolTip()
+        Dim ToolTip1 As ToolTip = Me.hoverToolTip
         ToolTip1.SetToolTip(CType(sender, Button), "Paste values")
+    End Sub
+
+    Private Sub LoadCasesNMMForm_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        Me.hoverToolTip.Dispose()
     End Sub
 
     Private Sub LoadCasesNMMForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
