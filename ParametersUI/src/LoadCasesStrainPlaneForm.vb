@@ -41,39 +41,46 @@ Public Class LoadCasesStrainPlaneForm
 
 #Region "Buttons hovering"
 
+    ' Shared tooltip for the buttons
+    Private ReadOnly btnToolTip As New ToolTip
+
     ' Input button hovering help
     Private Sub Button1_MouseHover(sender As Object, e As System.EventArgs) Handles Button1.MouseHover
-        Dim BtnHelp As New ToolTip
+        Dim BtnHelp As ToolTip = Me.btnToolTip
         BtnHelp.SetToolTip(DirectCast(sender, Button), "Add new load case")
     End Sub
 
     Private Sub Button2_MouseHover(sender As Object, e As System.EventArgs) Handles Button2.MouseHover
-        Dim BtnHelp As New ToolTip
+        Dim BtnHelp As ToolTip = Me.btnToolTip
         BtnHelp.SetToolTip(DirectCast(sender, Button), "Delete current load case")
     End Sub
 
     Private Sub Button8_MouseHover(sender As Object, e As System.EventArgs) Handles Button8.MouseHover
-        Dim BtnHelp As New ToolTip
+        Dim BtnHelp As ToolTip = Me.btnToolTip
         BtnHelp.SetToolTip(DirectCast(sender, Button), "Assign Analysis Parameters to multiple load cases")
     End Sub
 
     Private Sub Button6_MouseHover(sender As Object, e As System.EventArgs) Handles Button6.MouseHover
-        Dim BtnHelp As New ToolTip
+        Dim BtnHelp As ToolTip = Me.btnToolTip
         BtnHelp.SetToolTip(DirectCast(sender, Button), "Copy selected values")
     End Sub
 
     Private Sub Button7_MouseHover(sender As Object, e As System.EventArgs) Handles Button7.MouseHover
-        Dim BtnHelp As New ToolTip
+        Dim BtnHelp As ToolTip = Me.btnToolTip
         BtnHelp.SetToolTip(DirectCast(sender, Button), "Copy all values")
     End Sub
 
     Private Sub Button5_MouseHover(sender As Object, e As System.EventArgs) Handles Button5.MouseHover
-        Dim BtnHelp As New ToolTip
+        Dim BtnHelp As ToolTip = Me.btnToolTip
         BtnHelp.SetToolTip(DirectCast(sender, Button), "Paste values")
     End Sub
 
+    Private Sub LoadCasesStrainPlaneForm_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
+        Me.btnToolTip.Dispose()
+    End Sub
+
     Private Sub Button4_MouseHover(sender As Object, e As System.EventArgs) Handles Button4.MouseHover
-        Dim BtnHelp As New ToolTip
+        Dim BtnHelp As ToolTip = Me.btnToolTip
         BtnHelp.SetToolTip(DirectCast(sender, Button), "Accept load cases and close")
     End Sub
 
@@ -445,6 +452,11 @@ Public Class LoadCasesStrainPlaneForm
                 parts.Add(cell)
             Next
             rowListStringParts.Add(parts)
+        Next
+
+        ' Cells of a later line beyond the first line's width are ignored
+        For Each tmpParts As List(Of String) In rowListStringParts
+            If tmpParts.Count > rowListStringParts(0).Count Then tmpParts.RemoveRange(rowListStringParts(0).Count, tmpParts.Count - rowListStringParts(0).Count)
         Next
 
         ' Paste clipboard
