@@ -23,12 +23,12 @@ Public Class ParserClass
     ' supportive functions
     Function toDbl(ByVal myNumber As String) As Double
         Dim Ris As Double = 0
-        ' Nothing, empty or malformed text is swallowed and returns 0, indistinguishable from a
-        ' real zero.
+        ' Nothing, empty or malformed text raises the parse exception to the caller.
         Try
             Ris = Double.Parse(myNumber, ni)
 
         Catch
+            Throw
         End Try
         toDbl = Ris
     End Function
