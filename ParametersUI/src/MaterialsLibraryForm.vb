@@ -13,8 +13,10 @@ Public Class MaterialsLibraryForm
     Public insertSelectedMaterials As Boolean = False
 
     Public Sub readMaterialList()
+        materialSets = New System.Collections.Generic.List(Of LibraryMaterialSet)
         Dim sr As New System.IO.StreamReader(MaterialsListFile)
         Dim isFound As Boolean = False
+        Try
         Do While Not sr.EndOfStream
             If Not isFound Then
                 If sr.ReadLine = "#START OF MATERIALS DEFINITION" Then
@@ -30,7 +32,9 @@ Public Class MaterialsLibraryForm
                 materialSets.Add(readMaterialList(sr))
             End If
         Loop
-        sr.Close()
+        Finally
+            sr.Close()
+        End Try
         For Each cs As LibraryMaterialSet In materialSets
             ' Conversion runs once, after the whole file is read. Units must be assigned before
             ' Load, since ChangeUnits reads Me.Units.
