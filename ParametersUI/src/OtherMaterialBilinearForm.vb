@@ -250,7 +250,9 @@ Public Class OtherMaterialBilinearForm
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                 ' The selected item is painted with the normal back color, so no selection
                 ' highlight is visible.
-                e.Graphics.FillRectangle(New SolidBrush(ListBox2.BackColor), e.Bounds)
+                Using backBrush As SolidBrush = New SolidBrush(ListBox2.BackColor)
+                    e.Graphics.FillRectangle(backBrush, e.Bounds)
+                End Using
             End If
 
             ' Draw the item's string in black.
@@ -380,6 +382,10 @@ Public Class OtherMaterialBilinearForm
         newOtherMaterial.CreateStressStrainCurve()
 
         Dim iSelected As Integer = ListBox1.SelectedIndex
+        Dim iMat As Integer = Me.allMaterialsList.IndexOf(currentOtherMaterial)
+        If iMat > -1 Then
+            Me.allMaterialsList(iMat) = newOtherMaterial
+        End If
         ' Removal happens before the new general material is added, and the selection then falls
         ' back to the same slot or the one before it.
         Me.OtherMaterialsBilinear.RemoveAt(iSelected)
