@@ -40,6 +40,8 @@ Public Class OtherMaterialGeneralForm
 
     Public vo As Section.UserViewOptions
 
+    Dim buttonToolTip As New ToolTip
+
 #Region " Constructors / Destructors"
 
     Public Sub New()
@@ -487,7 +489,9 @@ Public Class OtherMaterialGeneralForm
 
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
 
-                e.Graphics.FillRectangle(New SolidBrush(ListBox2.BackColor), e.Bounds)
+                Using backBrush As New SolidBrush(ListBox2.BackColor)
+                    e.Graphics.FillRectangle(backBrush, e.Bounds)
+                End Using
 
             End If
 
@@ -872,7 +876,7 @@ Public Class OtherMaterialGeneralForm
 
         For Each _row As String In rows
 
-            If CStr(_row(_row.Length - 1)) = "" Then
+            If _row.EndsWith(vbCr) Then
 
                 rows2.Add(_row.Remove(_row.Length - 1, 1))
 
@@ -904,7 +908,7 @@ Public Class OtherMaterialGeneralForm
 
         ' Example: a selection of 2 rows by 3 columns needs exactly 2 clipboard lines with 3
         ' tab-separated values each.
-        If DataGridView1.SelectedCells.Count > 0 AndAlso rows3.Count > 0 AndAlso maxRow - minRow + 1 = rows3.Count And maxColumn - minColumn + 1 = rows3(0).Count Then
+        If DataGridView1.SelectedCells.Count > 0 AndAlso rows3.Count > 0 AndAlso maxRow - minRow + 1 = rows3.Count AndAlso maxColumn - minColumn + 1 = rows3(0).Count Then
 
             Dim counterRow As Integer = minRow
 
@@ -1430,16 +1434,21 @@ Public Class OtherMaterialGeneralForm
 
 #Region " ToolTip controls"
 
+    Private Sub OtherMaterialGeneralForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+
+        buttonToolTip.Dispose()
+
+    End Sub
     Private Sub Button1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.MouseHover
 
-        Dim tp As New ToolTip
+        Dim tp As ToolTip = buttonToolTip
 
         tp.SetToolTip(CType(sender, Button), "Add new segment")
 
     End Sub
     Private Sub Button2_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.MouseHover
 
-        Dim tp As New ToolTip
+        Dim tp As ToolTip = buttonToolTip
 
         tp.SetToolTip(CType(sender, Button), "Delete selected segments")
 
@@ -1447,21 +1456,21 @@ Public Class OtherMaterialGeneralForm
 
     Private Sub Button10_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.MouseHover
 
-        Dim tp As New ToolTip
+        Dim tp As ToolTip = buttonToolTip
 
         tp.SetToolTip(CType(sender, Button), "Paste values")
 
     End Sub
     Private Sub Button9_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button9.MouseHover
 
-        Dim tp As New ToolTip
+        Dim tp As ToolTip = buttonToolTip
 
         tp.SetToolTip(CType(sender, Button), "Copy selected values")
 
     End Sub
     Private Sub Button11_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.MouseHover
 
-        Dim tp As New ToolTip
+        Dim tp As ToolTip = buttonToolTip
 
         tp.SetToolTip(CType(sender, Button), "Copy all values")
 
@@ -1469,14 +1478,14 @@ Public Class OtherMaterialGeneralForm
 
     Private Sub Button3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.MouseHover
 
-        Dim tp As New ToolTip
+        Dim tp As ToolTip = buttonToolTip
 
         tp.SetToolTip(CType(sender, Button), "Move Up")
 
     End Sub
     Private Sub Button4_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.MouseHover
 
-        Dim tp As New ToolTip
+        Dim tp As ToolTip = buttonToolTip
 
         tp.SetToolTip(CType(sender, Button), "Move Down")
 
