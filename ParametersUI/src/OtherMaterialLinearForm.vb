@@ -101,8 +101,8 @@ Public Class OtherMaterialLinearForm
     ''' negative-side inputs are disabled.
     ''' </summary>
     Private Sub CheckBox1_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox1.CheckedChanged
-        Me.TextBox5.Enabled = Not Me.CheckBox1.Checked
-        Me.TextBox3.Enabled = Not Me.CheckBox1.Checked
+        Me.TextBox5.Enabled = Not Me.CheckBox1.Checked And Me.CheckBox3.Checked
+        Me.TextBox3.Enabled = Not Me.CheckBox1.Checked And Me.CheckBox3.Checked
         Me.CheckBox2.Enabled = Not Me.CheckBox1.Checked
         Me.CheckBox3.Enabled = Not Me.CheckBox1.Checked
     End Sub
@@ -113,8 +113,8 @@ Public Class OtherMaterialLinearForm
     End Sub
 
     Private Sub CheckBox3_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox3.CheckedChanged
-        Me.TextBox5.Enabled = Me.CheckBox3.Checked
-        Me.TextBox3.Enabled = Me.CheckBox3.Checked
+        Me.TextBox5.Enabled = Me.CheckBox3.Checked And Not Me.CheckBox1.Checked
+        Me.TextBox3.Enabled = Me.CheckBox3.Checked And Not Me.CheckBox1.Checked
     End Sub
 
     Private Sub OtherMaterialsLinear_ListChanged(sender As Object, e As ListChangedEventArgs) Handles OtherMaterialsLinear.ListChanged
@@ -152,7 +152,7 @@ Public Class OtherMaterialLinearForm
         ' locked.
         GroupBox2.Enabled = OtherMaterialsLinear.Count > 0 And Not Locked
         Button2.Enabled = OtherMaterialsLinear.Count > 0 And Not Locked
-        Button5.Enabled = OtherMaterialsLinear.Count > 0 And Not Locked
+        Button5.Enabled = OtherMaterialsLinear.Count > 0 And Not Locked And Not ErrorProvider1.HasErrors
     End Sub
 
     Private Sub allMaterialsList_ListChanged(sender As Object, e As System.ComponentModel.ListChangedEventArgs) Handles allMaterialsList.ListChanged
@@ -202,7 +202,9 @@ Public Class OtherMaterialLinearForm
         If e.Index <> -1 Then
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                 ' A selected item is painted with the normal background so it looks unselected.
-                e.Graphics.FillRectangle(New SolidBrush(ListBox2.BackColor), e.Bounds)
+                Using backBrush As New SolidBrush(ListBox2.BackColor)
+                    e.Graphics.FillRectangle(backBrush, e.Bounds)
+                End Using
             End If
 
             Using brush = New SolidBrush(Color.Black)
@@ -320,7 +322,9 @@ Public Class OtherMaterialLinearForm
 
         mat1.CreateStressStrainCurve()
         Dim selind As Integer = Me.ListBox1.SelectedIndex
-        ' The material leaves only the linear list; allMaterialsList is not changed here.
+        ' The material leaves the linear list and is replaced by the general one in allMaterialsList.
+        Dim allIndex As Integer = allMaterialsList.FindIndexByProperty(TypeDescriptor.GetProperties(GetType(MaterialBaseClass))("NameUI"), mat.NameUI)
+        If allIndex > -1 Then allMaterialsList(allIndex) = mat1
         OtherMaterialsLinear.RemoveAt(selind)
         UpdateListBoxDataBindings()
         If selind < ListBox1.Items.Count Then
