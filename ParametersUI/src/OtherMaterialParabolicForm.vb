@@ -193,7 +193,7 @@ Public Class OtherMaterialParabolicForm
             'get Errors
             Me.GetErrors()
 
-            If e.PropertyDescriptor Is TypeDescriptor.GetProperties(GetType(BilinearMaterial))("NameUI") Then 'the name of the Parabollic material changed
+            If e.PropertyDescriptor Is TypeDescriptor.GetProperties(GetType(ParabolicMaterial))("NameUI") Then 'the name of the Parabollic material changed
                 'change the name of the material in analysisParameters
                 For Each anP As AnalysisParameters In Me.analysisParameters
                     ' The position in OtherMaterialsParabolic selects the slot in the parallel
@@ -285,7 +285,9 @@ Public Class OtherMaterialParabolicForm
         e.DrawBackground()
         If e.Index <> -1 Then
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
-                e.Graphics.FillRectangle(New SolidBrush(ListBox2.BackColor), e.Bounds)
+                Using backBrush As New SolidBrush(ListBox2.BackColor)
+                    e.Graphics.FillRectangle(backBrush, e.Bounds)
+                End Using
             End If
             Using brush As New SolidBrush(Color.Black)
                 e.Graphics.DrawString(ListBox2.GetItemText(ListBox2.Items(e.Index)), e.Font, brush, e.Bounds)
