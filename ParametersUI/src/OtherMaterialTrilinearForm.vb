@@ -286,7 +286,9 @@ Public Class OtherMaterialTrilinearForm
         If e.Index <> -1 Then
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                 ' A selected item's highlight is painted over with the normal background.
-                e.Graphics.FillRectangle(New SolidBrush(ListBox2.BackColor), e.Bounds)
+                Using backBrush As New SolidBrush(ListBox2.BackColor)
+                    e.Graphics.FillRectangle(backBrush, e.Bounds)
+                End Using
             End If
             Using brush As New SolidBrush(Color.Black)
                 e.Graphics.DrawString(ListBox2.GetItemText(ListBox2.Items(e.Index)), e.Font, brush, e.Bounds)
