@@ -27,6 +27,7 @@ Public Class RCRegulationForm
         End If
 
         If Regulation Is Nothing Then
+            Regulation = New RCC_None()
             ComboBox1.SelectedIndex = 0
         Else
             Select Case Regulation.Regulation
