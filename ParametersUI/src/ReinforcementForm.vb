@@ -125,7 +125,9 @@ Public Class ReinforcementForm
         If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
             ' Selected rows are painted with the normal back colour, so this list shows no
             ' selection highlight.
-            e.Graphics.FillRectangle(New SolidBrush(Me.ListBox2.BackColor), e.Bounds)
+            Using bgBrush As New SolidBrush(Me.ListBox2.BackColor)
+                e.Graphics.FillRectangle(bgBrush, e.Bounds)
+            End Using
         End If
 
         ' Draw the string
@@ -314,10 +316,10 @@ Public Class ReinforcementForm
                     ' Library materials are cloned so this section does not share instances with
                     ' the library.
                     Dim myMat As Parameters.ReinforcementMaterial = mat.Clone
-                    ' A name clash is checked only against reinforcement names in this section. A
+                    ' A name clash is checked against all material names in this section. A
                     ' clash gets a "-" suffix name.
-                    If Me.reinforcementList.FindIndexByProperty(ComponentModel.TypeDescriptor.GetProperties(GetType(Parameters.ReinforcementMaterial))("NameUI"), myMat.NameUI) > -1 Then
-                        myMat.NameUI = GeneralTools.Tools.FindNextAvailableName(otherNames, myMat.NameUI & "-")
+                    If Me.materialNames.Contains(myMat.NameUI) Then
+                        myMat.NameUI = GeneralTools.Tools.FindNextAvailableName(materialNames, myMat.NameUI & "-")
                     End If
                     insertedMaterialName = myMat.NameUI
                     Me.reinforcementList.Add(myMat)
@@ -330,8 +332,8 @@ Public Class ReinforcementForm
                         ' The row position is used as the index into reinfMats, so grid rows must
                         ' stay in the order of that list.
                         Dim myMat As Parameters.ReinforcementMaterial = reinfLibForm.currentList.reinfMats.Item(counter).Clone
-                        If Me.reinforcementList.FindIndexByProperty(ComponentModel.TypeDescriptor.GetProperties(GetType(Parameters.ReinforcementMaterial))("NameUI"), myMat.NameUI) > -1 Then
-                            myMat.NameUI = GeneralTools.Tools.FindNextAvailableName(otherNames, myMat.NameUI & "-")
+                        If Me.materialNames.Contains(myMat.NameUI) Then
+                            myMat.NameUI = GeneralTools.Tools.FindNextAvailableName(materialNames, myMat.NameUI & "-")
                         End If
                         insertedMaterialName = myMat.NameUI
                         Me.reinforcementList.Add(myMat)
