@@ -60,6 +60,8 @@ Public Class RCC_ACI_318_05
         ' clones of these. A new property must be copied here and compared in DeepEquals.
         Return New RCC_ACI_318_05 With {
             .Regulation = Regulation,
+            .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+            .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
             .AnalysisParams_ULS = AnalysisParams_ULS.Clone(),
             .AnalysisParams_SLS = AnalysisParams_SLS.Clone(),
             .StirrupType = StirrupType,
