@@ -60,6 +60,8 @@ Public Class RCC_CSA_A233_19
         ' clones of these. A new property must be copied here and compared in DeepEquals.
         Return New RCC_CSA_A233_19 With {
             .Regulation = Regulation,
+            .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+            .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
             .AnalysisParams_ULS = AnalysisParams_ULS.Clone(),
             .AnalysisParams_SLS = AnalysisParams_SLS.Clone(),
             .StirrupType = StirrupType,
