@@ -22,6 +22,8 @@ Public Class RCC_BS_8110_97
         ' be copied here and compared in DeepEquals.
         Return New RCC_BS_8110_97 With {
             .Regulation = Regulation,
+            .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+            .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
             .AnalysisParams_ULS = AnalysisParams_ULS.Clone(),
             .AnalysisParams_SLS = AnalysisParams_SLS.Clone(),
             .ReinforcementRatioLimitsType = ReinforcementRatioLimitsType,
