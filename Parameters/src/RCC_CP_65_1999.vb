@@ -22,6 +22,8 @@ Public Class RCC_CP_65_1999
         ' be copied here and compared in DeepEquals.
         Return New RCC_CP_65_1999 With {
             .Regulation = Regulation,
+            .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+            .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
             .AnalysisParams_ULS = AnalysisParams_ULS.Clone(),
             .AnalysisParams_SLS = AnalysisParams_SLS.Clone(),
             .ReinforcementRatioLimitsType = ReinforcementRatioLimitsType,
