@@ -42,6 +42,8 @@ Public Class RCC_NZS_3101_06
         ' must be added here and to DeepEquals.
         Return New RCC_NZS_3101_06 With {
             .Regulation = Regulation,
+            .ConcreteList = New List(Of ConcreteMaterial)(ConcreteList),
+            .ReinforcementList = New List(Of ReinforcementMaterial)(ReinforcementList),
             .AnalysisParams_ULS = AnalysisParams_ULS.Clone(),
             .AnalysisParams_SLS = AnalysisParams_SLS.Clone(),
             .DuctilityClass = DuctilityClass,
