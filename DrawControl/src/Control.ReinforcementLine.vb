@@ -29,7 +29,7 @@ Partial Public Class Control
                 Dim rebLine As ReinforcementLine = CType(FigureBeingModified, ReinforcementLine)
                 rebLine.Units = Section.Units.Clone()
 
-                Dim dist As Double = DistanceBetweenPoints(rebLine.Point1, rebLine.Point2)
+                Dim dist As Double = DistanceBetweenPoints(Point1, Point2)
                 If dist < GeometricParameters.ZeroDist Then
                     MessageBox.Show("Starting and ending points are coincident!", "Action needed", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     e.Cancel = True
