@@ -110,7 +110,7 @@ Partial Public Class Control
                 Dim circle = CType(FigureBeingModified, ReinforcementCircle)
                 circle.Units = Section.Units.Clone
 
-                If Geometry.Tools.DistanceBetweenPoints(circle.PointCenter, circle.PointOther) < ZeroDist Then
+                If Geometry.Tools.DistanceBetweenPoints(Point1, Point2) < ZeroDist Then
                     MessageBox.Show("Radius cannot be zero!", "Action needed", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     e.Cancel = True
                     ' A failed check restores a fresh clone of the initial figure into its slot in
