@@ -24,6 +24,7 @@ Public Class TPolygon
         End Get
         Set(value As Double)
             _h = value
+            RefillPoints(Points, AddressOf FillPoints, 0, 1, 8)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -38,6 +39,7 @@ Public Class TPolygon
         End Get
         Set(value As Double)
             _b = value
+            RefillPoints(Points, AddressOf FillPoints, 0, 1, 8)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -52,6 +54,7 @@ Public Class TPolygon
         End Get
         Set(value As Double)
             _tf = value
+            RefillPoints(Points, AddressOf FillPoints, 0, 1, 8)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -66,6 +69,7 @@ Public Class TPolygon
         End Get
         Set(value As Double)
             _tw = value
+            RefillPoints(Points, AddressOf FillPoints, 0, 1, 8)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -80,6 +84,7 @@ Public Class TPolygon
         End Get
         Set(value As Double)
             _r = value
+            RefillPoints(Points, AddressOf FillPoints, 0, 1, 8)
             CreateSegmentsAndPolygons()
         End Set
     End Property
