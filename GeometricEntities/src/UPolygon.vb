@@ -23,9 +23,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _h
         End Get
         Set(ByVal value As Double)
-            ' Rebuilds segments from the existing Points; the points are not recomputed from
-            ' the new value. The other dimension setters behave the same way.
-            _h = value : CreateSegmentsAndPolygons()
+            _h = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property b() As Double
@@ -33,7 +31,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _b
         End Get
         Set(ByVal value As Double)
-            _b = value : CreateSegmentsAndPolygons()
+            _b = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property tf() As Double
@@ -41,7 +39,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _tf
         End Get
         Set(ByVal value As Double)
-            _tf = value : CreateSegmentsAndPolygons()
+            _tf = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property tw() As Double
@@ -49,7 +47,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _tw
         End Get
         Set(ByVal value As Double)
-            _tw = value : CreateSegmentsAndPolygons()
+            _tw = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property r() As Double
@@ -57,7 +55,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _r
         End Get
         Set(ByVal value As Double)
-            _r = value : CreateSegmentsAndPolygons()
+            _r = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property CardinalPointGlobal() As Geometry.Point
