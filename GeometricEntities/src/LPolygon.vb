@@ -10,16 +10,13 @@ Public Class LPolygon
 
 
     Private _h As Double
-    ''' <summary>
-    ''' Like b, t and r, this setter rebuilds segments from the existing Points. Only FillPoints
-    ''' fills Points, so the outline coordinates stay as they were.
-    ''' </summary>
     Public Property h As Double
         Get
             Return _h
         End Get
         Set(value As Double)
             _h = value
+            RefillPoints(Points, Sub() FillPoints(), 0, 1, 2)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -30,6 +27,7 @@ Public Class LPolygon
         End Get
         Set(value As Double)
             _b = value
+            RefillPoints(Points, Sub() FillPoints(), 0, 1, 2)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -40,6 +38,7 @@ Public Class LPolygon
         End Get
         Set(value As Double)
             _t = value
+            RefillPoints(Points, Sub() FillPoints(), 0, 1, 2)
             CreateSegmentsAndPolygons()
         End Set
     End Property
@@ -50,6 +49,7 @@ Public Class LPolygon
         End Get
         Set(value As Double)
             _r = value
+            RefillPoints(Points, Sub() FillPoints(), 0, 1, 2)
             CreateSegmentsAndPolygons()
         End Set
     End Property
