@@ -276,9 +276,9 @@ Imports Geometry
                     End If
                 Else
                     .AddArc(New RectangleF(r(5), New SizeF(CSng(2 * radius1), CSng(2 * radius1))), CSng(-s1.theta1), CSng(-s1.TotalAngle))
-                    ' Two full circles in one figure. Under the path's default alternate fill mode
-                    ' the inner circle stays unfilled.
-                    If radius2 > 0 Then .AddArc(New RectangleF(r(6), New SizeF(CSng(2 * radius2), CSng(2 * radius2))), CSng(-s2.theta1 - s2.TotalAngle), CSng(s2.TotalAngle))
+                    ' Two full circles, each its own figure. Under the path's default alternate fill
+                    ' mode the inner circle stays unfilled.
+                    If radius2 > 0 Then .StartFigure() : .AddArc(New RectangleF(r(6), New SizeF(CSng(2 * radius2), CSng(2 * radius2))), CSng(-s2.theta1 - s2.TotalAngle), CSng(s2.TotalAngle))
                 End If
                 .CloseFigure()
             End With
