@@ -427,6 +427,10 @@ Public Class LoadCasesInteractionForm
             Next
             allValuesList.Add(cells)
         Next
+        ' Cells of a later line beyond the first line's width are ignored
+        For Each cells As List(Of String) In allValuesList
+            If cells.Count > allValuesList(0).Count Then cells.RemoveRange(allValuesList(0).Count, cells.Count - allValuesList(0).Count)
+        Next
 
         ' In-place paste needs the clipboard block to match the selection size exactly. For
         ' example, 2 rows by 3 columns selected needs 2 lines of 3 tab-separated values. Only the
