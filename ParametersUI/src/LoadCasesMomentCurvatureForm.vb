@@ -460,6 +460,10 @@ Public Class LoadCasesMomentCurvatureForm
             Next
             clipboardValues.Add(rowValues)
         Next
+        ' Cells of a later line beyond the first line's width are ignored.
+        For Each rowValues As List(Of String) In clipboardValues
+            If rowValues.Count > clipboardValues(0).Count Then rowValues.RemoveRange(clipboardValues(0).Count, rowValues.Count - clipboardValues(0).Count)
+        Next
 
         ' Values overwrite the selection only when the block has exactly its size, e.g. a 2 x 3
         ' selection needs 2 lines of 3 tab-separated values. The width is taken from the first
