@@ -387,6 +387,10 @@ Public Class LoadCasesNMMForm
             Next
             values.Add(valuesList)
         Next
+        'cells of a later line beyond the first line's width are ignored
+        For Each valuesList As List(Of String) In values
+            If valuesList.Count > values(0).Count Then valuesList.RemoveRange(values(0).Count, valuesList.Count - values(0).Count)
+        Next
 
         'paste if  
         'A) there is a multi-cell selection in the DGV and
