@@ -211,7 +211,7 @@ Public Class OtherMaterialTrilinearForm
 
             ' Analysis parameter entries are linked to materials by name, so a rename must be
             ' written into every parameter set.
-            If e.PropertyDescriptor Is TypeDescriptor.GetProperties(GetType(BilinearMaterial))("NameUI") Then
+            If e.PropertyDescriptor Is TypeDescriptor.GetProperties(GetType(TrilinearMaterial))("NameUI") Then
                 For Each anP As AnalysisParameters In analysisParameters
                     ' The map is indexed by position in OtherMaterialsTrilinear and was built from
                     ' analysisParameters(0) only. Every parameter set is assumed to hold its
