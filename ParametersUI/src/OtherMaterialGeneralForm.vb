@@ -388,7 +388,7 @@ Public Class OtherMaterialGeneralForm
 
             ' On a name change, the matching entry in every AnalysisParameters is renamed through
             ' the stored index.
-            If e.PropertyDescriptor Is TypeDescriptor.GetProperties(GetType(BilinearMaterial))("NameUI") Then
+            If e.PropertyDescriptor Is TypeDescriptor.GetProperties(GetType(OtherMaterial))("NameUI") Then
 
                 For Each aP As Parameters.AnalysisParameters In analysisParameters
 
