@@ -46,6 +46,13 @@ Public Class ParametersTests
     End Sub
 
     <Fact>
+    Public Sub RegulationCloneKeepsTheMaterialLists()
+        Dim code As New RCC_UBC97
+        code.ConcreteList.Add(New ConcreteMaterial With {.units = New Units, .NameUI = "Concrete 1", .fc = 30})
+        Assert.True(code.Clone().DeepEquals(code))
+    End Sub
+
+    <Fact>
     Public Sub ApplyDefaultValuesFollowsCodeAndStrength()
         Dim code As New RCC_EUROCODE_2_2004
         Dim uls As New ANP_EUROCODE_2_2004("ULS", code)
