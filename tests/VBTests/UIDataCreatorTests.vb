@@ -75,4 +75,16 @@ Public Class UIDataCreatorTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ModelDataCreatorKeepsTheCallersBackground()
+        Dim s As New Section.Section
+        Dim path = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".jpg")
+        Try
+            Call New UIDataCreator.ModelDataCreator(s).Model(False, True, False, path, 400, 300)
+            Assert.Equal(Color.LightCyan, s.UserViewOptions.BackgroundColor1)
+        Finally
+            If IO.File.Exists(path) Then IO.File.Delete(path)
+        End Try
+    End Sub
+
 End Class
