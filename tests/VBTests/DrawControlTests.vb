@@ -68,6 +68,22 @@ Public Class DrawControlTests
     End Sub
 
     <Fact>
+    Public Sub DonutSegmentEditedWithItsSecondPointFixedKeepsOneOuterRadius()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            Dim donut As New DoubleArcPolygon(New P(0, 0), New P(10, 0), New P(0, 10), New P(20, 0), New P(0, 20), DoubleArcPolygon.ArcDirection.CounterClockwise) With {.MaterialIndexProperty = -1}
+            ctl.Section.GeometricData.Figures.Add(donut)
+            ctl.ShowPropertiesForPolygon(0)
+            Dim frm = Application.OpenForms.OfType(Of DrawControl.DoubleArcForm)().Single()
+            CType(frm.Controls.Find("CheckBox2", True)(0), CheckBox).Checked = True
+            frm.Controls.Find("TextBox6", True)(0).Text = "5" ' second point moved to radius 5
+            CType(frm.Controls.Find("ButtonOK", True)(0), Button).PerformClick()
+
+            Assert.Equal(20, Geometry.Tools.DistanceBetweenPoints(donut.DoubleArcCenter, donut.DoubleArcPointD), 6)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FullZoomWithoutResultsFramesTheFigures()
         Using host As New Form With {.ClientSize = New Size(400, 400)}
             Dim ctl = ShownControl(host)
