@@ -84,6 +84,25 @@ Public Class DrawControlTests
     End Sub
 
     <Fact>
+    Public Sub RightClickWhilePickingADimensionLineEndsThePickWithoutMovingIt()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            ctl.Flags.InsertCustomDimensionLine_Linear = True
+            ctl.ClickAt(-100, 0) : ctl.ClickAt(100, 0) : ctl.ClickAt(0, 50)
+            Dim dimLine = ctl.Section.GeometricData.DimensionLines.Single()
+            Dim placed = dimLine.extendDistance
+            ctl.Flags.ModifyDimLine = True
+            ctl.MoveCursorTo(0, 50)
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, {New MouseEventArgs(MouseButtons.Right, 1, 200, 150, 0)})
+            ctl.MoveCursorTo(0, 120)
+            ctl.Refresh()
+
+            Assert.Equal(placed, dimLine.extendDistance)
+            Assert.False(ctl.Flags.ModifyDimLine)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FullZoomWithoutResultsFramesTheFigures()
         Using host As New Form With {.ClientSize = New Size(400, 400)}
             Dim ctl = ShownControl(host)
