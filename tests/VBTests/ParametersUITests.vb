@@ -106,6 +106,24 @@ Public Class ParametersUITests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub LibraryConcreteNamedLikeAnotherMaterialIsRenamed()
+        Dim us As New Units
+        us.Set_US_Units()
+        Dim steel As New ReinforcementMaterial With {.units = us.Clone, .NameUI = "Conc3000/NW"}
+        Using frm = NewConcreteForm(us, steel)
+            frm.Show()
+            Using Answer({frm}, Sub(f)
+                                    Ctl(Of ComboBox)(f, "ComboBox1").SelectedIndex = 5
+                                    Ctl(Of Button)(f, "Button1").PerformClick()
+                                End Sub)
+                Ctl(Of Button)(frm, "Button6").PerformClick()
+            End Using
+            Dim names = frm.allMaterialsList.Select(Function(m) m.NameUI).ToList()
+            Assert.Equal(names.Count, names.Distinct().Count())
+        End Using
+    End Sub
+
     ''' <summary>
     ''' The sets ULS, SLS and Set A of code, with the code's default values.
     ''' </summary>
@@ -175,6 +193,58 @@ Public Class ParametersUITests
             Ctl(Of Button)(frm, "Button5").PerformClick() ' Paste
         End Using
         Assert.Equal({0.001, 0.002}, cases.Select(Function(lc) lc.e0).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub PastedLineWithExtraCellsIgnoresThem()
+        Dim code As New RCC_EUROCODE_2_2004
+        Dim cases As New SortableBindingList(Of LoadCaseStrainPlane)
+        Using frm As New LoadCasesStrainPlaneForm With {.Units = New Units, .LoadCases = cases,
+                .AnalysisParams = New SortableBindingList(Of AnalysisParameters) From {New ANP_EUROCODE_2_2004("ULS", code)}}
+            frm.Show()
+            Clipboard.SetText("LC1" & vbTab & "0.001" & vbTab & "0.5" & vbTab & "0.2" & vbTab & "ULS" & vbCrLf &
+                              "LC2" & vbTab & "0.002" & vbTab & "0.5" & vbTab & "0.2" & vbTab & "ULS" & vbTab & "x" & vbCrLf)
+            Ctl(Of Button)(frm, "Button5").PerformClick() ' Paste
+        End Using
+        Assert.Equal({0.001, 0.002}, cases.Select(Function(lc) lc.e0).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub PastedEmptyLineLeavesItsCellAsItWas()
+        Dim code As New RCC_EUROCODE_2_2004
+        Dim cases As New SortableBindingList(Of LoadCaseMomentCurvature) From {
+            New LoadCaseMomentCurvature With {.Name = "LC1", .AnalysisParamsName = "ULS", .CustomAngle = 10},
+            New LoadCaseMomentCurvature With {.Name = "LC2", .AnalysisParamsName = "ULS", .CustomAngle = 20}}
+        Using frm As New LoadCasesMomentCurvatureForm With {.Units = New Units, .axesConvention = New GeneralTools.AxesConvention, .LoadCases = cases,
+                .AnalysisParams = New SortableBindingList(Of AnalysisParameters) From {New ANP_EUROCODE_2_2004("ULS", code)}}
+            frm.Show()
+            Dim grid = Ctl(Of DataGridView)(frm, "LoadCasesDataGridView")
+            grid.ClearSelection()
+            grid(2, 0).Selected = True
+            grid(2, 1).Selected = True
+            Clipboard.SetText("30" & vbLf & vbLf) ' LF line ends, second line empty
+            Ctl(Of Button)(frm, "Button5").PerformClick() ' Paste
+        End Using
+        Assert.Equal({30.0, 20.0}, cases.Select(Function(lc) lc.CustomAngle).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub PastingEmptyClipboardSaysSelectionIsInvalid()
+        Dim code As New RCC_EUROCODE_2_2004
+        Dim cases As New SortableBindingList(Of LoadCaseInteraction) From {New LoadCaseInteraction With {.Name = "LC1", .AnalysisParamsName = "ULS"}}
+        Using frm As New LoadCasesInteractionForm With {.Units = New Units, .axesConvention = New GeneralTools.AxesConvention, .LoadCases = cases,
+                .AnalysisParams = New SortableBindingList(Of AnalysisParameters) From {New ANP_EUROCODE_2_2004("ULS", code)}}
+            frm.Show()
+            Clipboard.Clear()
+            Dim boxes As New List(Of String)
+            Using Answer({frm}, Sub(f)
+                                    boxes.Add(f.Text)
+                                    Click(f, DialogResult.OK)
+                                End Sub)
+                Ctl(Of Button)(frm, "Button5").PerformClick() ' Paste
+            End Using
+            Assert.Equal({"Invalid selection"}, boxes.ToArray())
+        End Using
     End Sub
 
     <Fact>
