@@ -42,6 +42,25 @@ Public Class MainModelTests
     End Sub
 
     <Fact>
+    Public Sub GeneralMaterialPastesExcelTextIntoSelectedCells()
+        Using f As New MainProgram.MainForm()
+            Dim data = f.Section.ParametersData.Clone
+            Using dlg = f.ModelDialog("General", data, New List(Of IFigure))
+                dlg.Show()
+                Dim button = Function(name As String) DirectCast(dlg.Controls.Find(name, True)(0), Button)
+                button("Button5").PerformClick() ' new material
+                button("Button1").PerformClick() ' one segment
+                Dim grid = DirectCast(dlg.Controls.Find("DataGridView1", True)(0), DataGridView)
+                grid.ClearSelection()
+                grid(0, 0).Selected = True
+                Clipboard.SetText("Quadratic" & vbCrLf) ' as Excel copies a cell
+                button("Button10").PerformClick() ' paste
+                Assert.Equal(Parameters.Material_Segment.SegmentType.Quadratic, data.Materials.MaterialsGeneral.Single.Segments.Single.Type)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GeneralMaterialChecksFollowEachCellEditAndTheDialogCloses()
         Using f As New MainProgram.MainForm()
             Dim data = f.Section.ParametersData.Clone
