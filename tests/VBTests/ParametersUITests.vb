@@ -124,6 +124,26 @@ Public Class ParametersUITests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MaterialsLibraryReadsEachSetOnceAndRefusesAMalformedNumber()
+        Dim file = IO.Path.GetTempFileName()
+        Dim lines = {"#START OF MATERIALS DEFINITION", "#MATERIAL LIST:Metals", "Aluminium" & vbTab & "1" & vbTab & "Metric",
+                     "true" & vbTab & "true" & vbTab & "true" & vbTab & "69" & vbTab & "0.0035" & vbTab & "69" & vbTab & "-0.0035", "#END OF MATERIAL LIST"}
+        Try
+            IO.File.WriteAllLines(file, lines)
+            Using frm As New MaterialsLibraryForm With {.Units = New Units, .MaterialsListFile = file}
+                frm.readMaterialList()
+                frm.readMaterialList()
+                Assert.Single(frm.materialSets)
+                lines(3) = lines(3).Replace("69" & vbTab & "0.0035", "x69" & vbTab & "0.0035")
+                IO.File.WriteAllLines(file, lines)
+                Assert.ThrowsAny(Of FormatException)(Sub() frm.readMaterialList())
+            End Using
+        Finally
+            IO.File.Delete(file)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' The sets ULS, SLS and Set A of code, with the code's default values.
     ''' </summary>
