@@ -14,6 +14,8 @@ Partial Public Class Control
 
 #Region "Fields"
 
+    Private Shared ReadOnly reinfDimLineFont As New Font("Arial", 9.0F)
+
 #End Region 'Fields
 #Region "Events"
 
@@ -27,7 +29,7 @@ Partial Public Class Control
                 Dim rebLine As ReinforcementLine = CType(FigureBeingModified, ReinforcementLine)
                 rebLine.Units = Section.Units.Clone()
 
-                Dim dist As Double = DistanceBetweenPoints(rebLine.Point1, rebLine.Point2)
+                Dim dist As Double = DistanceBetweenPoints(Point1, Point2)
                 If dist < GeometricParameters.ZeroDist Then
                     MessageBox.Show("Starting and ending points are coincident!", "Action needed", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     e.Cancel = True
@@ -334,7 +336,7 @@ Partial Public Class Control
                                 Color.Orange, Color.OrangeRed,
                                 Color.Orange, Color.OrangeRed,
                                 1.0,
-                                New Font("Arial", 9.0F),
+                                reinfDimLineFont,
                                 3, DimensionLine.DimensionLineType.Linear,
                                 DimensionLine.TextPlacement.OverDimLine,
                                 DimensionLine.TextRotation.AlwaysHorizontal,
@@ -355,7 +357,7 @@ Partial Public Class Control
                                 Color.Orange, Color.OrangeRed,
                                 Color.Orange, Color.OrangeRed,
                                 1.0,
-                                New Font("Arial", 9.0F),
+                                reinfDimLineFont,
                                 3, DimensionLine.DimensionLineType.Linear,
                                 DimensionLine.TextPlacement.OverDimLine,
                                 DimensionLine.TextRotation.AlwaysHorizontal,
@@ -373,7 +375,7 @@ Partial Public Class Control
                                     Color.Orange, Color.OrangeRed,
                                     Color.Orange, Color.OrangeRed,
                                     1.0,
-                                    New Font("Arial", 9.0F),
+                                    reinfDimLineFont,
                                     3, DimensionLine.DimensionLineType.Linear,
                                     DimensionLine.TextPlacement.OverDimLine,
                                     DimensionLine.TextRotation.AlwaysHorizontal,
@@ -402,7 +404,7 @@ Partial Public Class Control
                                 Color.Orange, Color.OrangeRed,
                                 Color.Orange, Color.OrangeRed,
                                 1.0,
-                                New Font("Arial", 9.0F),
+                                reinfDimLineFont,
                                 3, DimensionLine.DimensionLineType.Linear,
                                 DimensionLine.TextPlacement.OverDimLine,
                                 DimensionLine.TextRotation.AlwaysHorizontal,
@@ -420,7 +422,7 @@ Partial Public Class Control
                                 Color.Orange, Color.OrangeRed,
                                 Color.Orange, Color.OrangeRed,
                                 1.0,
-                                New Font("Arial", 9.0F),
+                                reinfDimLineFont,
                                 3, DimensionLine.DimensionLineType.Linear,
                                 DimensionLine.TextPlacement.OverDimLine,
                                 DimensionLine.TextRotation.AlwaysHorizontal,
@@ -437,7 +439,7 @@ Partial Public Class Control
                                     Color.Orange, Color.OrangeRed,
                                     Color.Orange, Color.OrangeRed,
                                     1.0,
-                                    New Font("Arial", 9.0F),
+                                    reinfDimLineFont,
                                     3, DimensionLine.DimensionLineType.Linear,
                                     DimensionLine.TextPlacement.OverDimLine,
                                     DimensionLine.TextRotation.AlwaysHorizontal,
@@ -501,7 +503,7 @@ Partial Public Class Control
                             Color.Orange, Color.OrangeRed,
                             Color.Orange, Color.OrangeRed,
                             1.0,
-                            New Font("Arial", 9.0F),
+                            reinfDimLineFont,
                             3, DimensionLine.DimensionLineType.Linear,
                             DimensionLine.TextPlacement.OverDimLine,
                             DimensionLine.TextRotation.AlwaysHorizontal,
@@ -510,6 +512,7 @@ Partial Public Class Control
                         d.Draw(g, 0.0)
                     End If
                 End If
+                dPen.Dispose()
             End If
         End With
 

@@ -23,9 +23,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _h
         End Get
         Set(ByVal value As Double)
-            ' Rebuilds segments from the existing Points; the points are not recomputed from
-            ' the new value. The other dimension setters behave the same way.
-            _h = value : CreateSegmentsAndPolygons()
+            _h = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property b() As Double
@@ -33,7 +31,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _b
         End Get
         Set(ByVal value As Double)
-            _b = value : CreateSegmentsAndPolygons()
+            _b = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property tf() As Double
@@ -41,7 +39,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _tf
         End Get
         Set(ByVal value As Double)
-            _tf = value : CreateSegmentsAndPolygons()
+            _tf = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property tw() As Double
@@ -49,7 +47,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _tw
         End Get
         Set(ByVal value As Double)
-            _tw = value : CreateSegmentsAndPolygons()
+            _tw = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property r() As Double
@@ -57,7 +55,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             Return _r
         End Get
         Set(ByVal value As Double)
-            _r = value : CreateSegmentsAndPolygons()
+            _r = value : RefillPoints(Points, AddressOf FillPoints, 0, 2, 3) : CreateSegmentsAndPolygons()
         End Set
     End Property
     Public Property CardinalPointGlobal() As Geometry.Point
@@ -318,7 +316,7 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
         ' 18 entries.
         Try
             Dim limits(2) As PointF
-            Dim path As New GraphicsPath
+            Using path As New GraphicsPath
             With path
                 ' Outline order is 1-2-3-4-9, first arc, 15-16, second arc, 13-7-8. With r = 0
                 ' the arcs are skipped and the lines meet at the sharp inner corners.
@@ -398,11 +396,11 @@ Public Class UPolygon : Inherits GeometricEntities.IFigure
             ' The path already holds device coordinates from TransformPoints, so the world
             ' transform is cleared to keep it from being applied twice; Restore puts it back.
             g.ResetTransform()
-            ' The fill is painted after the outline, so it covers the inner half of the
-            ' stroke.
-            g.DrawPath(Pen, path)
+            ' The fill is painted before the outline, so the whole stroke stays visible.
             g.FillPath(Brush, path)
+            g.DrawPath(Pen, path)
             g.Restore(gs)
+            End Using
         Catch
         End Try
 

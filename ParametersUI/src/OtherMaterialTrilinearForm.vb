@@ -211,7 +211,7 @@ Public Class OtherMaterialTrilinearForm
 
             ' Analysis parameter entries are linked to materials by name, so a rename must be
             ' written into every parameter set.
-            If e.PropertyDescriptor Is TypeDescriptor.GetProperties(GetType(BilinearMaterial))("NameUI") Then
+            If e.PropertyDescriptor Is TypeDescriptor.GetProperties(GetType(TrilinearMaterial))("NameUI") Then
                 For Each anP As AnalysisParameters In analysisParameters
                     ' The map is indexed by position in OtherMaterialsTrilinear and was built from
                     ' analysisParameters(0) only. Every parameter set is assumed to hold its
@@ -286,7 +286,9 @@ Public Class OtherMaterialTrilinearForm
         If e.Index <> -1 Then
             If (e.State And DrawItemState.Selected) = DrawItemState.Selected Then
                 ' A selected item's highlight is painted over with the normal background.
-                e.Graphics.FillRectangle(New SolidBrush(ListBox2.BackColor), e.Bounds)
+                Using backBrush As New SolidBrush(ListBox2.BackColor)
+                    e.Graphics.FillRectangle(backBrush, e.Bounds)
+                End Using
             End If
             Using brush As New SolidBrush(Color.Black)
                 e.Graphics.DrawString(ListBox2.GetItemText(ListBox2.Items(e.Index)), e.Font, brush, e.Bounds)

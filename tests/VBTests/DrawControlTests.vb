@@ -68,6 +68,41 @@ Public Class DrawControlTests
     End Sub
 
     <Fact>
+    Public Sub DonutSegmentEditedWithItsSecondPointFixedKeepsOneOuterRadius()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            Dim donut As New DoubleArcPolygon(New P(0, 0), New P(10, 0), New P(0, 10), New P(20, 0), New P(0, 20), DoubleArcPolygon.ArcDirection.CounterClockwise) With {.MaterialIndexProperty = -1}
+            ctl.Section.GeometricData.Figures.Add(donut)
+            ctl.ShowPropertiesForPolygon(0)
+            Dim frm = Application.OpenForms.OfType(Of DrawControl.DoubleArcForm)().Single()
+            CType(frm.Controls.Find("CheckBox2", True)(0), CheckBox).Checked = True
+            frm.Controls.Find("TextBox6", True)(0).Text = "5" ' second point moved to radius 5
+            CType(frm.Controls.Find("ButtonOK", True)(0), Button).PerformClick()
+
+            Assert.Equal(20, Geometry.Tools.DistanceBetweenPoints(donut.DoubleArcCenter, donut.DoubleArcPointD), 6)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RightClickWhilePickingADimensionLineEndsThePickWithoutMovingIt()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            ctl.Flags.InsertCustomDimensionLine_Linear = True
+            ctl.ClickAt(-100, 0) : ctl.ClickAt(100, 0) : ctl.ClickAt(0, 50)
+            Dim dimLine = ctl.Section.GeometricData.DimensionLines.Single()
+            Dim placed = dimLine.extendDistance
+            ctl.Flags.ModifyDimLine = True
+            ctl.MoveCursorTo(0, 50)
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ctl, {New MouseEventArgs(MouseButtons.Right, 1, 200, 150, 0)})
+            ctl.MoveCursorTo(0, 120)
+            ctl.Refresh()
+
+            Assert.Equal(placed, dimLine.extendDistance)
+            Assert.False(ctl.Flags.ModifyDimLine)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FullZoomWithoutResultsFramesTheFigures()
         Using host As New Form With {.ClientSize = New Size(400, 400)}
             Dim ctl = ShownControl(host)
