@@ -36,33 +36,27 @@ Public Class LoadCasesInteractionForm
     End Property
 
     Private Sub Button1_MouseHover(sender As Object, e As EventArgs) Handles Button1.MouseHover
-        Dim toolTip1 As ToolTip = buttonsToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Add new load case")
+        buttonsToolTip.SetToolTip(CType(sender, Button), "Add new load case")
     End Sub
 
     Private Sub Button2_MouseHover(sender As Object, e As EventArgs) Handles Button2.MouseHover
-        Dim toolTip1 As ToolTip = buttonsToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Delete current load case")
+        buttonsToolTip.SetToolTip(CType(sender, Button), "Delete current load case")
     End Sub
 
     Private Sub Button8_MouseHover(sender As Object, e As EventArgs) Handles Button8.MouseHover
-        Dim toolTip1 As ToolTip = buttonsToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Assign Analysis Parameters to multiple load cases")
+        buttonsToolTip.SetToolTip(CType(sender, Button), "Assign Analysis Parameters to multiple load cases")
     End Sub
 
     Private Sub Button6_MouseHover(sender As Object, e As EventArgs) Handles Button6.MouseHover
-        Dim toolTip1 As ToolTip = buttonsToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Copy selected values")
+        buttonsToolTip.SetToolTip(CType(sender, Button), "Copy selected values")
     End Sub
 
     Private Sub Button7_MouseHover(sender As Object, e As EventArgs) Handles Button7.MouseHover
-        Dim toolTip1 As ToolTip = buttonsToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Copy all values")
+        buttonsToolTip.SetToolTip(CType(sender, Button), "Copy all values")
     End Sub
 
     Private Sub Button5_MouseHover(sender As Object, e As EventArgs) Handles Button5.MouseHover
-        Dim toolTip1 As ToolTip = buttonsToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Paste values")
+        buttonsToolTip.SetToolTip(CType(sender, Button), "Paste values")
     End Sub
 
     Private Sub LoadCasesInteractionForm_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed

@@ -29,33 +29,27 @@ Public Class LoadCasesMomentCurvatureForm
 
 #Region "form mouse Hovering Events"
     Private Sub Button1_MouseHover(sender As Object, e As EventArgs) Handles Button1.MouseHover
-        Dim toolTip1 = hoverToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Add new load case")
+        hoverToolTip.SetToolTip(CType(sender, Button), "Add new load case")
     End Sub
 
     Private Sub Button2_MouseHover(sender As Object, e As EventArgs) Handles Button2.MouseHover
-        Dim toolTip1 = hoverToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Delete current load case")
+        hoverToolTip.SetToolTip(CType(sender, Button), "Delete current load case")
     End Sub
 
     Private Sub Button8_MouseHover(sender As Object, e As EventArgs) Handles Button8.MouseHover
-        Dim toolTip1 = hoverToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Assign Analysis Parameters to multiple load cases")
+        hoverToolTip.SetToolTip(CType(sender, Button), "Assign Analysis Parameters to multiple load cases")
     End Sub
 
     Private Sub Button6_MouseHover(sender As Object, e As EventArgs) Handles Button6.MouseHover
-        Dim toolTip1 = hoverToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Copy selected values")
+        hoverToolTip.SetToolTip(CType(sender, Button), "Copy selected values")
     End Sub
 
     Private Sub Button7_MouseHover(sender As Object, e As EventArgs) Handles Button7.MouseHover
-        Dim toolTip1 = hoverToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Copy all values")
+        hoverToolTip.SetToolTip(CType(sender, Button), "Copy all values")
     End Sub
 
     Private Sub Button5_MouseHover(sender As Object, e As EventArgs) Handles Button5.MouseHover
-        Dim toolTip1 = hoverToolTip
-        toolTip1.SetToolTip(CType(sender, Button), "Paste values")
+        hoverToolTip.SetToolTip(CType(sender, Button), "Paste values")
     End Sub
 #End Region
 

@@ -64,28 +64,22 @@ Public Class LoadCasesNMMForm
     End Property
 
     Private Sub Button1_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.MouseHover
-        Dim ToolTip1 As ToolTip = Me.hoverToolTip
-        ToolTip1.SetToolTip(CType(sender, Button), "Add new load case")
+        Me.hoverToolTip.SetToolTip(CType(sender, Button), "Add new load case")
     End Sub
     Private Sub Button2_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button2.MouseHover
-        Dim ToolTip1 As ToolTip = Me.hoverToolTip
-        ToolTip1.SetToolTip(CType(sender, Button), "Delete current load case")
+        Me.hoverToolTip.SetToolTip(CType(sender, Button), "Delete current load case")
     End Sub
     Private Sub Button8_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button8.MouseHover
-        Dim ToolTip1 As ToolTip = Me.hoverToolTip
-        ToolTip1.SetToolTip(CType(sender, Button), "Assign Analysis Parameters to multiple load cases")
+        Me.hoverToolTip.SetToolTip(CType(sender, Button), "Assign Analysis Parameters to multiple load cases")
     End Sub
     Private Sub Button6_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button6.MouseHover
-        Dim ToolTip1 As ToolTip = Me.hoverToolTip
-        ToolTip1.SetToolTip(CType(sender, Button), "Copy selected values")
+        Me.hoverToolTip.SetToolTip(CType(sender, Button), "Copy selected values")
     End Sub
     Private Sub Button7_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button7.MouseHover
-        Dim ToolTip1 As ToolTip = Me.hoverToolTip
-        ToolTip1.SetToolTip(CType(sender, Button), "Copy all values")
+        Me.hoverToolTip.SetToolTip(CType(sender, Button), "Copy all values")
     End Sub
     Private Sub Button5_MouseHover(ByVal sender As Object, ByVal e As EventArgs) Handles Button5.MouseHover
-        Dim ToolTip1 As ToolTip = Me.hoverToolTip
-        ToolTip1.SetToolTip(CType(sender, Button), "Paste values")
+        Me.hoverToolTip.SetToolTip(CType(sender, Button), "Paste values")
     End Sub
 
     Private Sub LoadCasesNMMForm_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed

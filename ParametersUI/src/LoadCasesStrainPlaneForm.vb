@@ -46,33 +46,27 @@ Public Class LoadCasesStrainPlaneForm
 
     ' Input button hovering help
     Private Sub Button1_MouseHover(sender As Object, e As System.EventArgs) Handles Button1.MouseHover
-        Dim BtnHelp As ToolTip = Me.btnToolTip
-        BtnHelp.SetToolTip(DirectCast(sender, Button), "Add new load case")
+        Me.btnToolTip.SetToolTip(DirectCast(sender, Button), "Add new load case")
     End Sub
 
     Private Sub Button2_MouseHover(sender As Object, e As System.EventArgs) Handles Button2.MouseHover
-        Dim BtnHelp As ToolTip = Me.btnToolTip
-        BtnHelp.SetToolTip(DirectCast(sender, Button), "Delete current load case")
+        Me.btnToolTip.SetToolTip(DirectCast(sender, Button), "Delete current load case")
     End Sub
 
     Private Sub Button8_MouseHover(sender As Object, e As System.EventArgs) Handles Button8.MouseHover
-        Dim BtnHelp As ToolTip = Me.btnToolTip
-        BtnHelp.SetToolTip(DirectCast(sender, Button), "Assign Analysis Parameters to multiple load cases")
+        Me.btnToolTip.SetToolTip(DirectCast(sender, Button), "Assign Analysis Parameters to multiple load cases")
     End Sub
 
     Private Sub Button6_MouseHover(sender As Object, e As System.EventArgs) Handles Button6.MouseHover
-        Dim BtnHelp As ToolTip = Me.btnToolTip
-        BtnHelp.SetToolTip(DirectCast(sender, Button), "Copy selected values")
+        Me.btnToolTip.SetToolTip(DirectCast(sender, Button), "Copy selected values")
     End Sub
 
     Private Sub Button7_MouseHover(sender As Object, e As System.EventArgs) Handles Button7.MouseHover
-        Dim BtnHelp As ToolTip = Me.btnToolTip
-        BtnHelp.SetToolTip(DirectCast(sender, Button), "Copy all values")
+        Me.btnToolTip.SetToolTip(DirectCast(sender, Button), "Copy all values")
     End Sub
 
     Private Sub Button5_MouseHover(sender As Object, e As System.EventArgs) Handles Button5.MouseHover
-        Dim BtnHelp As ToolTip = Me.btnToolTip
-        BtnHelp.SetToolTip(DirectCast(sender, Button), "Paste values")
+        Me.btnToolTip.SetToolTip(DirectCast(sender, Button), "Paste values")
     End Sub
 
     Private Sub LoadCasesStrainPlaneForm_Disposed(sender As Object, e As System.EventArgs) Handles Me.Disposed
@@ -80,8 +74,7 @@ Public Class LoadCasesStrainPlaneForm
     End Sub
 
     Private Sub Button4_MouseHover(sender As Object, e As System.EventArgs) Handles Button4.MouseHover
-        Dim BtnHelp As ToolTip = Me.btnToolTip
-        BtnHelp.SetToolTip(DirectCast(sender, Button), "Accept load cases and close")
+        Me.btnToolTip.SetToolTip(DirectCast(sender, Button), "Accept load cases and close")
     End Sub
 
 #End Region

@@ -1441,53 +1441,39 @@ Public Class OtherMaterialGeneralForm
     End Sub
     Private Sub Button1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.MouseHover
 
-        Dim tp As ToolTip = buttonToolTip
-
-        tp.SetToolTip(CType(sender, Button), "Add new segment")
+        buttonToolTip.SetToolTip(CType(sender, Button), "Add new segment")
 
     End Sub
     Private Sub Button2_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.MouseHover
 
-        Dim tp As ToolTip = buttonToolTip
-
-        tp.SetToolTip(CType(sender, Button), "Delete selected segments")
+        buttonToolTip.SetToolTip(CType(sender, Button), "Delete selected segments")
 
     End Sub
 
     Private Sub Button10_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button10.MouseHover
 
-        Dim tp As ToolTip = buttonToolTip
-
-        tp.SetToolTip(CType(sender, Button), "Paste values")
+        buttonToolTip.SetToolTip(CType(sender, Button), "Paste values")
 
     End Sub
     Private Sub Button9_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button9.MouseHover
 
-        Dim tp As ToolTip = buttonToolTip
-
-        tp.SetToolTip(CType(sender, Button), "Copy selected values")
+        buttonToolTip.SetToolTip(CType(sender, Button), "Copy selected values")
 
     End Sub
     Private Sub Button11_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button11.MouseHover
 
-        Dim tp As ToolTip = buttonToolTip
-
-        tp.SetToolTip(CType(sender, Button), "Copy all values")
+        buttonToolTip.SetToolTip(CType(sender, Button), "Copy all values")
 
     End Sub
 
     Private Sub Button3_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button3.MouseHover
 
-        Dim tp As ToolTip = buttonToolTip
-
-        tp.SetToolTip(CType(sender, Button), "Move Up")
+        buttonToolTip.SetToolTip(CType(sender, Button), "Move Up")
 
     End Sub
     Private Sub Button4_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button4.MouseHover
 
-        Dim tp As ToolTip = buttonToolTip
-
-        tp.SetToolTip(CType(sender, Button), "Move Down")
+        buttonToolTip.SetToolTip(CType(sender, Button), "Move Down")
 
     End Sub
 
