@@ -22,14 +22,7 @@ Public Class ParserClass
     End Sub
     ' supportive functions
     Function toDbl(ByVal myNumber As String) As Double
-        Dim Ris As Double = 0
         ' Nothing, empty or malformed text raises the parse exception to the caller.
-        Try
-            Ris = Double.Parse(myNumber, ni)
-
-        Catch
-            Throw
-        End Try
-        toDbl = Ris
+        toDbl = Double.Parse(myNumber, ni)
     End Function
 End Class

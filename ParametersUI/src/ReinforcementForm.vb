@@ -304,11 +304,6 @@ Public Class ReinforcementForm
     Private Sub Button6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button6.Click
         Dim reinfLibForm As New ReinforcementLibraryForm
         reinfLibForm.Units = Me.Units
-        ' Checking for other 'names' in the same section (being worked on)
-        Dim otherNames As New List(Of String)
-        For Each mat As Parameters.ReinforcementMaterial In Me.reinforcementList
-            otherNames.Add(mat.NameUI)
-        Next
         If reinfLibForm.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim insertedMaterialName As String = ""
             If reinfLibForm.insertAllReinforcementMaterials Then
