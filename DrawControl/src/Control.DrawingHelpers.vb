@@ -263,93 +263,89 @@ Partial Public Class Control
         End Try
     End Sub
     Private Sub DrawCLPolygons(ByVal g As Graphics, ByVal CLPols As List(Of CurviLinearPolygon))
-        Dim counter As Integer = 0
         Dim arrow As AdjustableArrowCap
         arrow = New AdjustableArrowCap(16, 16)
         Dim pen1 As New Pen(Brushes.Black, 4) With {
             .CustomEndCap = arrow
                         }
         For Each a In CLPols
-            counter += 1
-            If counter > 0 Then
-                Dim graphicsPath1 As Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath
-                Dim pt(3) As PointF
-                Dim angle_torad As Double = 0 * Math.PI / 180
-                Dim point1_temp As Point = a.Point1.RotateSystem(angle_torad)
-                Dim point2_temp As Point = a.Point2.RotateSystem(angle_torad)
-                Dim point3_temp As Point = a.Point3.RotateSystem(angle_torad)
-                Dim point4_temp As Point = a.Point4.RotateSystem(angle_torad)
-                Dim arc_center1_temp As Point = Nothing
-                If a.RightSideCurved Then
-                    arc_center1_temp = a.RightArcCenter.RotateSystem(angle_torad)
-                End If
-                Dim arc_center2_temp As Point = Nothing
-                If a.LeftSideCurved Then
-                    arc_center2_temp = a.LeftArcCenter.RotateSystem(angle_torad)
-                End If
-                ' This figure is built from the rotated points so that its RightSegment and
-                ' LeftSegment supply the start and sweep angles that match the drawn outline.
-                Dim fig As New CurviLinearPolygon With {
-                    .Point1 = point1_temp.Clone,
-                    .Point2 = point2_temp.Clone,
-                    .Point3 = point3_temp.Clone,
-                    .Point4 = point4_temp.Clone
-                }
-                With fig
-                    .MaterialIndex = a.MaterialIndex
-                    .MaterialSegmentIndex = a.MaterialSegmentIndex
-                    .IsBackground = a.IsBackground
-                    If arc_center2_temp IsNot Nothing Then .LeftArcCenter = arc_center2_temp.Clone
-                    If arc_center1_temp IsNot Nothing Then .RightArcCenter = arc_center1_temp.Clone
-                    .D5 = a.D5
-                    .D6 = a.D6
-                    .LeftSideCurved = a.LeftSideCurved
-                    .RightSideCurved = a.RightSideCurved
-                End With
-
-                pt(0) = New PointF(point1_temp.x, point1_temp.y)
-                pt(1) = New PointF(point2_temp.x, point2_temp.y)
-                pt(2) = New PointF(point3_temp.x, point3_temp.y)
-                pt(3) = New PointF(point4_temp.x, point4_temp.y)
-
-                ' The path goes P1 to P2, then P2 to P3 as a line or an arc, then P3 to P4, then
-                ' P4 to P1 as a line or an arc. GraphicsPath joins an arc to the previous point
-                ' with a line.
-                graphicsPath1.AddLine(pt(0), pt(1))
-                If a.RightSideCurved Then
-                    Dim pt_center_of_arc As New PointF(arc_center1_temp.x, arc_center1_temp.y)
-                    Dim radius1 As Double = Tools.DistanceBetweenPoints(arc_center1_temp, point2_temp)
-                    ' This is the bounding square of the arc's circle, whose radius runs from the
-                    ' centre to point2. AddArc takes a start angle and a sweep angle in degrees.
-                    Dim rect_arc_draw As New RectangleF(arc_center1_temp.x - radius1, arc_center1_temp.y - radius1, 2 * radius1, 2 * radius1)
-                    graphicsPath1.AddArc(rect_arc_draw, fig.RightSegment.theta1, fig.RightSegment.TotalAngle)
-                Else
-                    graphicsPath1.AddLine(pt(1), pt(2))
-                End If
-                graphicsPath1.AddLine(pt(2), pt(3))
-                If a.LeftSideCurved Then
-                    Dim pt_center_of_arc As New PointF(arc_center2_temp.x, arc_center2_temp.y)
-                    Dim radius2 As Double = Tools.DistanceBetweenPoints(arc_center2_temp, point4_temp)
-                    ' The left arc's radius is measured to point4, the left side's endpoint used
-                    ' here.
-                    Dim rect_arc_draw As New RectangleF(arc_center2_temp.x - radius2, arc_center2_temp.y - radius2, 2 * radius2, 2 * radius2)
-                    graphicsPath1.AddArc(rect_arc_draw, fig.LeftSegment.theta1, fig.LeftSegment.TotalAngle)
-                Else
-                    graphicsPath1.AddLine(pt(3), pt(0))
-                End If
-
-                g.DrawPath(PenCLPolygonEdge, graphicsPath1)
-
-                Dim hatchBrush1 As HatchBrush
-                'create hatch
-                hatchBrush1 = Nothing
-                hatchBrush1 = New HatchBrush(HatchStyle.Divot, Color.DarkOliveGreen, Color.Transparent)
-                ' The hatch is filled after the outline and its background is transparent, so
-                ' shapes beneath stay visible between the hatch marks.
-                g.FillPath(hatchBrush1, graphicsPath1)
-                hatchBrush1.Dispose()
-                graphicsPath1.Dispose()
+            Dim graphicsPath1 As Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath
+            Dim pt(3) As PointF
+            Dim angle_torad As Double = 0 * Math.PI / 180
+            Dim point1_temp As Point = a.Point1.RotateSystem(angle_torad)
+            Dim point2_temp As Point = a.Point2.RotateSystem(angle_torad)
+            Dim point3_temp As Point = a.Point3.RotateSystem(angle_torad)
+            Dim point4_temp As Point = a.Point4.RotateSystem(angle_torad)
+            Dim arc_center1_temp As Point = Nothing
+            If a.RightSideCurved Then
+                arc_center1_temp = a.RightArcCenter.RotateSystem(angle_torad)
             End If
+            Dim arc_center2_temp As Point = Nothing
+            If a.LeftSideCurved Then
+                arc_center2_temp = a.LeftArcCenter.RotateSystem(angle_torad)
+            End If
+            ' This figure is built from the rotated points so that its RightSegment and
+            ' LeftSegment supply the start and sweep angles that match the drawn outline.
+            Dim fig As New CurviLinearPolygon With {
+                .Point1 = point1_temp.Clone,
+                .Point2 = point2_temp.Clone,
+                .Point3 = point3_temp.Clone,
+                .Point4 = point4_temp.Clone
+            }
+            With fig
+                .MaterialIndex = a.MaterialIndex
+                .MaterialSegmentIndex = a.MaterialSegmentIndex
+                .IsBackground = a.IsBackground
+                If arc_center2_temp IsNot Nothing Then .LeftArcCenter = arc_center2_temp.Clone
+                If arc_center1_temp IsNot Nothing Then .RightArcCenter = arc_center1_temp.Clone
+                .D5 = a.D5
+                .D6 = a.D6
+                .LeftSideCurved = a.LeftSideCurved
+                .RightSideCurved = a.RightSideCurved
+            End With
+
+            pt(0) = New PointF(point1_temp.x, point1_temp.y)
+            pt(1) = New PointF(point2_temp.x, point2_temp.y)
+            pt(2) = New PointF(point3_temp.x, point3_temp.y)
+            pt(3) = New PointF(point4_temp.x, point4_temp.y)
+
+            ' The path goes P1 to P2, then P2 to P3 as a line or an arc, then P3 to P4, then
+            ' P4 to P1 as a line or an arc. GraphicsPath joins an arc to the previous point
+            ' with a line.
+            graphicsPath1.AddLine(pt(0), pt(1))
+            If a.RightSideCurved Then
+                Dim pt_center_of_arc As New PointF(arc_center1_temp.x, arc_center1_temp.y)
+                Dim radius1 As Double = Tools.DistanceBetweenPoints(arc_center1_temp, point2_temp)
+                ' This is the bounding square of the arc's circle, whose radius runs from the
+                ' centre to point2. AddArc takes a start angle and a sweep angle in degrees.
+                Dim rect_arc_draw As New RectangleF(arc_center1_temp.x - radius1, arc_center1_temp.y - radius1, 2 * radius1, 2 * radius1)
+                graphicsPath1.AddArc(rect_arc_draw, fig.RightSegment.theta1, fig.RightSegment.TotalAngle)
+            Else
+                graphicsPath1.AddLine(pt(1), pt(2))
+            End If
+            graphicsPath1.AddLine(pt(2), pt(3))
+            If a.LeftSideCurved Then
+                Dim pt_center_of_arc As New PointF(arc_center2_temp.x, arc_center2_temp.y)
+                Dim radius2 As Double = Tools.DistanceBetweenPoints(arc_center2_temp, point4_temp)
+                ' The left arc's radius is measured to point4, the left side's endpoint used
+                ' here.
+                Dim rect_arc_draw As New RectangleF(arc_center2_temp.x - radius2, arc_center2_temp.y - radius2, 2 * radius2, 2 * radius2)
+                graphicsPath1.AddArc(rect_arc_draw, fig.LeftSegment.theta1, fig.LeftSegment.TotalAngle)
+            Else
+                graphicsPath1.AddLine(pt(3), pt(0))
+            End If
+
+            g.DrawPath(PenCLPolygonEdge, graphicsPath1)
+
+            Dim hatchBrush1 As HatchBrush
+            'create hatch
+            hatchBrush1 = Nothing
+            hatchBrush1 = New HatchBrush(HatchStyle.Divot, Color.DarkOliveGreen, Color.Transparent)
+            ' The hatch is filled after the outline and its background is transparent, so
+            ' shapes beneath stay visible between the hatch marks.
+            g.FillPath(hatchBrush1, graphicsPath1)
+            hatchBrush1.Dispose()
+            graphicsPath1.Dispose()
         Next
         pen1.Dispose()
         arrow.Dispose()
