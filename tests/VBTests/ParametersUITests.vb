@@ -209,21 +209,8 @@ Public Class ParametersUITests
         Using frm As New LoadCasesStrainPlaneForm With {.Units = New Units, .LoadCases = cases,
                 .AnalysisParams = New SortableBindingList(Of AnalysisParameters) From {New ANP_EUROCODE_2_2004("ULS", code)}}
             frm.Show()
-            Clipboard.SetText(String.Join(vbCrLf, {"LC1", "LC2"}.Select(Function(lc, i) String.Join(vbTab, {lc, CStr(0.001 * (i + 1)), "0.5", "0.2", "ULS"}))))
-            Ctl(Of Button)(frm, "Button5").PerformClick() ' Paste
-        End Using
-        Assert.Equal({0.001, 0.002}, cases.Select(Function(lc) lc.e0).ToArray())
-    End Sub
-
-    <Fact>
-    Public Sub PastedLineWithExtraCellsIgnoresThem()
-        Dim code As New RCC_EUROCODE_2_2004
-        Dim cases As New SortableBindingList(Of LoadCaseStrainPlane)
-        Using frm As New LoadCasesStrainPlaneForm With {.Units = New Units, .LoadCases = cases,
-                .AnalysisParams = New SortableBindingList(Of AnalysisParameters) From {New ANP_EUROCODE_2_2004("ULS", code)}}
-            frm.Show()
-            Clipboard.SetText("LC1" & vbTab & "0.001" & vbTab & "0.5" & vbTab & "0.2" & vbTab & "ULS" & vbCrLf &
-                              "LC2" & vbTab & "0.002" & vbTab & "0.5" & vbTab & "0.2" & vbTab & "ULS" & vbTab & "x" & vbCrLf)
+            ' The last line's extra cell lies beyond the first line's width and is ignored.
+            Clipboard.SetText(String.Join(vbCrLf, {"LC1", "LC2"}.Select(Function(lc, i) String.Join(vbTab, {lc, CStr(0.001 * (i + 1)), "0.5", "0.2", "ULS"}))) & vbTab & "x")
             Ctl(Of Button)(frm, "Button5").PerformClick() ' Paste
         End Using
         Assert.Equal({0.001, 0.002}, cases.Select(Function(lc) lc.e0).ToArray())
