@@ -64,14 +64,13 @@ Public Class ANP_ACI_318_05
 #Region "Constructors"
 
     ''' <summary>
-    ''' The code is set before Name, so the "SLS" test in the code setter sees the name held
-    ''' before this assignment, not _name. Swapping these two lines changes the factor a new
-    ''' "SLS" set starts with.
+    ''' Name is set before the code, so the "SLS" test in the code setter sees _name and a new
+    ''' "SLS" set starts with the factor 1.0.
     ''' </summary>
     Public Sub New(ByVal _name As String, ByVal _code As RCC_ACI_318_05)
 
-        code = _code
         Name = _name
+        code = _code
 
     End Sub
 

@@ -66,6 +66,9 @@ Public Class ParametersTests
         sls.ApplyDefaultValues(code.Regulation, 70, New Units)
         Assert.Equal(1.0, sls.gama_c)
         Assert.Equal(1.5, uls.gama_c)
+
+        ' A new ACI set named SLS starts with the serviceability factor.
+        Assert.Equal(1.0, New ANP_ACI_318_05("SLS", New RCC_ACI_318_05).phi_CompressionControlled)
     End Sub
 
     <Fact>
