@@ -257,13 +257,14 @@ Imports GeneralTools
     Public Overloads Function DeepEquals(v As CalculationParameters) As Boolean Implements IDeepEquals(Of CalculationParameters).DeepEquals
         Dim equalBaseMaterial As Boolean
         ' Two missing materials count as equal and one missing material as unequal. The material's
-        ' own DeepEquals is used only when both are present.
+        ' own DeepEquals is used only when both are present. It is called late-bound, so the
+        ' overload of the material's own class (segments and fields) is chosen, not the base one.
         If v.BaseMaterialForInertiaCalc Is Nothing And BaseMaterialForInertiaCalc Is Nothing Then
             equalBaseMaterial = True
         ElseIf v.BaseMaterialForInertiaCalc Is Nothing Or BaseMaterialForInertiaCalc Is Nothing Then
             equalBaseMaterial = False
         Else
-            equalBaseMaterial = v.BaseMaterialForInertiaCalc.DeepEquals(BaseMaterialForInertiaCalc)
+            equalBaseMaterial = CObj(v.BaseMaterialForInertiaCalc).DeepEquals(BaseMaterialForInertiaCalc)
         End If
         Return v.de = de AndAlso
             v.dphi = dphi AndAlso

@@ -32,6 +32,16 @@ Public Class ParametersTests
         Assert.Equal(30.0, original.Materials.ConcreteMaterials(0).fc)
         Assert.False(copy.DeepEquals(original))
         Assert.Equal(ModelData.occuredChange.Materials, copy.occuredChangeParametersData)
+
+        ' Base materials for inertia that differ only in their curve segments.
+        Dim glass As New LinearMaterial With {.units = New Units, .NameUI = "Glass", .E_pos = 70000, .emax = 0.001}
+        original.CalculationParams.BaseMaterialForInertiaCalc = glass
+        copy = original.Clone()
+        copy.CalculationParams.BaseMaterialForInertiaCalc = glass.Clone()
+        Assert.True(copy.DeepEquals(original))
+        copy.CalculationParams.BaseMaterialForInertiaCalc = New LinearMaterial With {.units = New Units, .NameUI = "Glass", .E_pos = 80000, .emax = 0.001}
+        Assert.False(copy.DeepEquals(original))
+        Assert.Equal(ModelData.occuredChange.CalculationParams, copy.occuredChangeParametersData)
     End Sub
 
     <Fact>
