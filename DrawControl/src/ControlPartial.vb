@@ -170,9 +170,9 @@ Partial Public Class Control
             If InputFormCircle2Form.DialogResult = DialogResult.OK Then
                 Dim _circle As Circle = CType(FigureBeingModified, Circle)
 
-                ' Any diameter below the ZeroDist tolerance is rejected, including zero and
-                ' negative values.
-                If _circle.Diameter < GeometricParameters.ZeroDist Then
+                ' Any entered diameter below the ZeroDist tolerance is rejected, including zero
+                ' and negative values.
+                If Me.InputFormCircle2Data.Diameter < GeometricParameters.ZeroDist Then
                     MessageBox.Show("Rebar diameter should be greater than zero!", "Action needed", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
                     e.Cancel = True
 

@@ -84,6 +84,31 @@ Public Class DrawControlTests
     End Sub
 
     <Fact>
+    Public Sub CircleEditedToZeroDiameterIsRefusedAndKeepsItsSize()
+        Using host As New Form With {.ClientSize = New Size(400, 400)}
+            Dim ctl = ShownControl(host)
+            ctl.Section.GeometricData.Figures.Add(New Circle(New P(0, 0), 50, ctl.Section.Units) With {.MaterialIndexProperty = -1, .specifiedUsing2Points = False})
+            ctl.ShowPropertiesForPolygon(0)
+            Dim frm = Application.OpenForms.OfType(Of DrawControl.Circle2Form)().Single()
+            frm.Controls.Find("TextBox3", True)(0).Text = "0"
+            Dim boxes As New List(Of String)
+            Dim openBefore = Application.OpenForms.Cast(Of Form).ToList() ' with any left open by earlier tests
+            Using t As New Timer With {.Interval = 50}
+                AddHandler t.Tick, Sub()
+                                       Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Not openBefore.Contains(f) AndAlso f.Visible)
+                                       If box IsNot Nothing Then boxes.Add(box.Text) : box.DialogResult = DialogResult.OK
+                                   End Sub
+                t.Start()
+                CType(frm.Controls.Find("ButtonOK", True)(0), Button).PerformClick()
+            End Using
+
+            Assert.Equal({"Action needed"}, boxes.ToArray())
+            Assert.Equal(50, CType(ctl.Section.GeometricData.Figures(0), Circle).Diameter)
+            ctl.CancelAction()
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RightClickWhilePickingADimensionLineEndsThePickWithoutMovingIt()
         Using host As New Form With {.ClientSize = New Size(400, 400)}
             Dim ctl = ShownControl(host)
