@@ -110,8 +110,8 @@ Public Class InvertedArcPolygon
         P3 = P3.RotateSystem(-Teta)  'Rotate to Global System
         P3 = P3.TranslateOrigin(-InvertedArcCenter.x, -InvertedArcCenter.y)  'Translate to Global System
 
-        ' End Point of Arc
-        _OtherArcPoint = P3
+        ' End Point of Arc other than InvertedArcPointA, which is P3 itself when Clockwise
+        If Direction = InvertedArcDirection.Clockwise Then _OtherArcPoint = P1 Else _OtherArcPoint = P3
 
         'Create Segments
         Dim s3 As New Geometry.Segment(P1, P3, SegmentType.CircleArc, InvertedArcCenter)

@@ -47,6 +47,16 @@ Public Class GeometricEntitiesTests
     End Sub
 
     <Fact>
+    Public Sub MirroredFilletLiesOnTheOtherSideOfTheAxis()
+        For Each direction In {InvertedArcPolygon.InvertedArcDirection.Clockwise, InvertedArcPolygon.InvertedArcDirection.CounterClockwise}
+            Dim fillet As New InvertedArcPolygon(New P(0, 0), New P(1, 0), direction)
+            Dim corner = fillet.Polygons(0).Segments(2).P1
+            fillet.Mirror(New SingleSegment(New Geometry.Segment(New P(0, 0), New P(1, 0))))
+            Assert.True(fillet.PointInside(New P(0.9 * corner.x, -0.9 * corner.y)), direction.ToString())
+        Next
+    End Sub
+
+    <Fact>
     Public Sub RectangleBarsAreWhereTheyAreDrawn()
         Dim rect As New ReinforcementRectangle(New P(1, 1), New P(1.4, 1.6), New Parameters.ReinforcementRebar("20", 20), New Parameters.Units)
         rect.DrawReinforcementScaled = True
