@@ -130,6 +130,7 @@ Public Class SegmentFromPolyline
             Else
                 If PtsDown(0) IsNot Nothing And PtsUp(0) IsNot Nothing Then
                     Segments.Add(New Segment(PtsDown(0), PtsUp(0), SegmentType.Straight, Nothing))
+                    EdgeSegments.Add(New Segment(PtsDown(0), PtsUp(0), SegmentType.Straight, Nothing))
                 End If
             End If
             ' The polygon uses the full Segments list, seams included.

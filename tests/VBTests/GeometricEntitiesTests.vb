@@ -57,6 +57,14 @@ Public Class GeometricEntitiesTests
     End Sub
 
     <Fact>
+    Public Sub OpenBandHasAnEdgeAcrossEachEnd()
+        Dim band As New SegmentFromPolyline(New BindingList(Of P) From {New P(0, 0), New P(1, 0)}, SegmentFromPolyline.SegmentFromPolylineDirection.Center)
+        Assert.Equal(4, band.EdgeSegments.Count)
+        Assert.Contains(band.EdgeSegments, Function(s) s.P1.x = 0 AndAlso s.P2.x = 0)
+        Assert.Contains(band.EdgeSegments, Function(s) s.P1.x = 1 AndAlso s.P2.x = 1)
+    End Sub
+
+    <Fact>
     Public Sub RectangleBarsAreWhereTheyAreDrawn()
         Dim rect As New ReinforcementRectangle(New P(1, 1), New P(1.4, 1.6), New Parameters.ReinforcementRebar("20", 20), New Parameters.Units)
         rect.DrawReinforcementScaled = True
