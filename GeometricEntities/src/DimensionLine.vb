@@ -233,7 +233,10 @@ Public Class DimensionLine
                                                          (Pend_dimLine.x - Pstart_dimLine.x) / dist)
             Dim angle As Double = angleDegStartToEnd / 180 * Math.PI
 
-            Dim angleStartToEnd As Double = Tools.GetAngleInDegrees((yEnd - yStart) / dist, (xEnd - xStart) / dist) / 180
+            Dim angleStartToEnd As Double = Tools.GetAngleInDegrees((yEnd - yStart) / dist, (xEnd - xStart) / dist)
+            ' A Linear line is rebuilt parallel to the measured points below, so it takes their
+            ' angle rather than that of the line drawn last.
+            If Type = DimensionLineType.Linear Then angleDegStartToEnd = angleStartToEnd : angle = angleStartToEnd / 180 * Math.PI
 
             '*********************************************************************
             ' POINTS IN DEVICE COORDINATE SYSTEM FOR DRAWING

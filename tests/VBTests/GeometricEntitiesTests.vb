@@ -65,6 +65,18 @@ Public Class GeometricEntitiesTests
     End Sub
 
     <Fact>
+    Public Sub LinearDimensionIsDrawnBesideItsMovedPoints()
+        Dim d As New DimensionLine(0, 0, 1, 0, "1", Color.Green, Color.Green, Color.Red, Color.Red, 1, SystemFonts.DefaultFont, 4, DimensionLine.DimensionLineType.Linear, _extendDistance:=0.5)
+        Using bmp As New Bitmap(10, 10), g = Graphics.FromImage(bmp)
+            d.Draw(g)
+            d.xEnd = 0 : d.yEnd = 1
+            d.Draw(g)
+        End Using
+        Assert.Equal(-0.5, d.Pstart_dimLine.x, 6) : Assert.Equal(0, d.Pstart_dimLine.y, 6)
+        Assert.Equal(-0.5, d.Pend_dimLine.x, 6) : Assert.Equal(1, d.Pend_dimLine.y, 6)
+    End Sub
+
+    <Fact>
     Public Sub RectangleBarsAreWhereTheyAreDrawn()
         Dim rect As New ReinforcementRectangle(New P(1, 1), New P(1.4, 1.6), New Parameters.ReinforcementRebar("20", 20), New Parameters.Units)
         rect.DrawReinforcementScaled = True
