@@ -832,6 +832,7 @@ namespace SectionAnalysis
 
                     curvatureCurveForNegativePhi.e_phi_values.Reverse();
                     curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
+                    curvatureCurveForNegativePhi.NeutralAxisInfo.Reverse();
                     foreach (double e_phi in curvatureCurveForNegativePhi.e_phi_values)
                     {
                         e_phis.Add(e_phi);
