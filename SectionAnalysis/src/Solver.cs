@@ -650,6 +650,7 @@ namespace SectionAnalysis
                     curvatureCurveForNegativePhi = AxialDeformationCurve(-analysisModel.CalculationParams.de, Preproccessing(true, 0), out Nneg_, out Mzneg_, out Myneg_);
                     curvatureCurveForNegativePhi.e_phi_values.Reverse();
                     curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
+                    curvatureCurveForNegativePhi.NeutralAxisInfo.Reverse();
                     e_phis = new List<double>(curvatureCurveForNegativePhi.e_phi_values);
                     forces = new List<double>(curvatureCurveForNegativePhi.Force_Moment_values);
                     NAIs = new List<NeutralAxisInformation>(curvatureCurveForNegativePhi.NeutralAxisInfo);
@@ -742,6 +743,7 @@ namespace SectionAnalysis
                             curvatureCurveForNegativePhi = AxialDeformationCurve(-analysisModel.CalculationParams.de, Preproccessing(true, 0), out Nneg_, out Mzneg_, out Myneg_);
                             curvatureCurveForNegativePhi.e_phi_values.Reverse();
                             curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
+                            curvatureCurveForNegativePhi.NeutralAxisInfo.Reverse();
                             e_phis = new List<double>(curvatureCurveForNegativePhi.e_phi_values);
                             forces = new List<double>(curvatureCurveForNegativePhi.Force_Moment_values);
                             NAIs = new List<NeutralAxisInformation>(curvatureCurveForNegativePhi.NeutralAxisInfo);
