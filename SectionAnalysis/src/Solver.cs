@@ -3842,7 +3842,7 @@ namespace SectionAnalysis
             {
                 Solver anotherSolver = new Solver();
                 anotherSolver.analysisModel.Polygons = Pols;
-                anotherSolver.analysisModel.Materials = analysisModel.Materials;
+                anotherSolver.analysisModel.Materials = analysisModel.Materials.ConvertAll(m => m.Clone());
                 anotherSolver.analysisModel.CalculationParams = analysisModel.CalculationParams;
                 anotherSolver.setAnalysisModel();
 
