@@ -712,6 +712,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseMomentCurvature.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     anMCopy.Polygons = FindInitialPolygonsForRCDesign(analysisModel.Polygons);
 
                     double As_constant, As_variable;
@@ -809,6 +810,7 @@ namespace SectionAnalysis
                             res.values.Add(res1);
                         }
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
             }
             else
@@ -986,6 +988,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseMomentCurvature.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     anMCopy.Polygons = FindInitialPolygonsForRCDesign(analysisModel.Polygons);
 
                     double As_constant, As_variable;
@@ -1086,6 +1089,7 @@ namespace SectionAnalysis
                         res1.NeutralAxisInfo = new List<NeutralAxisInformation>(NAIs);
                         res.values.Add(res1);
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
 
             }
@@ -1852,6 +1856,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseInteraction.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     anMCopy.Polygons = FindInitialPolygonsForRCDesign(analysisModel.Polygons);
 
                     double As_constant, As_variable;
@@ -1923,6 +1928,7 @@ namespace SectionAnalysis
                             res.valuesPMM.Add(newInteractionCurve);
                         }
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
 
 
@@ -1957,6 +1963,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseInteraction.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     anMCopy.Polygons = FindInitialPolygonsForRCDesign(analysisModel.Polygons);
 
                     double As_constant, As_variable;
@@ -1990,6 +1997,7 @@ namespace SectionAnalysis
 
                         res.valuesMM.Add(newSingleInteractionCurve);
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
 
 
@@ -2841,6 +2849,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseInteraction.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     double As_constant, As_variable;
                     FindReinfArea(anMCopy, out As_constant, out As_variable);
                     double As_concrete = FindConcreteArea(anMCopy);
@@ -2909,6 +2918,7 @@ namespace SectionAnalysis
                             res.valuesPMM.Add(newInteractionCurve);
                         }
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
             }
             else if (lCase.Type == LoadCaseInteraction.InteractionType.MyMz)
@@ -2941,6 +2951,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseInteraction.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     double As_constant, As_variable;
                     FindReinfArea(anMCopy, out As_constant, out As_variable);
                     double As_concrete = FindConcreteArea(anMCopy);
@@ -2972,6 +2983,7 @@ namespace SectionAnalysis
 
                         res.valuesMM.Add(newSingleInteractionCurve);
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
             }
 
