@@ -4750,9 +4750,9 @@ namespace SectionAnalysis
                         e_d = yMax_conc - z_T;
                     }
                 }
-                // Depth of zero strain, e0/phi. This divides by phi, so a zero curvature yields an
+                // Level of zero strain, -e0/phi. This divides by phi, so a zero curvature yields an
                 // infinite or NaN ratio.
-                double a_ = e0 / phi;
+                double a_ = -e0 / phi;
                 double num;
                 if (phi > 0)
                 {
@@ -4763,7 +4763,8 @@ namespace SectionAnalysis
                     num = yMax_conc - a_;
                 }
 
-                double gArg = num / e_d;
+                // A plane without compression has no compression depth: kuo is 0.
+                double gArg = e_d == 0 ? 0 : num / e_d;
 
                 if (Math.Abs(N) < 0.01)
                 {
