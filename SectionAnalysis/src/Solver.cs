@@ -4891,7 +4891,7 @@ namespace SectionAnalysis
             // over static_d.
             double EC_conc = -MaxCompressiveStrainConcBending / (-MaxCompressiveStrainConcBending + YieldStrainUpperReinforcement) * static_d;
             getNeutralAxis(yMax_conc, MaxCompressiveStrainConcBending, yMax_conc - EC_conc, 0, out double e0EC_conc, out double phiEC_conc);
-            findForces(CLPols, 0, MaxCompressiveStrainConcAxial, phiEC_conc, false, out _N, out _My, out _Mz, out NconcReinf);
+            findForces(CLPols, 0, e0EC_conc, phiEC_conc, false, out _N, out _My, out _Mz, out NconcReinf);
             Nub = _N;
 
             double r = 0;
