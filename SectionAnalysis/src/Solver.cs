@@ -4921,15 +4921,15 @@ namespace SectionAnalysis
                     e_d = yMax_conc - z_T;
                 }
             }
-            double a_ = _e0 / _phi;
+            double a_ = -_e0 / _phi;
             double num;
             if (_phi > 0)
             {
-                num = yMax_conc - a_;
+                num = a_ - yMin_conc;
             }
             else
             {
-                num = a_ - yMin_conc;
+                num = yMax_conc - a_;
             }
 
             double gArg = num / e_d;
