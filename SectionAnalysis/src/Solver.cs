@@ -650,6 +650,7 @@ namespace SectionAnalysis
                     curvatureCurveForNegativePhi = AxialDeformationCurve(-analysisModel.CalculationParams.de, Preproccessing(true, 0), out Nneg_, out Mzneg_, out Myneg_);
                     curvatureCurveForNegativePhi.e_phi_values.Reverse();
                     curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
+                    curvatureCurveForNegativePhi.NeutralAxisInfo.Reverse();
                     e_phis = new List<double>(curvatureCurveForNegativePhi.e_phi_values);
                     forces = new List<double>(curvatureCurveForNegativePhi.Force_Moment_values);
                     NAIs = new List<NeutralAxisInformation>(curvatureCurveForNegativePhi.NeutralAxisInfo);
@@ -711,6 +712,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseMomentCurvature.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     anMCopy.Polygons = FindInitialPolygonsForRCDesign(analysisModel.Polygons);
 
                     double As_constant, As_variable;
@@ -742,6 +744,7 @@ namespace SectionAnalysis
                             curvatureCurveForNegativePhi = AxialDeformationCurve(-analysisModel.CalculationParams.de, Preproccessing(true, 0), out Nneg_, out Mzneg_, out Myneg_);
                             curvatureCurveForNegativePhi.e_phi_values.Reverse();
                             curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
+                            curvatureCurveForNegativePhi.NeutralAxisInfo.Reverse();
                             e_phis = new List<double>(curvatureCurveForNegativePhi.e_phi_values);
                             forces = new List<double>(curvatureCurveForNegativePhi.Force_Moment_values);
                             NAIs = new List<NeutralAxisInformation>(curvatureCurveForNegativePhi.NeutralAxisInfo);
@@ -807,6 +810,7 @@ namespace SectionAnalysis
                             res.values.Add(res1);
                         }
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
             }
             else
@@ -832,6 +836,7 @@ namespace SectionAnalysis
 
                     curvatureCurveForNegativePhi.e_phi_values.Reverse();
                     curvatureCurveForNegativePhi.Force_Moment_values.Reverse();
+                    curvatureCurveForNegativePhi.NeutralAxisInfo.Reverse();
                     foreach (double e_phi in curvatureCurveForNegativePhi.e_phi_values)
                     {
                         e_phis.Add(e_phi);
@@ -983,6 +988,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseMomentCurvature.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     anMCopy.Polygons = FindInitialPolygonsForRCDesign(analysisModel.Polygons);
 
                     double As_constant, As_variable;
@@ -1083,6 +1089,7 @@ namespace SectionAnalysis
                         res1.NeutralAxisInfo = new List<NeutralAxisInformation>(NAIs);
                         res.values.Add(res1);
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
 
             }
@@ -1849,6 +1856,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseInteraction.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     anMCopy.Polygons = FindInitialPolygonsForRCDesign(analysisModel.Polygons);
 
                     double As_constant, As_variable;
@@ -1920,6 +1928,7 @@ namespace SectionAnalysis
                             res.valuesPMM.Add(newInteractionCurve);
                         }
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
 
 
@@ -1954,6 +1963,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseInteraction.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     anMCopy.Polygons = FindInitialPolygonsForRCDesign(analysisModel.Polygons);
 
                     double As_constant, As_variable;
@@ -1987,6 +1997,7 @@ namespace SectionAnalysis
 
                         res.valuesMM.Add(newSingleInteractionCurve);
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
 
 
@@ -2838,6 +2849,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseInteraction.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     double As_constant, As_variable;
                     FindReinfArea(anMCopy, out As_constant, out As_variable);
                     double As_concrete = FindConcreteArea(anMCopy);
@@ -2906,6 +2918,7 @@ namespace SectionAnalysis
                             res.valuesPMM.Add(newInteractionCurve);
                         }
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
             }
             else if (lCase.Type == LoadCaseInteraction.InteractionType.MyMz)
@@ -2938,6 +2951,7 @@ namespace SectionAnalysis
                 else if (lCase.Variation == LoadCaseInteraction.ValueToVary.ReinforcementRatio)
                 {
                     AnalysisModel anMCopy = (AnalysisModel)(analysisModel.Clone());
+                    List<Polygon> polygonsBeforeRatios = analysisModel.Polygons;
                     double As_constant, As_variable;
                     FindReinfArea(anMCopy, out As_constant, out As_variable);
                     double As_concrete = FindConcreteArea(anMCopy);
@@ -2969,6 +2983,7 @@ namespace SectionAnalysis
 
                         res.valuesMM.Add(newSingleInteractionCurve);
                     }
+                    _analysisModel.Polygons = polygonsBeforeRatios;
                 }
             }
 
@@ -3839,7 +3854,7 @@ namespace SectionAnalysis
             {
                 Solver anotherSolver = new Solver();
                 anotherSolver.analysisModel.Polygons = Pols;
-                anotherSolver.analysisModel.Materials = analysisModel.Materials;
+                anotherSolver.analysisModel.Materials = analysisModel.Materials.ConvertAll(m => m.Clone());
                 anotherSolver.analysisModel.CalculationParams = analysisModel.CalculationParams;
                 anotherSolver.setAnalysisModel();
 
@@ -4735,9 +4750,9 @@ namespace SectionAnalysis
                         e_d = yMax_conc - z_T;
                     }
                 }
-                // Depth of zero strain, e0/phi. This divides by phi, so a zero curvature yields an
+                // Level of zero strain, -e0/phi. This divides by phi, so a zero curvature yields an
                 // infinite or NaN ratio.
-                double a_ = e0 / phi;
+                double a_ = -e0 / phi;
                 double num;
                 if (phi > 0)
                 {
@@ -4748,7 +4763,8 @@ namespace SectionAnalysis
                     num = yMax_conc - a_;
                 }
 
-                double gArg = num / e_d;
+                // A plane without compression has no compression depth: kuo is 0.
+                double gArg = e_d == 0 ? 0 : num / e_d;
 
                 if (Math.Abs(N) < 0.01)
                 {
@@ -4875,7 +4891,7 @@ namespace SectionAnalysis
             // over static_d.
             double EC_conc = -MaxCompressiveStrainConcBending / (-MaxCompressiveStrainConcBending + YieldStrainUpperReinforcement) * static_d;
             getNeutralAxis(yMax_conc, MaxCompressiveStrainConcBending, yMax_conc - EC_conc, 0, out double e0EC_conc, out double phiEC_conc);
-            findForces(CLPols, 0, MaxCompressiveStrainConcAxial, phiEC_conc, false, out _N, out _My, out _Mz, out NconcReinf);
+            findForces(CLPols, 0, e0EC_conc, phiEC_conc, false, out _N, out _My, out _Mz, out NconcReinf);
             Nub = _N;
 
             double r = 0;
@@ -4905,15 +4921,15 @@ namespace SectionAnalysis
                     e_d = yMax_conc - z_T;
                 }
             }
-            double a_ = _e0 / _phi;
+            double a_ = -_e0 / _phi;
             double num;
             if (_phi > 0)
             {
-                num = yMax_conc - a_;
+                num = a_ - yMin_conc;
             }
             else
             {
-                num = a_ - yMin_conc;
+                num = yMax_conc - a_;
             }
 
             double gArg = num / e_d;

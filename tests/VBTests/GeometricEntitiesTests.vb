@@ -47,6 +47,36 @@ Public Class GeometricEntitiesTests
     End Sub
 
     <Fact>
+    Public Sub MirroredFilletLiesOnTheOtherSideOfTheAxis()
+        For Each direction In {InvertedArcPolygon.InvertedArcDirection.Clockwise, InvertedArcPolygon.InvertedArcDirection.CounterClockwise}
+            Dim fillet As New InvertedArcPolygon(New P(0, 0), New P(1, 0), direction)
+            Dim corner = fillet.Polygons(0).Segments(2).P1
+            fillet.Mirror(New SingleSegment(New Geometry.Segment(New P(0, 0), New P(1, 0))))
+            Assert.True(fillet.PointInside(New P(0.9 * corner.x, -0.9 * corner.y)), direction.ToString())
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub OpenBandHasAnEdgeAcrossEachEnd()
+        Dim band As New SegmentFromPolyline(New BindingList(Of P) From {New P(0, 0), New P(1, 0)}, SegmentFromPolyline.SegmentFromPolylineDirection.Center)
+        Assert.Equal(4, band.EdgeSegments.Count)
+        Assert.Contains(band.EdgeSegments, Function(s) s.P1.x = 0 AndAlso s.P2.x = 0)
+        Assert.Contains(band.EdgeSegments, Function(s) s.P1.x = 1 AndAlso s.P2.x = 1)
+    End Sub
+
+    <Fact>
+    Public Sub LinearDimensionIsDrawnBesideItsMovedPoints()
+        Dim d As New DimensionLine(0, 0, 1, 0, "1", Color.Green, Color.Green, Color.Red, Color.Red, 1, SystemFonts.DefaultFont, 4, DimensionLine.DimensionLineType.Linear, _extendDistance:=0.5)
+        Using bmp As New Bitmap(10, 10), g = Graphics.FromImage(bmp)
+            d.Draw(g)
+            d.xEnd = 0 : d.yEnd = 1
+            d.Draw(g)
+        End Using
+        Assert.Equal(-0.5, d.Pstart_dimLine.x, 6) : Assert.Equal(0, d.Pstart_dimLine.y, 6)
+        Assert.Equal(-0.5, d.Pend_dimLine.x, 6) : Assert.Equal(1, d.Pend_dimLine.y, 6)
+    End Sub
+
+    <Fact>
     Public Sub RectangleBarsAreWhereTheyAreDrawn()
         Dim rect As New ReinforcementRectangle(New P(1, 1), New P(1.4, 1.6), New Parameters.ReinforcementRebar("20", 20), New Parameters.Units)
         rect.DrawReinforcementScaled = True
