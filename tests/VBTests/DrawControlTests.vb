@@ -92,13 +92,10 @@ Public Class DrawControlTests
             Dim frm = Application.OpenForms.OfType(Of DrawControl.Circle2Form)().Single()
             frm.Controls.Find("TextBox3", True)(0).Text = "0"
             Dim boxes As New List(Of String)
-            Dim openBefore = Application.OpenForms.Cast(Of Form).ToList() ' with any left open by earlier tests
-            Using t As New Timer With {.Interval = 50}
-                AddHandler t.Tick, Sub()
-                                       Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) Not openBefore.Contains(f) AndAlso f.Visible)
-                                       If box IsNot Nothing Then boxes.Add(box.Text) : box.DialogResult = DialogResult.OK
-                                   End Sub
-                t.Start()
+            Using ParametersUITests.Answer({frm}, Sub(box)
+                                                      boxes.Add(box.Text)
+                                                      box.DialogResult = DialogResult.OK
+                                                  End Sub)
                 CType(frm.Controls.Find("ButtonOK", True)(0), Button).PerformClick()
             End Using
 

@@ -10,7 +10,7 @@ Public Class ParametersUITests
     ''' Answers the modal dialogs (message boxes, library forms) that a click opens: each tick the
     ''' first form opened since and not one of the test's own forms is handed to answer, once.
     ''' </summary>
-    Private Shared Function Answer(ownForms As Form(), answerForm As Action(Of Form)) As Timer
+    Friend Shared Function Answer(ownForms As Form(), answerForm As Action(Of Form)) As Timer
         Dim t As New Timer With {.Interval = 50}
         Dim answered As New HashSet(Of Form)(Application.OpenForms.Cast(Of Form)) ' left open by earlier tests
         AddHandler t.Tick, Sub()
